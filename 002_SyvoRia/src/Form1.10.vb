@@ -10,7 +10,6 @@ Partial Public Class Form1
     ''' <summary>
     ''' ASCII ACK, compared against the last byte of every reply.
     ''' </summary>
-    Const ACK As Byte = 6
 
     Private Sub BtnCleanPath2_1_Click(sender As Object, e As EventArgs) Handles BtnCleanPath2_1.Click
         BtnCleanPath2_1.Enabled = False

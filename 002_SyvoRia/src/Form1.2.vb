@@ -245,7 +245,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Dim RetVal As Boolean
         Dim BelralioMan As String
         ' Only a positive handle is closed.
@@ -264,7 +264,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs)
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' /T also ends child processes. Process.Start does not wait, so the kill may still be
         ' running when usb_open is called.
@@ -382,7 +382,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Form1_Shown(sender As Object, e As EventArgs)
+    Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         ' Restores the tab stored in TabSelected, which is 0 after ResetForm.
         TabControlDCP.SelectTab(TabSelected)
     End Sub

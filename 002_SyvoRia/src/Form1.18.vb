@@ -50,11 +50,11 @@ Partial Public Class Form1
         Friend Shared Flipover As Byte
     End Structure
 
-    Private Structure FirmwareVersion
+    Private Structure pGFV
         Friend Shared FwVer As Byte
     End Structure
 
-    Private Structure OffsetConfig
+    Private Structure pGOC
         Friend Shared XOffset As Byte
         Friend Shared YOffset As Byte
         Friend Shared EndOffset As Byte
@@ -67,12 +67,12 @@ Partial Public Class Form1
         Friend Shared Smart As Byte
     End Structure
 
-    Private Structure SensorLevels
+    Private Structure pGS1
         Friend Shared YellowSens As Byte
         Friend Shared BlueSens As Byte
     End Structure
 
-    Private Structure SensorFlagsA
+    Private Structure pGS2
         Friend Shared Synchro As Byte
         Friend Shared CardOut As Byte
         Friend Shared Outbin As Byte
@@ -80,27 +80,27 @@ Partial Public Class Form1
         Friend Shared Magnetic As Byte
     End Structure
 
-    Private Structure SensorFlagsB
+    Private Structure pGS3
         Friend Shared FeederEmpty As Byte
         Friend Shared Cover As Byte
         Friend Shared RibbonFlag As Byte
         Friend Shared PrintHead As Byte
     End Structure
 
-    Private Structure FlipStatus
+    Private Structure pGS4
         Friend Shared SmartContact As Byte
         Friend Shared FlipCard As Byte
         Friend Shared FlipAngle As Byte
     End Structure
 
-    Private Structure JamStatus
+    Private Structure pGS5
         Friend Shared JamFeeder As Byte
         Friend Shared JamManFeeder As Byte
         Friend Shared JamOutBin As Byte
         Friend Shared FeederNearEnd As Byte
     End Structure
 
-    Friend Structure PanelSearchState
+    Friend Structure pGSF
         Friend Shared Search As Byte
         Friend Shared InterpanelNew As Short
         Friend Shared InterpanelEnd As Short
@@ -109,11 +109,11 @@ Partial Public Class Form1
         Friend Shared PrintBlack As Byte
     End Structure
 
-    Friend Structure SerialNumberInfo
+    Friend Structure pGSN
         Friend Shared SerialNumber As String
     End Structure
 
-    Private Structure PwmSettings
+    Private Structure pGST
         Friend Shared PWMSynchro As Byte
         Friend Shared PWMYellow As Byte
         Friend Shared PWMBlue As Byte
@@ -123,14 +123,14 @@ Partial Public Class Form1
         Friend Shared PWMMagnetic As Byte
     End Structure
 
-    Private Structure PwmJamSettings
+    Private Structure pGST1
         Friend Shared PWMFeederJam As Byte
         Friend Shared PWMManFedJam As Byte
         Friend Shared PWMOutBinJam As Byte
         Friend Shared PWMFedNearEnd As Byte
     End Structure
 
-    Private Structure ThresholdJamSettings
+    Private Structure pGST2
         Friend Shared ThFeederJam As Byte
         Friend Shared ThManFedJam As Byte
         Friend Shared ThOutBinJam As Byte
@@ -155,18 +155,18 @@ Partial Public Class Form1
         FedNearEnd = 13
     End Enum
 
-    Friend Structure EthernetSettings
+    Friend Structure pEth
         Friend Shared DhcpOn As Boolean
         Friend Shared MacAdr As String
         Friend Shared IpAdr As IPAddress
     End Structure
 
-    Friend Structure WiFiStatus
+    Friend Structure pWiFi
         Friend Shared WiFiPresent As Boolean
         Friend Shared SomPresent As Boolean
     End Structure
 
-    Friend Structure StatusCounters
+    Friend Structure pAS2
         Friend Shared YY As Byte
         Friend Shared BY As Byte
         Friend Shared YM As Byte

@@ -125,10 +125,10 @@ Partial Public Class Form1
     ''' OverflowException while integer overflow checks are on, as they are by default in Visual
     ''' Basic.
     ''' </summary>
-    Private MinThSensValue As Byte
-    Private MaxThSensValue As Byte
-    Private MinPWMValue As Byte
-    Private MaxPWMValue As Byte
+    Private MinThSensValue As Byte = 78
+    Private MaxThSensValue As Byte = 178
+    Private MinPWMValue As Byte = 70
+    Private MaxPWMValue As Byte = 255
 
     ''' <summary>
     ''' Arrays here start as Nothing. Reading Length or an element before ReDim or assignment throws
@@ -139,9 +139,9 @@ Partial Public Class Form1
     Private PeelbarDown As Boolean
     Private MyDcpDbStruct As DcpDBStruct
     Private MyDcpDbConf As DcpDBConf
-    Private PeelOffset As Byte
+    Private PeelOffset As Byte = 42
     Private strSQL As String
-    Private EthPortNb As Integer
+    Private EthPortNb As Integer = 9100
     Private TabSelected As Byte
     Private TabLocked As Boolean
     Private ContactName As String
@@ -167,9 +167,9 @@ Partial Public Class Form1
     ''' <summary>
     ''' Byte, so at most 255 cards.
     ''' </summary>
-    Private NbCardToBrowse As Byte
-    Private StopOnMagFail As Boolean
-    Private ByPassMagRead As Boolean
+    Private NbCardToBrowse As Byte = 10
+    Private StopOnMagFail As Boolean = False
+    Private ByPassMagRead As Boolean = False
     Private EnableDSbrowse As Boolean
     Private ByPassATR As Boolean
     Friend iCardContext As Integer
@@ -188,13 +188,13 @@ Partial Public Class Form1
     Private DongleBasicPwd2 As Int16
     Private DongleAdvancedPwd1 As Int16
     Private DongleAdvancedPwd2 As Int16
-    Private SendSTJOB As Boolean
+    Private SendSTJOB As Boolean = False
     ''' <summary>
     ''' The Byte type allows 0 to 255, so the declaration alone does not keep these two percentages
     ''' at or below 100.
     ''' </summary>
-    Private RibbonSpeedPercent As Byte
-    Private RibbonPwmPercent As Byte
+    Private RibbonSpeedPercent As Byte = 10
+    Private RibbonPwmPercent As Byte = 20
     ''' <summary>
     ''' Shares its name with the keyword that opens JohnsonPwm and DimaPwm. Like every String field
     ''' here, it starts as Nothing until assigned.
@@ -202,10 +202,29 @@ Partial Public Class Form1
     Private pSSF As String
     Private reader_selected As String
     ''' <summary>
-    ''' Shared, so one array serves every Form1 instance for the life of the process. It is Nothing
-    ''' until assigned.
+    ''' Shared, so one array serves every Form1 instance for the life of the process.
     ''' </summary>
-    Private Shared DCPErrorCode() As String
+    Private Shared DCPErrorCode() As String = {
+        "Unknown Error", "Command Error", "Parameter Error", "Coordinates Error",
+        "Number of parameters Error", "Font Error", "Flash memory Error", "Security memory Error",
+        "Manual Insertion Error", "Absent Option Error", "Sensor Error", "Feeder is empty",
+        "WiFi communication Error", "Out of ribbon Error", "Ribbon detection Error", "No Ribbon Error",
+        "Magnetic communication Error", "Auth Auth Error", "Tag Read Error", "Tag Write Error",
+        "Tag Lock Error", "Tag Wrong Ribbon Error", "Tag End Ribbon Error", "Input card error in flipover station",
+        "Output card error in flipover station", "Tag project code error", "", "", "",
+        "", "", "", "", "Input card error in contact station",
+        "Output card error in contact station", "", "", "", "",
+        "", "", "", "", "", "", "", "", "",
+        "", "", "", "", "", "Input card error in print station",
+        "Output card error in print station", "Edge input card error in print module", "Move back card error in print module", "Print head cover open error",
+          "Temperature error in print module", "Head transportation error in print module", "",
+          "", "", "Input card error in laminator station", "Output card error in laminator station", "",
+          "Move back card error in laminator module", "", "", "",
+          "", "", "", "", "Rotation error in flip-over module",
+        "Contact error in contact module", "", "", "", "",
+        "", "Magnetic card detection error in encoder module", "Magnetic card reading error in encoder module", "Magnetic card writing error in encoder module",
+          "Output hopper full Error", "Bitmap timeout Error", "Special tag Error", "Forbidenn ribbon Error", "Unknown ribbon Error", "Fw version Error"
+    }
 
     'Firmware for WorkingCat
     Dim FwFile As String
@@ -223,7 +242,7 @@ Partial Public Class Form1
     ''' to the new one. A Forms timer raises Tick from the UI message loop, so no Tick runs while
     ''' that thread is busy in a blocking call.
     ''' </summary>
-    Friend Shared WithEvents DCPTimer As System.Windows.Forms.Timer
+    Friend Shared WithEvents DCPTimer As New System.Windows.Forms.Timer
     ''' <summary>
     ''' Shared like DCPTimer. A change made in a Tick handler is only seen by a wait loop on the UI
     ''' thread if that loop lets messages through, because Tick itself needs the message loop to

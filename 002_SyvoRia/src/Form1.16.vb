@@ -388,7 +388,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub BtnWriteSettings_Click(sender As Object, e As EventArgs) Handles BtnWriteSettings.Click
-
+        DCP_DefaultSettings(False)
     End Sub
 
 

@@ -1,0 +1,1 @@
+PRN offset card K

@@ -414,13 +414,13 @@ Partial Public Class Form1
         SendCommand(DCPHandle, "pSPSC 1 1", StatStr1, error1, data, 2000)
         Wait_ms(3500)
         'load Smart card name
-        Error2 = PCSC.SCEstablishContext(iCardContext)
+        Error2 = SmartCardApi.SCEstablishContext(iCardContext)
         ' &HFFFFFFFF is the Integer -1 in VB, so this tests for a -1 return.
         If Error2 = &HFFFFFFFF Then
             MsgBox("Start windows ""Smart Card"" service and retry")
             Exit Sub
         End If
-        Error2 = PCSC.SCListReaders(iCardContext, ReaderStr1)
+        Error2 = SmartCardApi.SCListReaders(iCardContext, ReaderStr1)
         If Error2 = &H0 Then
             If ReaderStr1.IndexOf(ContactName) = -1 Then
                 MsgBox("Contact module " + ContactName + " not detected. Power OFF/ON the printer and retry")

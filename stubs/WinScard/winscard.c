@@ -40,7 +40,7 @@ static struct { SCARDHANDLE h; char reader[256]; DWORD protocol; } cards[MAX_CAR
 static void load_scene(void)
 {
     const char *path = getenv("DCP_SCENE");
-    char line[1024], list[1024] = "Contact Reader 0;Contactless Reader 0";
+    char line[1024], list[1024] = "DCP Contact Reader 0;DCP Contactless Reader 0";
     char hex[1024] = "3B 8F 80 01 80 4F 0C A0 00 00 03 06 03 00 01 00 00 00 00 6A";
     FILE *f = fopen(path && *path ? path : "DcpScene.txt", "r");
     while (f && fgets(line, sizeof line, f)) {

@@ -1,4 +1,6 @@
 ' Test helper: the program folder, the printer's scene file and a fresh printer for each test.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Module Bench
 
     ''' <summary>The repository root, found upwards from the test's folder.</summary>

@@ -1,5 +1,5 @@
 ' Test helper: runs the programs' windows on one UI thread and answers their message boxes as an operator would.
-Public Module Operator
+Public Module TheOperator
 
     Private ReadOnly Work As New System.Collections.Concurrent.BlockingCollection(Of Action)
     Private UiThread As System.Threading.Thread
@@ -10,7 +10,7 @@ Public Module Operator
 
     ''' <summary>Runs work on the UI thread and waits for it; an exception there fails the test.</summary>
     Public Sub OnUi(work As Action)
-        SyncLock Operator.Work
+        SyncLock TheOperator.Work
             If UiThread Is Nothing Then
                 UiThread = New System.Threading.Thread(AddressOf Pump) With {.IsBackground = True}
                 UiThread.SetApartmentState(System.Threading.ApartmentState.STA)
@@ -19,7 +19,7 @@ Public Module Operator
         End SyncLock
         Dim failure As Exception = Nothing
         Dim done As New System.Threading.ManualResetEventSlim()
-        Operator.Work.Add(Sub()
+        TheOperator.Work.Add(Sub()
                               Try
                                   work()
                               Catch ex As Exception

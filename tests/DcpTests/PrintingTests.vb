@@ -83,3 +83,223 @@ Public Class TalroVoPrintingTests
     End Sub
 
 End Class
+
+Public Class SyvoRiaPrintingTests
+
+    ' Starts 002 against a printer with no serial yet: its prompt to assign one is answered No.
+    Private Shared Function Started() As SyvoRia.Form1
+        Answer("No")
+        Dim f As New SyvoRia.Form1()
+        f.Show()
+        Answer()
+        Return f
+    End Function
+
+    ' Shows tab 7 and gives its row buttons (PRINT; hidden on MSG rows) in row order.
+    Private Shared Function Rows(f As SyvoRia.Form1) As List(Of Button)
+        f.TabControlDCP.SelectedTab = f.TabPage7
+        f.TabPage7.CreateControl()
+        Return f.TabPage7.Controls.OfType(Of Button)().Where(Function(b) b.Text = "PRINT").OrderBy(Function(b) CInt(b.Tag)).ToList()
+    End Function
+
+    Private Shared Function PrintAll(f As SyvoRia.Form1) As Button
+        Return f.TabPage7.Controls.OfType(Of Button)().Single(Function(b) b.Text = "PRINT ALL")
+    End Function
+
+    ' Shows the browse tests' tab (8) and clicks one of its buttons.
+    Private Shared Sub Browse(f As SyvoRia.Form1, b As Button)
+        f.TabControlDCP.SelectedTab = f.TabPage8
+        Answer()
+        b.PerformClick()
+    End Sub
+
+    ' The operator at each "INSERT n cards" prompt: puts 10 cards into the empty feeder (the scene
+    ' file saved anew each time). The program waits 500 ms after the prompt before moving a card.
+    Private Class CardLoader
+        Implements IDisposable
+        Private WithEvents Ticker As New Timer With {.Interval = 25, .Enabled = True}
+        Private Seen As Integer
+
+        Private Sub Ticker_Tick(sender As Object, e As EventArgs) Handles Ticker.Tick
+            Dim n As Integer = Messages.Where(Function(m) m.StartsWith("INSERT")).Count()
+            If n > Seen Then
+                Seen = n
+                Scene("FeederCards=10", "# cards put in at prompt " & n)
+            End If
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Ticker.Dispose()
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub PrintOnAPlainRowTurnsItGreen()
+        UseProgram("002_SyvoRia")
+        OnUi(Sub()
+                 Using f = Started()
+                     Dim r = Rows(f)
+                     Answer()
+                     r(1).PerformClick()
+                     Assert.Equal(Color.LightGreen, r(1).BackColor)
+                     Assert.Empty(Messages)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DoubleSidedRowPrintsTheBackFileToo()
+        UseProgram("002_SyvoRia")
+        OnUi(Sub()
+                 Using f = Started()
+                     Dim r = Rows(f)
+                     Answer()
+                     r(2).PerformClick()
+                     Assert.Equal(Color.LightGreen, r(2).BackColor)
+                     IO.File.Delete(IO.Path.Combine(Application.StartupPath, "Back.prn"))
+                     r(2).PerformClick()
+                     Assert.Equal(Color.Red, r(2).BackColor)
+                     Assert.True(Said("File download failed"))
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CancelledPromptRowStopsPrintAll()
+        UseProgram("002_SyvoRia")
+        OnUi(Sub()
+                 Using f = Started()
+                     Dim r = Rows(f)
+                     Answer("Cancel")
+                     PrintAll(f).PerformClick()
+                     Assert.Equal({"Put blank cards into the feeder"}, Messages)
+                     Assert.NotEqual(Color.LightGreen, r(1).BackColor)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PrintAllTurnsEveryRowGreen()
+        UseProgram("002_SyvoRia")
+        OnUi(Sub()
+                 Using f = Started()
+                     Dim r = Rows(f)
+                     Answer()
+                     PrintAll(f).PerformClick()
+                     Assert.Equal({"Put blank cards into the feeder"}, Messages)
+                     Assert.All(r.Skip(1), Sub(b) Assert.Equal(Color.LightGreen, b.BackColor))
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PrintAllStopsAtAnEmptyFeeder()
+        UseProgram("002_SyvoRia")
+        Scene("FeederCards=0")
+        OnUi(Sub()
+                 Using f = Started()
+                     Dim r = Rows(f)
+                     Answer()
+                     PrintAll(f).PerformClick()
+                     Assert.Equal({"Put blank cards into the feeder", "Feeder is empty, put some cards into feeder and continue"}, Messages)
+                     Assert.Equal(Color.Red, r(1).BackColor)
+                     Assert.NotEqual(Color.Red, r(2).BackColor)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EnteringTestCardsStoresFirmwareAndSerialInTheRecord()
+        UseProgram("002_SyvoRia")
+        Scene("FwVersion=1.00.09")
+        OnUi(Sub()
+                 Using f = Started()
+                     Rows(f)
+                     Dim record = CType(Field(f, "MyDcpDbStruct"), SyvoRia.DcpDBStruct)
+                     Assert.Equal("1.00.09", record.FWversion)
+                     Assert.Equal("0000000", record.SerialNumber)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BrowseToBackMovesTenCards()
+        UseProgram("002_SyvoRia")
+        Scene("FeederCards=0")
+        OnUi(Sub()
+                 Using f = Started(), loader As New CardLoader()
+                     f.TabControlDCP.SelectedTab = f.TabPage8
+                     f.BtnCleanPath2.PerformClick() ' a clean path first unlocks Browse to back
+                     Browse(f, f.BtnBrowseToBack)
+                     Assert.Equal({"Set the thickness selector wheel to 0.76mm position", "INSERT 10 cards into FEEDER and Then Press OK"}, Messages)
+                     Assert.Equal(Color.LightGreen, f.BtnBrowseToBack.BackColor)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BrowseToFrontMovesTenCards()
+        UseProgram("002_SyvoRia")
+        Scene("FeederCards=0")
+        OnUi(Sub()
+                 Using f = Started(), loader As New CardLoader()
+                     Browse(f, f.BtnBrowseToFront)
+                     Assert.Equal({"INSERT 10 cards into FEEDER and Then Press OK"}, Messages)
+                     Assert.Equal(Color.LightGreen, f.BtnBrowseToFront.BackColor)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DoubleSideTestMovesTenCards()
+        UseProgram("002_SyvoRia")
+        Scene("FeederCards=0")
+        OnUi(Sub()
+                 Using f = Started(), loader As New CardLoader()
+                     Browse(f, f.Button13)
+                     Assert.Equal({"INSERT 10 cards into FEEDER and Then Press OK"}, Messages)
+                     Assert.Equal(Color.LightGreen, f.Button13.BackColor)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BrowseAllRunsTheThreeTests()
+        UseProgram("002_SyvoRia")
+        Scene("FeederCards=0")
+        OnUi(Sub()
+                 Using f = Started(), loader As New CardLoader()
+                     Browse(f, f.BtnBrowseAll)
+                     Assert.Equal(3, Messages.Where(Function(m) m.StartsWith("INSERT")).Count())
+                     Assert.Equal(Color.LightGreen, f.BtnBrowseToBack.BackColor)
+                     Assert.Equal(Color.LightGreen, f.BtnBrowseToFront.BackColor)
+                     Assert.Equal(Color.LightGreen, f.Button13.BackColor)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BrowseWithTheFeederLeftEmptyStopsWithItsMessage()
+        UseProgram("002_SyvoRia")
+        Scene("FeederCards=0")
+        OnUi(Sub()
+                 Using f = Started()
+                     Browse(f, f.BtnBrowseToFront)
+                     Assert.Equal({"INSERT 10 cards into FEEDER and Then Press OK", "Feeder is empty"}, Messages)
+                     Assert.Equal(Color.Red, f.BtnBrowseToFront.BackColor)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+End Class

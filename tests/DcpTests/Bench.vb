@@ -22,7 +22,7 @@ Public Module Bench
             IO.File.Copy(f, IO.Path.Combine(here, IO.Path.GetFileName(f)), True)
         Next
         IO.Directory.SetCurrentDirectory(here)
-        Environment.SetEnvironmentVariable("DCP_SCENE", IO.Path.Combine(here, "TestScene.txt"))
+        Environment.SetEnvironmentVariable("DCP_SCENE", IO.Path.Combine(IO.Path.GetTempPath(), "DcpScene-" & Process.GetCurrentProcess().Id & ".txt"))
         Scene()
         DcpPrinter.UsbDriver.Reset()
     End Sub

@@ -1,13 +1,6 @@
 ' 001_TalroVo, tab 1: firmware, write settings, printhead serial, project code, command box; the Open USB buttons.
 Public Class TalroVoSettingsTests
 
-    ' UseProgram, with this run's own scene file: the shared test-host folder may serve other runs at once.
-    Private Shared Sub UseTalroVo()
-        UseProgram("001_TalroVo")
-        Environment.SetEnvironmentVariable("DCP_SCENE", IO.Path.Combine(IO.Path.GetTempPath(), "TalroVoSettingsTests" & Process.GetCurrentProcess().Id & ".txt"))
-        Scene()
-    End Sub
-
     ' The operator's answer to BtnFwUpdate's file dialog: a file name typed in the dialog and Open pressed,
     ' or Nothing for Cancel. Mono's dialog is a CommonDialog+DialogForm whose owner is the OpenFileDialog.
     Private Shared Function FileDialogAnswer(fileName As String) As Timer
@@ -51,7 +44,7 @@ Public Class TalroVoSettingsTests
 
     <Fact>
     Public Sub FwUpdateSendsTheChosenFileAndShowsTheNewVersion()
-        UseTalroVo()
+        UseProgram("001_TalroVo")
         OnUi(Sub()
                  Answer()
                  Using f As New TalroVo.Form1()
@@ -70,7 +63,7 @@ Public Class TalroVoSettingsTests
 
     <Fact>
     Public Sub FwAutoUpdateRunsWhenTheTabIsEntered()
-        UseTalroVo()
+        UseProgram("001_TalroVo")
         OnUi(Sub()
                  Answer()
                  Using f As New TalroVo.Form1()
@@ -88,7 +81,7 @@ Public Class TalroVoSettingsTests
 
     <Fact>
     Public Sub FwUpdateSaysAMissingFileAndRefusesAFileWithoutHeader()
-        UseTalroVo()
+        UseProgram("001_TalroVo")
         Dim elsewhere As String = IO.Path.Combine(IO.Path.GetTempPath(), "Fw_9.99.99.bin")
         IO.File.Copy(IO.Path.Combine(Application.StartupPath, "Fw_1.00.06.bin"), elsewhere, True)
         IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "NoHeader.bin"), "1.00.07 no header here")
@@ -115,7 +108,7 @@ Public Class TalroVoSettingsTests
 
     <Fact>
     Public Sub WriteSettingsForMocaWritesTheDefaultsAndEnablesNext()
-        UseTalroVo()
+        UseProgram("001_TalroVo")
         OnUi(Sub()
                  Answer()
                  Using f As New TalroVo.Form1()
@@ -136,7 +129,7 @@ Public Class TalroVoSettingsTests
 
     <Fact>
     Public Sub WriteSettingsForEspressoChecksTheLanThenStopsAtThePendrive()
-        UseTalroVo()
+        UseProgram("001_TalroVo")
         OnUi(Sub()
                  Answer()
                  Using f As New TalroVo.Form1()
@@ -158,7 +151,7 @@ Public Class TalroVoSettingsTests
 
     <Fact>
     Public Sub WriteSettingsNeedsSevenDigitSerialsAndAPrinterType()
-        UseTalroVo()
+        UseProgram("001_TalroVo")
         OnUi(Sub()
                  Answer()
                  Using f As New TalroVo.Form1()
@@ -182,7 +175,7 @@ Public Class TalroVoSettingsTests
 
     <Fact>
     Public Sub WriteSettingsSaysModulesThePrinterLacks()
-        UseTalroVo()
+        UseProgram("001_TalroVo")
         Scene("ManualFeeder=0", "Smart=0", "Magnetic=0", "WiFi=0")
         OnUi(Sub()
                  Answer()
@@ -210,7 +203,7 @@ Public Class TalroVoSettingsTests
 
     <Fact>
     Public Sub OpenUsbButtonsReopenTheLinkAndNewTestResetsTheForm()
-        UseTalroVo()
+        UseProgram("001_TalroVo")
         OnUi(Sub()
                  Answer()
                  Using f As New TalroVo.Form1()
@@ -244,7 +237,7 @@ Public Class TalroVoSettingsTests
 
     <Fact>
     Public Sub PrintheadSerialAndProjectCode()
-        UseTalroVo()
+        UseProgram("001_TalroVo")
         OnUi(Sub()
                  Answer("Yes")
                  Using f As New TalroVo.Form1()
@@ -267,7 +260,7 @@ Public Class TalroVoSettingsTests
 
     <Fact>
     Public Sub WrongPrintheadSerialAndProjectCodeZeroAreSaid()
-        UseTalroVo()
+        UseProgram("001_TalroVo")
         OnUi(Sub()
                  Answer()
                  Using f As New TalroVo.Form1()
@@ -290,7 +283,7 @@ Public Class TalroVoSettingsTests
 
     <Fact>
     Public Sub CommandBoxSendsTheCommandAndShowsTheReply()
-        UseTalroVo()
+        UseProgram("001_TalroVo")
         OnUi(Sub()
                  Answer()
                  Using f As New TalroVo.Form1()
@@ -310,7 +303,7 @@ Public Class TalroVoSettingsTests
 
     <Fact>
     Public Sub CommandBoxShowsARefusal()
-        UseTalroVo()
+        UseProgram("001_TalroVo")
         OnUi(Sub()
                  Answer()
                  Using f As New TalroVo.Form1()

@@ -20,7 +20,8 @@ Friend Class Printer
         End Sub
     End Class
 
-    ' A card in the printer; Tracks(1..3) is what is written on its magnetic stripe.
+    ' A card in the printer; Tracks(1..3) is what is written on its magnetic stripe (at most Holds(t)
+    ' characters a track: the rest of a longer buffer does not fit on it).
     Private Class Card
         Friend Tracks() As String = {"", "", "", ""}
     End Class
@@ -203,7 +204,7 @@ Friend Class Printer
                 Dim t As Integer = Nums(a, 1, 0, 9)(0)
                 Need(Stations(5) IsNot Nothing, 81)
                 For k As Integer = 1 To 3
-                    If t = k OrElse t = 0 OrElse t > 3 Then Stations(5).Tracks(k) = WriteBuf(k)
+                    If t = k OrElse t = 0 OrElse t > 3 Then Stations(5).Tracks(k) = Strings.Left(WriteBuf(k), Holds(k))
                 Next
             Case "eMr"
                 Need(Opt("Magnetic") > 0, 9)
@@ -291,6 +292,11 @@ Friend Class Printer
             Case "pSBc", "pSPSC", "pSMS", "pSMT" : Return 2
         End Select
         Return 1
+    End Function
+
+    ' Characters a stripe track holds: ISO tracks 1-3 76 / 37 / 104; the JIS track (Magnetic=2) 69.
+    Private Function Holds(track As Integer) As Integer
+        Return If(track = 1, 76, If(track = 3, 104, If(Opt("Magnetic") = 2, 69, 37)))
     End Function
 
     Private Function Opt(key As String) As Integer

@@ -4,8 +4,6 @@ Public Class SyvoRiaMagneticTests
     ' A printer with a serial (so no serial prompt), the window shown and the magnetic tab entered.
     Private Shared Sub OnMagneticTab(work As Action(Of SyvoRia.Form1), ParamArray sceneLines As String())
         UseProgram("002_SyvoRia")
-        ' The test host's folder may be shared with other test runs: keep this scene beside the tests.
-        Environment.SetEnvironmentVariable("DCP_SCENE", IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MagneticScene.txt"))
         Scene(sceneLines)
         Ask("pSSNISO 0002651")
         OnUi(Sub()

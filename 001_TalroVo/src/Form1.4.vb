@@ -466,7 +466,9 @@ Partial Public Class Form1
 
     Private Sub TabPage6_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage6.Enter
         ' Entering this tab reloads offsets through the button handler, and printing is switched
-        ' off after every entry.
+        ' off after every entry. Mono also raises Enter when the focus moves between two controls
+        ' of the page; that is no entry.
+        If TabPage6.ContainsFocus Then Exit Sub
         BtnLoadOffset_Click(sender, e)
         BtnPrint1.Enabled = False
         PrintEnabled = False

@@ -3,15 +3,19 @@ Public Class TalroVoCalibrationTests
 
     ''' <summary>
     ''' The operator's hands at the printer: while a message box showing a prompt is open, the scene is
-    ''' written before the box is answered (a message filter sees every message before the answering
-    ''' timer's tick does). Steps run in order, each once.
+    ''' written, then the box is answered with its default button. The operator helper's answering timer
+    ''' is paused meanwhile (on Mono a timer ticks straight from the message loop, so it could answer a
+    ''' box before the scene is written). Steps run in order, each once.
     ''' </summary>
     Private Class Hands
-        Implements IMessageFilter, IDisposable
+        Implements IDisposable
         Private ReadOnly Steps As New Queue(Of Tuple(Of String, String()))
+        Private ReadOnly OperatorTimer As Timer = CType(GetType(TheOperator).GetProperty("Clicker", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Timer)
+        Private WithEvents Own As New Timer With {.Interval = 50}
 
         Public Sub New()
-            Application.AddMessageFilter(Me)
+            OperatorTimer.Stop()
+            Own.Start()
         End Sub
 
         Public Function Upon(prompt As String, ParamArray scene As String()) As Hands
@@ -19,20 +23,19 @@ Public Class TalroVoCalibrationTests
             Return Me
         End Function
 
-        Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
-            If Steps.Count > 0 Then
-                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                    If f.GetType().Name = "MessageBoxForm" AndAlso CStr(Field(f, "msgbox_text")).Contains(Steps.Peek().Item1) Then
-                        Scene(Steps.Dequeue().Item2)
-                        Exit For
-                    End If
-                Next
-            End If
-            Return False
-        End Function
+        Private Sub Own_Tick(sender As Object, e As EventArgs) Handles Own.Tick
+            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                If f.GetType().Name <> "MessageBoxForm" Then Continue For
+                Dim text = CStr(Field(f, "msgbox_text"))
+                If Steps.Count > 0 AndAlso text.Contains(Steps.Peek().Item1) Then Scene(Steps.Dequeue().Item2)
+                Messages.Add(text)
+                f.Controls.OfType(Of Button)().First().PerformClick()
+            Next
+        End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            Application.RemoveMessageFilter(Me)
+            Own.Stop()
+            OperatorTimer.Start()
             Assert.Empty(Steps)
         End Sub
     End Class
@@ -44,6 +47,12 @@ Public Class TalroVoCalibrationTests
             GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {e})
             If Not e.Handled Then box.Text &= c
         Next
+    End Sub
+
+    ''' <summary>A mouse click on a button: the focus moves to it, then it is clicked.</summary>
+    Private Shared Sub Press(b As Button)
+        b.Select()
+        b.PerformClick()
     End Sub
 
     <Fact>
@@ -264,19 +273,19 @@ Public Class TalroVoCalibrationTests
                      f.TabControlDCP.SelectedTab = f.TabPage6
                      Assert.Equal({"0", "0", "0", "0", "0", "0"}, {f.TxtActualXoffset.Text, f.TxtActualYoffset.Text, f.TxtActualENDoffset.Text, f.TxtXoffset.Text, f.TxtYoffset.Text, f.TxtEndOffset.Text})
                      f.TxtOffsetCorrection.Text = "5"
-                     f.BtnOffsetRight.PerformClick()
-                     f.BtnOffsetDown.PerformClick()
-                     f.BtnOffsetDown.PerformClick()
-                     f.BtnOffsetUp.PerformClick()
+                     Press(f.BtnOffsetRight)
+                     Press(f.BtnOffsetDown)
+                     Press(f.BtnOffsetDown)
+                     Press(f.BtnOffsetUp)
                      Assert.Equal({"5", "5", "5"}, {f.TxtXoffset.Text, f.TxtYoffset.Text, f.TxtEndOffset.Text})
-                     f.BtnSaveOffset.PerformClick()
+                     Press(f.BtnSaveOffset)
                      Assert.Equal({"5", "5", "5"}, {f.TxtActualXoffset.Text, f.TxtActualYoffset.Text, f.TxtActualENDoffset.Text})
-                     f.BtnSendFileToPrint1.PerformClick()
+                     Press(f.BtnSendFileToPrint1)
                      Assert.True(f.BtnPrint1.Enabled)
-                     f.BtnPrint1.PerformClick()
+                     Press(f.BtnPrint1)
                      Assert.Equal(Color.LightGreen, f.BtnPrint1.BackColor)
                      Assert.Empty(Messages)
-                     f.BtnNext6.PerformClick()
+                     Press(f.BtnNext6)
                      Assert.Same(f.TabPage7, f.TabControlDCP.SelectedTab)
                      Dim record = Field(f, "MyDcpDbStruct")
                      Assert.Equal("5", CStr(Field(record, "XOffset")))

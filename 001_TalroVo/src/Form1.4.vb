@@ -464,11 +464,11 @@ Partial Public Class Form1
         ContactLessName(0) = TxtReaders.Text.Substring(TxtReaders.Text.IndexOf(ContactLessName(0)), TxtReaders.Text.IndexOf(ControlChars.Cr, TxtReaders.Text.IndexOf(ContactLessName(0))) - TxtReaders.Text.IndexOf(ContactLessName(0)))
     End Sub
 
-    Private Sub TabPage6_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage6.Enter
+    Private Sub TabPage6_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControlDCP.SelectedIndexChanged
         ' Entering this tab reloads offsets through the button handler, and printing is switched
-        ' off after every entry. Mono also raises Enter when the focus moves between two controls
-        ' of the page; that is no entry.
-        If TabPage6.ContainsFocus Then Exit Sub
+        ' off after every entry. The tab is entered when it is selected (Mono also raises the page's
+        ' Enter when the focus moves between two of its controls).
+        If TabControlDCP.SelectedTab IsNot TabPage6 Then Exit Sub
         BtnLoadOffset_Click(sender, e)
         BtnPrint1.Enabled = False
         PrintEnabled = False

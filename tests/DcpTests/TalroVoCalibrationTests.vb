@@ -272,6 +272,9 @@ Public Class TalroVoCalibrationTests
                      f.Show()
                      f.TabControlDCP.SelectedTab = f.TabPage6
                      Assert.Equal({"0", "0", "0", "0", "0", "0"}, {f.TxtActualXoffset.Text, f.TxtActualYoffset.Text, f.TxtActualENDoffset.Text, f.TxtXoffset.Text, f.TxtYoffset.Text, f.TxtEndOffset.Text})
+                     Press(f.BtnOffsetLeft)
+                     Assert.True(Said("overflow"))
+                     Assert.Equal("0", f.TxtXoffset.Text)
                      f.TxtOffsetCorrection.Text = "5"
                      Press(f.BtnOffsetRight)
                      Press(f.BtnOffsetDown)
@@ -284,29 +287,12 @@ Public Class TalroVoCalibrationTests
                      Assert.True(f.BtnPrint1.Enabled)
                      Press(f.BtnPrint1)
                      Assert.Equal(Color.LightGreen, f.BtnPrint1.BackColor)
-                     Assert.Empty(Messages)
                      Press(f.BtnNext6)
                      Assert.Same(f.TabPage7, f.TabControlDCP.SelectedTab)
                      Dim record = Field(f, "MyDcpDbStruct")
                      Assert.Equal("5", CStr(Field(record, "XOffset")))
                      f.TabControlDCP.SelectedTab = f.TabPage6
                      Assert.Equal("5", f.TxtActualYoffset.Text)
-                     f.Close()
-                 End Using
-             End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub OffsetLeavingByteRangeIsSaidAndKept()
-        UseProgram("001_TalroVo")
-        OnUi(Sub()
-                 Answer()
-                 Using f As New TalroVo.Form1()
-                     f.Show()
-                     f.TabControlDCP.SelectedTab = f.TabPage6
-                     f.BtnOffsetLeft.PerformClick()
-                     Assert.True(Said("overflow"))
-                     Assert.Equal("0", f.TxtXoffset.Text)
                      f.Close()
                  End Using
              End Sub)

@@ -648,7 +648,7 @@ Partial Class Form1
         Me.LblRibbonPwm3.Name = "LblRibbonPwm3"
         Me.LblRibbonPwm3.Size = New System.Drawing.Size(72, 24)
         Me.LblRibbonPwm3.TabIndex = 2
-        Me.LblRibbonPwm3.Text = "66"
+        Me.LblRibbonPwm3.Text = "80"
         Me.LblRibbonPwm3.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'LblRibbonPwm4
@@ -658,7 +658,7 @@ Partial Class Form1
         Me.LblRibbonPwm4.Name = "LblRibbonPwm4"
         Me.LblRibbonPwm4.Size = New System.Drawing.Size(72, 24)
         Me.LblRibbonPwm4.TabIndex = 3
-        Me.LblRibbonPwm4.Text = "80"
+        Me.LblRibbonPwm4.Text = "66"
         Me.LblRibbonPwm4.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'PanelRibbonSpeed
@@ -730,7 +730,7 @@ Partial Class Form1
         Me.LblRibbonMinSpeed1.Name = "LblRibbonMinSpeed1"
         Me.LblRibbonMinSpeed1.Size = New System.Drawing.Size(72, 24)
         Me.LblRibbonMinSpeed1.TabIndex = 0
-        Me.LblRibbonMinSpeed1.Text = "100"
+        Me.LblRibbonMinSpeed1.Text = "950"
         Me.LblRibbonMinSpeed1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'LblRibbonMinSpeed2
@@ -740,7 +740,7 @@ Partial Class Form1
         Me.LblRibbonMinSpeed2.Name = "LblRibbonMinSpeed2"
         Me.LblRibbonMinSpeed2.Size = New System.Drawing.Size(72, 24)
         Me.LblRibbonMinSpeed2.TabIndex = 1
-        Me.LblRibbonMinSpeed2.Text = "120"
+        Me.LblRibbonMinSpeed2.Text = "960"
         Me.LblRibbonMinSpeed2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'LblRibbonMinSpeed3
@@ -750,7 +750,7 @@ Partial Class Form1
         Me.LblRibbonMinSpeed3.Name = "LblRibbonMinSpeed3"
         Me.LblRibbonMinSpeed3.Size = New System.Drawing.Size(72, 24)
         Me.LblRibbonMinSpeed3.TabIndex = 2
-        Me.LblRibbonMinSpeed3.Text = "150"
+        Me.LblRibbonMinSpeed3.Text = "28"
         Me.LblRibbonMinSpeed3.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'LblRibbonMinSpeed4
@@ -760,7 +760,7 @@ Partial Class Form1
         Me.LblRibbonMinSpeed4.Name = "LblRibbonMinSpeed4"
         Me.LblRibbonMinSpeed4.Size = New System.Drawing.Size(72, 24)
         Me.LblRibbonMinSpeed4.TabIndex = 3
-        Me.LblRibbonMinSpeed4.Text = "180"
+        Me.LblRibbonMinSpeed4.Text = "15"
         Me.LblRibbonMinSpeed4.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'BtnRibbonSpeed

@@ -1,0 +1,111 @@
+' Smart card: 001_TalroVo's smart module test tab and 002_SyvoRia's smart card tools and flip-over card
+' detection, against the printer stand-in and the WinScard stand-in (readers and ATR from the scene).
+Friend Module SmartBench
+
+    ''' <summary>
+    ''' The test runner loads the programs from a shadow copy of the test folder, and Mono looks for a program's
+    ''' native libraries beside the program: lay the WinScard stand-in there too.
+    ''' </summary>
+    Friend Sub ReadersBeside(program As Type)
+        Dim there As String = IO.Path.Combine(IO.Path.GetDirectoryName(program.Assembly.Location), "libWinScard.so")
+        If Not IO.File.Exists(there) Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "libWinScard.so"), there)
+    End Sub
+
+End Module
+
+Public Class TalroVoSmartCardTests
+
+    Public Sub New()
+        UseProgram("001_TalroVo")
+        ReadersBeside(GetType(TalroVo.Form1))
+    End Sub
+
+    ' The tab lock lets the smart tab run only once the earlier tabs were passed (TabSelected 2).
+    Private Shared Sub AtSmartTab(f As TalroVo.Form1)
+        f.GetType().GetField("TabSelected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, CByte(2))
+        f.TabControlDCP.SelectedTab = f.TabPage3_1
+    End Sub
+
+    <Fact>
+    Public Sub ReaderCheckListsTheReadersAndSaysWhichConfiguredOneIsMissing()
+        OnUi(Sub()
+                 Answer()
+                 Using f As New TalroVo.Form1()
+                     f.Show()
+                     AtSmartTab(f)
+                     f.BtnCheckSmart.PerformClick()
+                     Assert.Equal("DCP Contact Reader 0" & vbCrLf & "DCP Contactless Reader 0" & vbCrLf, f.TxtReaders.Text)
+                     Assert.Empty(Messages)
+                     Scene("Readers=DCP Contact Reader 0")
+                     f.BtnCheckSmart.PerformClick()
+                     Assert.True(Said("Contactless module not detected"))
+                     Scene("Readers=DCP Contactless Reader 0")
+                     f.BtnCheckSmart.PerformClick()
+                     Assert.True(Said("Contact module DCP Contact Reader 0 not detected"))
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StartSmartPassesThroughBothModules()
+        OnUi(Sub()
+                 Answer()
+                 Using f As New TalroVo.Form1()
+                     f.Show()
+                     AtSmartTab(f)
+                     f.TxtSmartInsertion.Text = "2"
+                     f.BtnStartSmart.PerformClick()
+                     Assert.Equal(Color.LightGreen, f.BtnStartSmart.BackColor)
+                     Assert.Equal("3B8F8001804F0CA000000306030001000000006A", f.TxtATR.Text)
+                     Assert.Empty(Messages)
+                     f.BtnNext3_1.PerformClick()
+                     Assert.Equal(3, f.TabControlDCP.SelectedIndex)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ModuleWithoutCardAtrTurnsRedAndCleanPathUnlocksStart()
+        OnUi(Sub()
+                 Answer()
+                 Using f As New TalroVo.Form1()
+                     f.Show()
+                     AtSmartTab(f)
+                     Scene("CardATR=")
+                     f.BtnStartSmart.PerformClick()
+                     Assert.Equal(Color.Red, f.BtnStartSmart.BackColor)
+                     Assert.True(f.BtnCleanPath2_1.Enabled)
+                     f.BtnNext3_1.PerformClick()
+                     Assert.True(Said("Smart module test failed, please retry"))
+                     Assert.Equal(2, f.TabControlDCP.SelectedIndex)
+                     f.BtnCleanPath2_1.PerformClick()
+                     Assert.NotEqual(Color.Red, f.BtnStartSmart.BackColor)
+                     Assert.True(f.BtnStartSmart.Enabled)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenUsbSaysWhenThePrinterDoesNotAnswer()
+        OnUi(Sub()
+                 Answer()
+                 Using f As New TalroVo.Form1()
+                     f.Show()
+                     AtSmartTab(f)
+                     Scene("Power=0")
+                     f.BtnOpenUsb2_1.PerformClick()
+                     Assert.True(Said("USB communication KO"))
+                     Scene()
+                     Answer()
+                     f.BtnOpenUsb2_1.PerformClick()
+                     Assert.True(CInt(Field(f, "DCPHandle")) > 0)
+                     Assert.Empty(Messages)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+End Class

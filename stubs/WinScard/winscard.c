@@ -2,7 +2,8 @@
  * SmartCardApi wrapper calls it under Mono (built to libWinScard.so beside each exe).
  * The readers it lists and the ATR of the card in them come from the printer stand-in's scene
  * file (env var DCP_SCENE, else DcpScene.txt in the current folder): Readers=name1;name2 and
- * CardATR=3B 8F ... (hex bytes; empty = no card). Only the entry points the tools call are here.
+ * CardATR=3B 8F ... (hex bytes; empty = no card); SmartCardService=0 is the PC's "Smart card" service
+ * stopped (no context: -1, the failure both tools test for). Only the entry points the tools call are here.
  * Windows types: LONG/DWORD are 32-bit, SCARDCONTEXT/SCARDHANDLE pointer-sized. */
 #include <ctype.h>
 #include <stdint.h>
@@ -32,6 +33,7 @@ static char readers[1024];          /* "name1\0name2\0\0" */
 static DWORD readers_len;           /* including the final \0 */
 static unsigned char atr[36];
 static DWORD atr_len;
+static int service;                 /* the "Smart card" service runs */
 static SCARDCONTEXT next_context = 0x1000; /* kept below 2^31: the wrapper holds it in an Integer */
 static SCARDHANDLE next_card = 0x2000;
 static struct { SCARDHANDLE h; char reader[256]; DWORD protocol; } cards[MAX_CARDS];
@@ -42,6 +44,7 @@ static void load_scene(void)
     const char *path = getenv("DCP_SCENE");
     char line[1024], list[1024] = "DCP Contact Reader 0;DCP Contactless Reader 0";
     char hex[1024] = "3B 8F 80 01 80 4F 0C A0 00 00 03 06 03 00 01 00 00 00 00 6A";
+    service = 1;
     FILE *f = fopen(path && *path ? path : "DcpScene.txt", "r");
     while (f && fgets(line, sizeof line, f)) {
         char *eq = strchr(line, '='), *k = line, *v, *end;
@@ -54,6 +57,7 @@ static void load_scene(void)
         while (isspace((unsigned char)*v)) v++;
         if (!strcasecmp(k, "Readers")) snprintf(list, sizeof list, "%s", v);
         else if (!strcasecmp(k, "CardATR")) snprintf(hex, sizeof hex, "%s", v);
+        else if (!strcasecmp(k, "SmartCardService")) service = atoi(v) != 0;
     }
     if (f) fclose(f);
 
@@ -97,6 +101,8 @@ static int find_card(SCARDHANDLE h)
 LONG SCardEstablishContext(DWORD dwScope, const void *pvReserved1, const void *pvReserved2, SCARDCONTEXT *phContext)
 {
     (void)dwScope; (void)pvReserved1; (void)pvReserved2;
+    load_scene();
+    if (!service) return -1;
     *phContext = next_context++;
     return SCARD_S_SUCCESS;
 }

@@ -109,3 +109,71 @@ Public Class TalroVoSmartCardTests
     End Sub
 
 End Class
+
+Public Class SyvoRiaSmartCardTests
+
+    Public Sub New()
+        UseProgram("002_SyvoRia")
+        ReadersBeside(GetType(SyvoRia.Form1))
+    End Sub
+
+    ' Starts the window on a printer that already has its serial number (else the window asks for one).
+    Private Shared Function Started() As SyvoRia.Form1
+        Dim f As New SyvoRia.Form1()
+        Send("pSSNUL")
+        Send("pSSNISO 0002651")
+        Answer()
+        f.Show()
+        Return f
+    End Function
+
+    ' One command to the printer on a link of its own; the reply without its ACK.
+    Private Shared Function Send(command As String) As String
+        Dim reply As String = "", sent, len As Integer
+        Dim h As Integer = SyvoRia.DCProutine.usb_open()
+        SyvoRia.DCProutine.SendCommand(h, command, reply, sent, len)
+        SyvoRia.DCProutine.usb_close(h)
+        Return reply.TrimEnd(ChrW(6))
+    End Function
+
+    <Fact>
+    Public Sub ReaderListFillsTheListAndAStoppedServiceIsSaid()
+        OnUi(Sub()
+                 Using f = Started()
+                     f.TabControlDCP.SelectedTab = f.TabPage5
+                     f.Button9.PerformClick()
+                     Assert.Equal({"DCP Contact Reader 0", "DCP Contactless Reader 0"}, f.ListView1.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+                     Assert.Empty(Messages)
+                     Scene("SmartCardService=0")
+                     f.Button9.PerformClick()
+                     Assert.True(Said("Establish Context Fail"))
+                     Assert.Equal(0, f.ListView1.Items.Count)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ConnectShowsTheAtrOfTheCardInTheChosenReader()
+        OnUi(Sub()
+                 Using f = Started()
+                     f.TabControlDCP.SelectedTab = f.TabPage5
+                     f.Button9.PerformClick()
+                     f.ListView1.Items(1).Selected = True
+                     f.CheckBox4.Checked = True
+                     f.CheckBox5.Checked = True
+                     Assert.False(f.CheckBox4.Checked)
+                     f.Button10.PerformClick()
+                     Assert.Equal("3B8F8001804F0CA000000306030001000000006A", f.TextBox4.Text)
+                     Scene("CardATR=3B 02 14 50")
+                     f.ListView1.Items(0).Selected = True
+                     f.CheckBox4.Checked = True
+                     f.Button10.PerformClick()
+                     Assert.Equal("3B021450", f.TextBox4.Text)
+                     Assert.Empty(Messages)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+End Class

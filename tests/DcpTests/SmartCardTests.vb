@@ -176,4 +176,65 @@ Public Class SyvoRiaSmartCardTests
              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub CardGoesToTheContactStationAndOutWithItsRetriesAndErrors()
+        OnUi(Sub()
+                 Using f = Started()
+                     f.TabControlDCP.SelectedTab = f.TabPage5
+                     f.Button8.PerformClick()
+                     Assert.Equal("Prn:0 Flip:0 Smart:1", Send("pGPCard"))
+                     f.Button11.PerformClick()
+                     Assert.Equal("Prn:0 Flip:0 Smart:0", Send("pGPCard"))
+                     Assert.Empty(Messages)
+                     Scene("FeederCards=0")
+                     f.Button8.PerformClick()
+                     Assert.True(Said("Feeder is empty"))
+                     Assert.Equal(Color.Red, f.Button8.BackColor)
+                     Scene()
+                     f.Button8.PerformClick()
+                     Answer()
+                     f.Button8.PerformClick() ' the station is taken: mCM 2 3 is refused, retried and refused again
+                     Assert.True(Said("Input card error in contact station"))
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CleanPathClearsTheCardPath()
+        OnUi(Sub()
+                 Using f = Started()
+                     f.TabControlDCP.SelectedTab = f.TabPage5
+                     f.Button8.PerformClick()
+                     f.Button12.PerformClick()
+                     Assert.Equal("Prn:0 Flip:0 Smart:0", Send("pGPCard"))
+                     f.Button8.PerformClick()
+                     f.TabControlDCP.SelectedTab = f.TabPage2
+                     f.Button22.PerformClick()
+                     Assert.Equal("Prn:0 Flip:0 Smart:0", Send("pGPCard"))
+                     Assert.Empty(Messages)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RecoverySaysWhenTheLinkDoesNotComeBack()
+        OnUi(Sub()
+                 Using f = Started()
+                     f.TabControlDCP.SelectedTab = f.TabPage5
+                     Scene("Power=0") ' the printer goes off and its USB link with it
+                     DcpPrinter.UsbDriver.Close(CInt(Field(f, "DCPHandle")))
+                     f.Button8.PerformClick()
+                     Assert.True(Said("USB communication lost, power off/on and retry"))
+                     Scene()
+                     Answer()
+                     f.Button8.PerformClick()
+                     Assert.False(Said("USB communication lost"))
+                     Assert.True(CInt(Field(f, "DCPHandle")) > 0)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
 End Class

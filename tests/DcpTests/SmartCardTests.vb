@@ -237,4 +237,53 @@ Public Class SyvoRiaSmartCardTests
              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub FlipOverDetectionSeesTheFedCardAndItsAbsence()
+        OnUi(Sub()
+                 Using f = Started()
+                     f.TabControlDCP.SelectedTab = f.TabPage2
+                     f.Button21.PerformClick()
+                     Assert.Equal(Color.LightGreen, f.Button21.BackColor)
+                     f.Button18.PerformClick()
+                     f.Button23.PerformClick()
+                     Assert.Equal(Color.LightGreen, f.Button18.BackColor)
+                     Assert.Equal(Color.Red, f.Button23.BackColor)
+                     f.Button22.PerformClick()
+                     f.Button18.PerformClick()
+                     f.Button23.PerformClick()
+                     Assert.Equal(Color.Red, f.Button18.BackColor)
+                     Assert.Equal(Color.LightGreen, f.Button23.BackColor)
+                     f.printer_type.SelectedItem = "MC110" ' the MC110 has its own sensor tab
+                     f.TabControlDCP.SelectedTab = f.TabPage9
+                     f.Button66_MC110.PerformClick()
+                     Assert.True(Said("Please add a card into the feeder"))
+                     Assert.Equal(Color.LightGreen, f.Button66_MC110.BackColor)
+                     f.Card_detection_flipover_MC110.PerformClick()
+                     f.Button64.PerformClick()
+                     Assert.Equal(Color.LightGreen, f.Card_detection_flipover_MC110.BackColor)
+                     Assert.Equal(Color.Red, f.Button64.BackColor)
+                     Assert.Equal(1, Messages.Count)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FeedingFromAnEmptyFeederIsSaid()
+        OnUi(Sub()
+                 Using f = Started()
+                     Scene("FeederCards=0")
+                     f.TabControlDCP.SelectedTab = f.TabPage2
+                     f.Button21.PerformClick()
+                     Assert.True(Said("FEEDER is empty"))
+                     Assert.Equal("Prn:0 Flip:0 Smart:0", Send("pGPCard"))
+                     f.printer_type.SelectedItem = "MC110" ' the MC110 has its own sensor tab
+                     f.TabControlDCP.SelectedTab = f.TabPage9
+                     f.Button66_MC110.PerformClick()
+                     Assert.Equal(Color.Red, f.Button66_MC110.BackColor)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
 End Class

@@ -462,6 +462,7 @@ Partial Public Class Form1
 
     Private Sub TabPage6_Enter(sender As Object, e As EventArgs) Handles TabPage6.Enter
         ' Reloads the offsets and keeps printing disabled until it is enabled again.
+        If TabPage6.ContainsFocus Then Exit Sub ' Mono raises Enter again when focus moves between controls of the page
         BtnLoadOffset_Click(sender, e)
         BtnPrint1.Enabled = False
         PrintEnabled = False

@@ -50,6 +50,12 @@ Public Class SyvoRiaFinalTests
         o.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(o, value)
     End Sub
 
+    ' A click as the mouse gives it: the button takes the focus, then clicks.
+    Private Shared Sub Press(b As Button)
+        b.Select()
+        b.PerformClick()
+    End Sub
+
     Private Shared Function PrintButtons(f As SyvoRia.Form1) As List(Of Button)
         Return f.TabPage7.Controls.OfType(Of Button)().Where(Function(b) b.Text = "PRINT").ToList()
     End Function
@@ -65,11 +71,12 @@ Public Class SyvoRiaFinalTests
                      Assert.Equal({"17", "10", "39"}, {f.TxtXoffset.Text, f.TxtYoffset.Text, f.TxtEndOffset.Text})
                      Assert.Equal("17", f.TxtActualXoffset.Text)
                      Assert.False(f.BtnPrint1.Enabled)
+                     f.TxtOffsetCorrection.Select()
                      f.TxtOffsetCorrection.Text = "2"
-                     f.BtnOffsetRight.PerformClick()
-                     f.BtnOffsetUp.PerformClick()
+                     Press(f.BtnOffsetRight)
+                     Press(f.BtnOffsetUp)
                      Assert.Equal({"19", "8", "41"}, {f.TxtXoffset.Text, f.TxtYoffset.Text, f.TxtEndOffset.Text})
-                     f.BtnSaveOffset.PerformClick()
+                     Press(f.BtnSaveOffset)
                      Assert.Equal("X:019 Y:008 End:041 Peel:042", Printer("pGOC"))
                      Assert.Equal("19", f.TxtActualXoffset.Text)
                      Assert.Equal(FileBytes("Offset.prn.k"), PrinterImage())

@@ -462,7 +462,9 @@ Partial Public Class Form1
 
     Private Sub TabPage6_Enter(sender As Object, e As EventArgs) Handles TabPage6.Enter
         ' Reloads the offsets and keeps printing disabled until it is enabled again.
-        If TabPage6.ContainsFocus Then Exit Sub ' Mono raises Enter again when focus moves between controls of the page
+        ' Mono raises Enter again at each click and after each message box inside the page: only a
+        ' newly selected tab (TabSelected still holds the tab before it) reloads.
+        If TabControlDCP.SelectedIndex = TabSelected Then Exit Sub
         BtnLoadOffset_Click(sender, e)
         BtnPrint1.Enabled = False
         PrintEnabled = False

@@ -67,7 +67,7 @@ Public Class SyvoRiaFinalTests
         ReadyPrinter()
         Printer("pSOC 17 10 39 42")
         InWindow(Sub(f)
-                     f.TabControlDCP.SelectedTab = f.TabPage6
+                     f.BtnNext1.PerformClick()
                      Assert.Equal({"17", "10", "39"}, {f.TxtXoffset.Text, f.TxtYoffset.Text, f.TxtEndOffset.Text})
                      Assert.Equal("17", f.TxtActualXoffset.Text)
                      Assert.False(f.BtnPrint1.Enabled)
@@ -90,7 +90,7 @@ Public Class SyvoRiaFinalTests
     Public Sub ArrowPastZeroIsSaidAndLeavesTheOffset()
         ReadyPrinter()
         InWindow(Sub(f)
-                     f.TabControlDCP.SelectedTab = f.TabPage6
+                     f.BtnNext1.PerformClick()
                      f.BtnOffsetLeft.PerformClick()
                      Assert.Single(Messages)
                      Assert.Equal("0", f.TxtXoffset.Text)
@@ -101,7 +101,7 @@ Public Class SyvoRiaFinalTests
     Public Sub MarginsFileIsSentThenPrintedAndEjected()
         ReadyPrinter()
         InWindow(Sub(f)
-                     f.TabControlDCP.SelectedTab = f.TabPage6
+                     f.BtnNext1.PerformClick()
                      f.BtnSendFileToPrint1.PerformClick()
                      Assert.True(f.BtnPrint1.Enabled)
                      f.BtnPrint1.PerformClick()
@@ -116,7 +116,7 @@ Public Class SyvoRiaFinalTests
     Public Sub BlackOnlyPrinterSavesTheBlackFileAndPrintsOnlyBlack()
         ReadyPrinter("Type=4", "Ribbon=K")
         InWindow(Sub(f)
-                     f.TabControlDCP.SelectedTab = f.TabPage6
+                     f.BtnNext1.PerformClick()
                      f.BtnSaveOffset.PerformClick()
                      Assert.Equal(FileBytes("Offset_black.prn"), PrinterImage())
                      f.BtnPrint1.PerformClick()
@@ -133,7 +133,7 @@ Public Class SyvoRiaFinalTests
     Public Sub PrintStopsRedWithTheStagesMessageAndCleanPathClearsIt()
         ReadyPrinter("FeederCards=0")
         InWindow(Sub(f)
-                     f.TabControlDCP.SelectedTab = f.TabPage6
+                     f.BtnNext1.PerformClick()
                      f.Button40.PerformClick()
                      f.BtnPrint1.PerformClick()
                      Assert.Equal(Color.Red, f.BtnPrint1.BackColor)
@@ -173,7 +173,7 @@ Public Class SyvoRiaFinalTests
         ReadyPrinter()
         Printer("pSOC 17 10 39 42")
         InWindow(Sub(f)
-                     f.TabControlDCP.SelectedTab = f.TabPage6
+                     f.BtnNext1.PerformClick()
                      f.BtnNext6.PerformClick()
                      Heard("At least you have to print a card")
                      Assert.Same(f.TabPage6, f.TabControlDCP.SelectedTab)

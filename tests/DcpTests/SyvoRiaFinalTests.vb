@@ -5,8 +5,6 @@ Public Class SyvoRiaFinalTests
     ' A ready printer that already has a serial number (so no serial prompt when the window opens).
     Private Shared Sub ReadyPrinter(ParamArray sceneLines As String())
         UseProgram("002_SyvoRia")
-        ' the test host's folder is shared by every test run on the machine: keep this run's scene apart
-        Environment.SetEnvironmentVariable("DCP_SCENE", IO.Path.Combine(IO.Path.GetTempPath(), "SyvoRiaFinalTests-" & Process.GetCurrentProcess().Id & ".txt"))
         Scene(sceneLines)
         Printer("pSSNISO 0002651")
     End Sub

@@ -44,10 +44,6 @@ Public Class SyvoRiaFinalTests
         Assert.True(Said(text), "not said: " & text & " | said: " & String.Join(" | ", Messages))
     End Sub
 
-    Private Shared Sub SetField(o As Object, name As String, value As Object)
-        o.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(o, value)
-    End Sub
-
     ' A click as the mouse gives it: the button takes the focus, then clicks.
     Private Shared Sub Press(b As Button)
         b.Select()

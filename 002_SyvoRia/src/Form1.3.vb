@@ -460,11 +460,10 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub TabPage6_Enter(sender As Object, e As EventArgs) Handles TabPage6.Enter
-        ' Reloads the offsets and keeps printing disabled until it is enabled again.
-        ' Mono raises Enter again at each click and after each message box inside the page: only a
-        ' newly selected tab (TabSelected still holds the tab before it) reloads.
-        If TabControlDCP.SelectedIndex = TabSelected Then Exit Sub
+    Private Sub TabPage6_Enter(sender As Object, e As EventArgs) Handles TabControlDCP.SelectedIndexChanged
+        ' Reloads the offsets and keeps printing disabled until it is enabled again. The tab is
+        ' entered when it is selected (Mono also raises the page's Enter at each click inside it).
+        If TabControlDCP.SelectedTab IsNot TabPage6 Then Exit Sub
         BtnLoadOffset_Click(sender, e)
         BtnPrint1.Enabled = False
         PrintEnabled = False

@@ -3,11 +3,12 @@
 ' current folder) again on every command, so a person can edit it while a prompt waits. A missing
 ' file or key gives the default: a ready printer. The keys are listed in the sample DcpScene.txt.
 ' Card stocks (FeederCards, ManualFeederCard, BackCard) are counts: every card the printer takes
-' counts down, until the file is saved with other contents (the operator put cards in again).
+' counts down, until the file is saved again (the operator put cards in again).
 Friend Class Scene
 
     Private Values As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
     Private LastText As String = Nothing
+    Private LastStamp As Date
     Private Taken As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
 
     Friend Shared Function FilePath() As String
@@ -17,14 +18,15 @@ Friend Class Scene
     End Function
 
     Friend Sub Load()
-        Dim text As String = ""
+        Dim text As String = "", stamp As Date
         Try
-            If File.Exists(FilePath()) Then text = File.ReadAllText(FilePath())
+            If File.Exists(FilePath()) Then text = File.ReadAllText(FilePath()) : stamp = File.GetLastWriteTimeUtc(FilePath())
         Catch ex As IOException
             Exit Sub ' being saved right now: keep the last values
         End Try
-        If text = LastText Then Exit Sub
+        If text = LastText AndAlso stamp = LastStamp Then Exit Sub
         LastText = text
+        LastStamp = stamp
         Taken.Clear()
         Values.Clear()
         For Each line As String In text.Split({ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)

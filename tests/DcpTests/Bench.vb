@@ -25,6 +25,26 @@ Public Module Bench
         Environment.SetEnvironmentVariable("DCP_SCENE", IO.Path.Combine(IO.Path.GetTempPath(), "DcpScene-" & Process.GetCurrentProcess().Id & ".txt"))
         Scene()
         DcpPrinter.UsbDriver.Reset()
+        Forget()
+    End Sub
+
+    ''' <summary>UseProgram("002_SyvoRia") with the scene given, on a printer that already has a serial, so the start asks nothing.</summary>
+    Public Sub UseSyvoRiaWithSerial(ParamArray sceneLines As String())
+        UseProgram("002_SyvoRia")
+        Scene(sceneLines)
+        Ask("pSSNISO 0002651")
+    End Sub
+
+    ''' <summary>On the UI thread: the answers queued, 002's window shown (its start runs), the test's work on it, the window closed.</summary>
+    Public Sub InSyvoRia(work As Action(Of SyvoRia.Form1), ParamArray answers As String())
+        OnUi(Sub()
+                 Answer(answers)
+                 Using f As New SyvoRia.Form1()
+                     f.Show()
+                     work(f)
+                     If Not f.IsDisposed Then f.Close()
+                 End Using
+             End Sub)
     End Sub
 
     ''' <summary>Writes the operator's side of the printer: key=value lines; none = a ready printer.</summary>
@@ -36,6 +56,29 @@ Public Module Bench
     Public Function Field(o As Object, name As String) As Object
         Return o.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static).GetValue(o)
     End Function
+
+    ''' <summary>A command straight to the printer on a link of its own (what the operator does there by hand); the reply without its terminator.</summary>
+    Public Function Ask(command As String) As String
+        Dim h As Integer = TalroVo.DCProutine.usb_open(), reply As String = "", sent, len As Integer
+        Assert.True(TalroVo.DCProutine.SendCommand(h, command, reply, sent, len))
+        TalroVo.DCProutine.usb_close(h)
+        Return reply.Substring(0, len - 1)
+    End Function
+
+    ''' <summary>Keys typed into a box one by one: each goes through its KeyPress handlers and is added unless they handled it.</summary>
+    Public Sub Type(box As Control, keys As String)
+        For Each k As Char In keys
+            Dim e As New KeyPressEventArgs(k)
+            GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {e})
+            If Not e.Handled Then box.Text &= k
+        Next
+    End Sub
+
+    ''' <summary>A mouse click on a button: the focus moves to it, then it is clicked.</summary>
+    Public Sub Press(b As Button)
+        b.Select()
+        b.PerformClick()
+    End Sub
 
     ''' <summary>Raises a control's Click as a mouse click on it would (for controls without PerformClick).</summary>
     Public Sub ClickOn(c As Control)

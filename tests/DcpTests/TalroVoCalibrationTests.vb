@@ -1,60 +1,6 @@
 ' 001_TalroVo: sensors, start sentinels, ribbon panel LEDs, offsets and the test print.
 Public Class TalroVoCalibrationTests
 
-    ''' <summary>
-    ''' The operator's hands at the printer: while a message box showing a prompt is open, the scene is
-    ''' written, then the box is answered with its default button. The operator helper's answering timer
-    ''' is paused meanwhile (on Mono a timer ticks straight from the message loop, so it could answer a
-    ''' box before the scene is written). Steps run in order, each once.
-    ''' </summary>
-    Private Class Hands
-        Implements IDisposable
-        Private ReadOnly Steps As New Queue(Of Tuple(Of String, String()))
-        Private ReadOnly OperatorTimer As Timer = CType(GetType(TheOperator).GetProperty("Clicker", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Timer)
-        Private WithEvents Own As New Timer With {.Interval = 50}
-
-        Public Sub New()
-            OperatorTimer.Stop()
-            Own.Start()
-        End Sub
-
-        Public Function Upon(prompt As String, ParamArray scene As String()) As Hands
-            Steps.Enqueue(Tuple.Create(prompt, scene))
-            Return Me
-        End Function
-
-        Private Sub Own_Tick(sender As Object, e As EventArgs) Handles Own.Tick
-            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                If f.GetType().Name <> "MessageBoxForm" Then Continue For
-                Dim text = CStr(Field(f, "msgbox_text"))
-                If Steps.Count > 0 AndAlso text.Contains(Steps.Peek().Item1) Then Scene(Steps.Dequeue().Item2)
-                Messages.Add(text)
-                f.Controls.OfType(Of Button)().First().PerformClick()
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Own.Stop()
-            OperatorTimer.Start()
-            Assert.Empty(Steps)
-        End Sub
-    End Class
-
-    ''' <summary>Keys typed into a box one by one; those its KeyPress handler lets through are added.</summary>
-    Private Shared Sub Type(box As TextBox, keys As String)
-        For Each c As Char In keys
-            Dim e As New KeyPressEventArgs(c)
-            GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {e})
-            If Not e.Handled Then box.Text &= c
-        Next
-    End Sub
-
-    ''' <summary>A mouse click on a button: the focus moves to it, then it is clicked.</summary>
-    Private Shared Sub Press(b As Button)
-        b.Select()
-        b.PerformClick()
-    End Sub
-
     <Fact>
     Public Sub SensorsAllGreenMoveOnToTheSmartTab()
         UseProgram("001_TalroVo")
@@ -65,9 +11,11 @@ Public Class TalroVoCalibrationTests
                      f.TabControlDCP.SelectedTab = f.TabPage2
                      Assert.True(f.BtnCalibSenInsert.Enabled)
                      Assert.True(f.BtnCalibSensMag.Enabled)
-                     Using New Hands().Upon("Insert a card into manual feeder", "ManualFeederCard=1").Upon("OPEN Ribbon-Printhead", "Cover=open").Upon("CLOSE Ribbon-Printhead")
-                         f.BtnSenAll.PerformClick()
-                     End Using
+                     Upon("Insert a card into manual feeder", "ManualFeederCard=1")
+                     Upon("OPEN Ribbon-Printhead", "Cover=open")
+                     Upon("CLOSE Ribbon-Printhead", "Cover=closed")
+                     f.BtnSenAll.PerformClick()
+                     Assert.Empty(Pending())
                      For Each b In {f.BtnSenSynchro, f.BtnSenOutput, f.BtnSenOutbin, f.BtnSenInsert, f.BtnSensMag, f.BtnSenCoperchio, f.BtnSenRotazioneFO, f.BtnSenRibbonFlag, f.BtnSenTag}
                          Assert.Equal(Color.LightGreen, b.BackColor)
                      Next
@@ -119,9 +67,10 @@ Public Class TalroVoCalibrationTests
                      Assert.False(f.BtnCalibSenInsert.Enabled)
                      Assert.Equal("Manual Card Input NOT PRESENT", f.BtnSenInsert.Text)
                      Assert.False(f.GrpStartSentinel.Enabled)
-                     Using New Hands().Upon("OPEN Ribbon-Printhead", "Cover=open", "ManualFeeder=0", "Magnetic=0", "Smart=0").Upon("CLOSE Ribbon-Printhead", "ManualFeeder=0", "Magnetic=0", "Smart=0")
-                         f.BtnSenAll.PerformClick()
-                     End Using
+                     Upon("OPEN Ribbon-Printhead", "Cover=open", "ManualFeeder=0", "Magnetic=0", "Smart=0")
+                     Upon("CLOSE Ribbon-Printhead", "ManualFeeder=0", "Magnetic=0", "Smart=0")
+                     f.BtnSenAll.PerformClick()
+                     Assert.Empty(Pending())
                      Assert.True(Said("Insert 88 cards into outbin box"))
                      Assert.False(Said("Insert a card into manual feeder"))
                      Assert.Equal(Color.DarkGray, f.BtnSenInsert.BackColor)
@@ -183,15 +132,16 @@ Public Class TalroVoCalibrationTests
                  Using f As New TalroVo.Form1()
                      f.Show()
                      f.TabControlDCP.SelectedTab = f.TabPage4
-                     Using New Hands().Upon("BLUE panel under sensor", "Ribbon=C").Upon("with an YMCKO ribbon", "Ribbon=YMCKO")
-                         f.BtnCalibSenYellowLed.PerformClick()
-                         f.BtnCalibSenBlueLed.PerformClick()
-                         Assert.Equal(Color.LightGreen, f.BtnSenYellowLed.BackColor)
-                         Assert.Equal(Color.LightGreen, f.BtnSenBlueLed.BackColor)
-                         Assert.Equal("60", f.LblSenYellowLed.Text)
-                         Assert.Equal("170", f.LblPwmYellowLed.Text)
-                         f.BtnCheckLed.PerformClick()
-                     End Using
+                     Upon("BLUE panel under sensor", "Ribbon=C")
+                     Upon("with an YMCKO ribbon", "Ribbon=YMCKO")
+                     f.BtnCalibSenYellowLed.PerformClick()
+                     f.BtnCalibSenBlueLed.PerformClick()
+                     Assert.Equal(Color.LightGreen, f.BtnSenYellowLed.BackColor)
+                     Assert.Equal(Color.LightGreen, f.BtnSenBlueLed.BackColor)
+                     Assert.Equal("60", f.LblSenYellowLed.Text)
+                     Assert.Equal("170", f.LblPwmYellowLed.Text)
+                     f.BtnCheckLed.PerformClick()
+                     Assert.Empty(Pending())
                      Assert.False(Said("The leds are NOT calibrated"))
                      For Each l In {f.LblYY, f.LblBY, f.LblYM, f.LblBM, f.LblYC, f.LblBC, f.LblYK, f.LblBK, f.LblYO, f.LblBO}
                          Assert.Equal(Color.LightGreen, l.BackColor)

@@ -1,47 +1,6 @@
 ' 001_TalroVo, tab 1: firmware, write settings, printhead serial, project code, command box; the Open USB buttons.
 Public Class TalroVoSettingsTests
 
-    ' The operator's answer to BtnFwUpdate's file dialog: a file name typed in the dialog and Open pressed,
-    ' or Nothing for Cancel. Mono's dialog is a CommonDialog+DialogForm whose owner is the OpenFileDialog.
-    Private Shared Function FileDialogAnswer(fileName As String) As Timer
-        Dim t As New Timer With {.Interval = 150}
-        AddHandler t.Tick,
-            Sub()
-                For Each d As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                    If d.GetType().Name <> "DialogForm" Then Continue For
-                    Dim fd As Object = Field(d, "owner")
-                    If Not TypeOf fd Is OpenFileDialog Then Continue For
-                    t.Stop()
-                    If fileName Is Nothing Then d.Close() : Exit Sub
-                    CType(DialogPart(fd, "fileNameComboBox"), ComboBox).Text = fileName
-                    CType(DialogPart(fd, "openSaveButton"), Button).PerformClick()
-                Next
-            End Sub
-        t.Start()
-        Return t
-    End Function
-
-    Private Shared Function DialogPart(fd As Object, name As String) As Object
-        Return GetType(FileDialog).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(fd)
-    End Function
-
-    ' Keys typed into a box: each goes through the box's KeyPress handlers and lands unless they handled it.
-    Private Shared Sub Press(box As Control, keys As String)
-        For Each k As Char In keys
-            Dim e As New KeyPressEventArgs(k)
-            GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {e})
-            If Not e.Handled Then box.Text &= k
-        Next
-    End Sub
-
-    ' Asks the printer directly, as a look at its state: the reply without its terminator.
-    Private Shared Function Printer(command As String) As String
-        Dim h As Integer = TalroVo.DCProutine.usb_open(), reply As String = "", sent, n As Integer
-        TalroVo.DCProutine.SendCommand(h, command, reply, sent, n, 2000)
-        TalroVo.DCProutine.usb_close(h)
-        Return reply.Substring(0, reply.Length - 1)
-    End Function
-
     <Fact>
     Public Sub FwUpdateSendsTheChosenFileAndShowsTheNewVersion()
         UseProgram("001_TalroVo")
@@ -50,9 +9,8 @@ Public Class TalroVoSettingsTests
                  Using f As New TalroVo.Form1()
                      f.Show()
                      Assert.Equal("Fw loaded 1.00.05", f.LblFwInstalled.Text)
-                     Using FileDialogAnswer("Fw_1.00.06.bin")
-                         f.BtnFwUpdate.PerformClick()
-                     End Using
+                     Choose("Fw_1.00.06.bin")
+                     f.BtnFwUpdate.PerformClick()
                      Assert.Equal("FW loaded 1.00.06", f.LblFwInstalled.Text)
                      Assert.Equal(100, TalroVo.My.Forms.FrmFwDownload.PrgBarFwDownload.Value)
                      Assert.Empty(Messages)
@@ -90,14 +48,12 @@ Public Class TalroVoSettingsTests
                  Using f As New TalroVo.Form1()
                      f.Show()
                      ' a file chosen outside the program's folder is looked for in that folder
-                     Using FileDialogAnswer(elsewhere)
-                         f.BtnFwUpdate.PerformClick()
-                     End Using
+                     Choose(elsewhere)
+                     f.BtnFwUpdate.PerformClick()
                      Assert.True(Said("Fw file Fw_9.99.99.bin not found"))
                      Answer()
-                     Using FileDialogAnswer("NoHeader.bin")
-                         f.BtnFwUpdate.PerformClick()
-                     End Using
+                     Choose("NoHeader.bin")
+                     f.BtnFwUpdate.PerformClick()
                      Assert.True(Said("The file NoHeader.bin is not a valid fw file"))
                      Assert.Equal("Fw loaded 1.00.05", f.LblFwInstalled.Text)
                      Assert.True(f.BtnFwUpdate.Enabled)
@@ -113,15 +69,15 @@ Public Class TalroVoSettingsTests
                  Answer()
                  Using f As New TalroVo.Form1()
                      f.Show()
-                     Press(f.TxtSn, "12a3")
+                     Type(f.TxtSn, "12a3")
                      f.TxtHeadSn.Text = "123456789012"
                      f.RBtnMoca.Checked = True
                      f.BtnWriteSettings.PerformClick()
                      Assert.Empty(Messages)
                      Assert.True(f.BtnNext1.Enabled)
-                     Assert.Equal("0000123", Printer("pGSN"))
-                     Assert.Equal("X:017 Y:010 End:039 Peel:042", Printer("pGOC"))
-                     Assert.Equal("PType:0", Printer("pGPType"))
+                     Assert.Equal("0000123", Ask("pGSN"))
+                     Assert.Equal("X:017 Y:010 End:039 Peel:042", Ask("pGOC"))
+                     Assert.Equal("PType:0", Ask("pGPType"))
                      f.Close()
                  End Using
              End Sub)
@@ -134,11 +90,11 @@ Public Class TalroVoSettingsTests
                  Answer()
                  Using f As New TalroVo.Form1()
                      f.Show()
-                     Press(f.TxtSn, "4567")
+                     Type(f.TxtSn, "4567")
                      f.TxtHeadSn.Text = "123456789012"
                      f.RBtnEspresso.Checked = True
                      f.BtnWriteSettings.PerformClick()
-                     Assert.Equal("PType:1", Printer("pGPType"))
+                     Assert.Equal("PType:1", Ask("pGPType"))
                      Assert.Equal("DHCP-127.0.0.1", f.CmbEspressoTCPIP.Text)
                      Assert.False(Said("Ethernet communication failed"))
                      ' no drive labelled "USB DISK" here: the pendrive message ends the path
@@ -156,7 +112,7 @@ Public Class TalroVoSettingsTests
                  Answer()
                  Using f As New TalroVo.Form1()
                      f.Show()
-                     Press(f.TxtSn, "12345678")
+                     Type(f.TxtSn, "12345678")
                      Assert.Equal("1234567", f.TxtSn.Text)
                      f.RBtnMoca.Checked = True
                      f.BtnWriteSettings.PerformClick()
@@ -166,7 +122,7 @@ Public Class TalroVoSettingsTests
                      Answer()
                      f.BtnWriteSettings.PerformClick()
                      Assert.True(Said("Please select a printer type"))
-                     Assert.Equal("0000000", Printer("pGSN"))
+                     Assert.Equal("0000000", Ask("pGSN"))
                      Assert.False(f.BtnNext1.Enabled)
                      f.Close()
                  End Using
@@ -181,7 +137,7 @@ Public Class TalroVoSettingsTests
                  Answer()
                  Using f As New TalroVo.Form1()
                      f.Show()
-                     Press(f.TxtSn, "1")
+                     Type(f.TxtSn, "1")
                      f.TxtHeadSn.Text = "123456789012"
                      f.RBtnMoca.Checked = True
                      f.ChkEspressoMF.Checked = True
@@ -220,7 +176,7 @@ Public Class TalroVoSettingsTests
                      Next
                      ' each button closed the link and opened a new one
                      Assert.Equal(h + 6, CInt(Field(f, "DCPHandle")))
-                     Press(f.TxtSn, "42")
+                     Type(f.TxtSn, "42")
                      f.RBtnMoca.Checked = True
                      f.BtnNewTest.Enabled = True
                      ClickOn(f.BtnNewTest)
@@ -249,7 +205,7 @@ Public Class TalroVoSettingsTests
                      f.TxtProjectCode.Text = "1234"
                      f.BtnSetProjectCode.PerformClick()
                      Assert.True(Said("Are you sure that you want to change project code?"))
-                     Assert.Equal("MCode:00001234", Printer("pGMCode"))
+                     Assert.Equal("MCode:00001234", Ask("pGMCode"))
                      f.TxtProjectCode.Text = ""
                      f.BtnGetProjectCode.PerformClick()
                      Assert.Equal("00001234", f.TxtProjectCode.Text)
@@ -275,7 +231,7 @@ Public Class TalroVoSettingsTests
                      Answer("No")
                      f.TxtProjectCode.Text = "5678"
                      f.BtnSetProjectCode.PerformClick()
-                     Assert.Equal("MCode:00000000", Printer("pGMCode"))
+                     Assert.Equal("MCode:00000000", Ask("pGMCode"))
                      f.Close()
                  End Using
              End Sub)
@@ -291,7 +247,7 @@ Public Class TalroVoSettingsTests
                      f.CmbCommand.Text = "Vers-firmware version"
                      f.BtnSendCommand.PerformClick()
                      f.CmbCommand.Text = "pGMCode"
-                     Press(f.CmbCommand, vbCr)
+                     Type(f.CmbCommand, vbCr)
                      Assert.Equal("Vers->DCP 1.00.05<ACK>" & Environment.NewLine & "pGMCode->MCode:00000000<ACK>" & Environment.NewLine, f.TxtCmdWindow.Text)
                      f.BtnClear.PerformClick()
                      Assert.Equal("", f.TxtCmdWindow.Text)

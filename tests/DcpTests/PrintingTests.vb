@@ -113,26 +113,6 @@ Public Class SyvoRiaPrintingTests
         b.PerformClick()
     End Sub
 
-    ' The operator at each "INSERT n cards" prompt: puts 10 cards into the empty feeder (the scene
-    ' file saved anew each time). The program waits 500 ms after the prompt before moving a card.
-    Private Class CardLoader
-        Implements IDisposable
-        Private WithEvents Ticker As New Timer With {.Interval = 25, .Enabled = True}
-        Private Seen As Integer
-
-        Private Sub Ticker_Tick(sender As Object, e As EventArgs) Handles Ticker.Tick
-            Dim n As Integer = Messages.Where(Function(m) m.StartsWith("INSERT")).Count()
-            If n > Seen Then
-                Seen = n
-                Scene("FeederCards=10", "# cards put in at prompt " & n)
-            End If
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Ticker.Dispose()
-        End Sub
-    End Class
-
     <Fact>
     Public Sub PrintOnAPlainRowTurnsItGreen()
         UseProgram("002_SyvoRia")
@@ -233,7 +213,8 @@ Public Class SyvoRiaPrintingTests
         UseProgram("002_SyvoRia")
         Scene("FeederCards=0")
         OnUi(Sub()
-                 Using f = Started(), loader As New CardLoader()
+                 Using f = Started()
+                     Upon("INSERT", "FeederCards=10") ' the operator puts 10 cards into the empty feeder
                      f.TabControlDCP.SelectedTab = f.TabPage8
                      f.BtnCleanPath2.PerformClick() ' a clean path first unlocks Browse to back
                      Browse(f, f.BtnBrowseToBack)
@@ -249,7 +230,8 @@ Public Class SyvoRiaPrintingTests
         UseProgram("002_SyvoRia")
         Scene("FeederCards=0")
         OnUi(Sub()
-                 Using f = Started(), loader As New CardLoader()
+                 Using f = Started()
+                     Upon("INSERT", "FeederCards=10") ' the operator puts 10 cards into the empty feeder
                      Browse(f, f.BtnBrowseToFront)
                      Assert.Equal({"INSERT 10 cards into FEEDER and Then Press OK"}, Messages)
                      Assert.Equal(Color.LightGreen, f.BtnBrowseToFront.BackColor)
@@ -263,7 +245,8 @@ Public Class SyvoRiaPrintingTests
         UseProgram("002_SyvoRia")
         Scene("FeederCards=0")
         OnUi(Sub()
-                 Using f = Started(), loader As New CardLoader()
+                 Using f = Started()
+                     Upon("INSERT", "FeederCards=10") ' the operator puts 10 cards into the empty feeder
                      Browse(f, f.Button13)
                      Assert.Equal({"INSERT 10 cards into FEEDER and Then Press OK"}, Messages)
                      Assert.Equal(Color.LightGreen, f.Button13.BackColor)
@@ -277,7 +260,10 @@ Public Class SyvoRiaPrintingTests
         UseProgram("002_SyvoRia")
         Scene("FeederCards=0")
         OnUi(Sub()
-                 Using f = Started(), loader As New CardLoader()
+                 Using f = Started()
+                     Upon("INSERT", "FeederCards=10") ' the operator puts 10 cards into the empty feeder, at each of the three prompts
+                     Upon("INSERT", "FeederCards=10")
+                     Upon("INSERT", "FeederCards=10")
                      Browse(f, f.BtnBrowseAll)
                      Assert.Equal(3, Messages.Where(Function(m) m.StartsWith("INSERT")).Count())
                      Assert.Equal(Color.LightGreen, f.BtnBrowseToBack.BackColor)

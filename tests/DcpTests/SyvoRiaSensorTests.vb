@@ -3,49 +3,12 @@ Public Class SyvoRiaSensorTests
 
     ''' <summary>A printer that already has its serial (so the start asks nothing) with the scene given, and the window on it.</summary>
     Private Shared Function Started(ParamArray scene As String()) As SyvoRia.Form1
-        UseProgram("002_SyvoRia")
-        Bench.Scene(scene)
-        Printer("pSSNISO 0001234")
+        UseSyvoRiaWithSerial(scene)
         Answer()
         Dim f As New SyvoRia.Form1()
         f.Show()
         Return f
     End Function
-
-    ''' <summary>A command straight to the printer (what the operator does there by hand); its reply.</summary>
-    Private Shared Function Printer(command As String) As String
-        Dim reply As String = New String(" "c, 128), sent, len As Integer
-        SyvoRia.DCProutine.SendCommand(SyvoRia.DCProutine.usb_open(), command, reply, sent, len)
-        Return reply.TrimEnd(ChrW(6))
-    End Function
-
-    ''' <summary>
-    ''' Runs work with the operator at the printer: when a message holding steps(i) shows, the scene becomes
-    ''' steps(i + 1) (lines split at ";") before the message is answered with its first button. TheOperator's own
-    ''' answering pauses meanwhile, so that no message is answered before its scene is written.
-    ''' </summary>
-    Private Shared Sub AtPrinter(work As Action, ParamArray steps As String())
-        Dim clicker = CType(GetType(TheOperator).GetField("_Clicker", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), Timer)
-        Dim hand As New Timer With {.Interval = 20}
-        AddHandler hand.Tick, Sub()
-                                  For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
-                                      Dim text = CStr(Field(box, "msgbox_text"))
-                                      Messages.Add(text)
-                                      For i = 0 To steps.Length - 2 Step 2
-                                          If text.Contains(steps(i)) Then Bench.Scene(steps(i + 1).Split(";"c))
-                                      Next
-                                      box.Controls.OfType(Of Button)().First().PerformClick()
-                                  Next
-                              End Sub
-        clicker.Stop()
-        hand.Start()
-        Try
-            work()
-        Finally
-            hand.Dispose()
-            clicker.Start()
-        End Try
-    End Sub
 
     Private Shared Sub AllColoured(colour As Color, ParamArray controls As Control())
         For Each c In controls
@@ -59,15 +22,16 @@ Public Class SyvoRiaSensorTests
                  Using f = Started("BackCard=1")
                      f.TabControlDCP.SelectedTab = f.TabPage2
                      Assert.Equal("37", f.TxtSSTrack1.Text)
-                     AtPrinter(Sub() f.BtnSenAll.PerformClick(),
-                               "into manual feeder", "BackCard=1;ManualFeederCard=1",
-                               "OPEN Ribbon", "BackCard=1;ManualFeederCard=1;Cover=open",
-                               "CLOSE Ribbon", "BackCard=1;ManualFeederCard=1")
+                     Upon("into manual feeder", "BackCard=1", "ManualFeederCard=1")
+                     Upon("OPEN Ribbon", "BackCard=1", "ManualFeederCard=1", "Cover=open")
+                     Upon("CLOSE Ribbon", "BackCard=1", "ManualFeederCard=1")
+                     f.BtnSenAll.PerformClick()
+                     Assert.Empty(Pending())
                      AllColoured(Color.LightGreen, f.PanelSen.Controls.OfType(Of Button)().ToArray())
                      Assert.Equal({"51", "51", "78", "40", "65", "OK", "OK", "Ribbon Tagged", "Ribbon Tagged"},
                                   {f.LblSenSynchro, f.LblSenOutput, f.LblSenOutbin, f.LblSenInsert, f.LblSensMag, f.LblSenCoperchio, f.LblSenRotazioneFO, f.LblSenRibbonFlag, f.LblSenTag}.Select(Function(l) l.Text))
                      Assert.Equal({"179", "179", "152", "190", "165"}, {f.LblPwmSynchro, f.LblPwmOutput, f.LblPwmOutbin, f.LblPwmInsert, f.LblPwmMag}.Select(Function(l) l.Text))
-                     Assert.EndsWith("FlipAngle:001", Printer("pGS 4")) ' mRp 0 turned the flip-over home
+                     Assert.EndsWith("FlipAngle:001", Ask("pGS 4")) ' mRp 0 turned the flip-over home
                      f.BtnNext2.PerformClick()
                      Assert.Same(f.TabPage4, f.TabControlDCP.SelectedTab)
                      f.Close()
@@ -149,10 +113,11 @@ Public Class SyvoRiaSensorTests
         OnUi(Sub()
                  Using f = Started("PType=6", "BackCard=1")
                      f.TabControlDCP.SelectedTab = f.TabPage9
-                     AtPrinter(Sub() f.BtnSenAll_MC110.PerformClick(),
-                               "insert a card in autofeeder", "BackCard=1;ManualFeederCard=1",
-                               "OPEN the printhead", "BackCard=1;ManualFeederCard=1;Cover=open",
-                               "CLOSE the printhead", "BackCard=1;ManualFeederCard=1")
+                     Upon("insert a card in autofeeder", "BackCard=1", "ManualFeederCard=1")
+                     Upon("OPEN the printhead", "BackCard=1", "ManualFeederCard=1", "Cover=open")
+                     Upon("CLOSE the printhead", "BackCard=1", "ManualFeederCard=1")
+                     f.BtnSenAll_MC110.PerformClick()
+                     Assert.Empty(Pending())
                      AllColoured(Color.LightGreen, f.BtnSenSynchro_MC110, f.BtnSenInsert_MC110, f.BtnSenCoperchio_MC110, f.BtnSenRotazioneFO_MC110,
                                  f.BtnSenRibbonFlag_MC110, f.BtnSenOutput_MC210, f.BtnSenMag_MC210)
                      Assert.Equal({"51", "40", "51", "65"}, {f.LblSenSynchro_MC110, f.LblSenInsert_MC110, f.LblSenOutput_MC210, f.LblSenMag_MC210}.Select(Function(l) l.Text))
@@ -184,10 +149,10 @@ Public Class SyvoRiaSensorTests
                      Answer("OK", "Yes")
                      f.BtnRibbonSpeed.PerformClick()
                      Assert.Equal({"1045=995", "1052=1002", "92=42", "66=16"}, {f.LblRibbonSpeed1, f.LblRibbonSpeed2, f.LblRibbonSpeed3, f.LblRibbonSpeed4}.Select(Function(l) l.Text))
-                     Assert.Equal("S:130- I:1045-1052- P:92-66, K:106", Printer("pGSF"))
+                     Assert.Equal("S:130- I:1045-1052- P:92-66, K:106", Ask("pGSF"))
                      Answer("OK", "No")
                      f.BtnRibbonSpeed.PerformClick()
-                     Assert.Equal("S:130- I:1099-1099- P:80-66, K:92", Printer("pGSF"))
+                     Assert.Equal("S:130- I:1099-1099- P:80-66, K:92", Ask("pGSF"))
                      f.LblRibbonMinSpeed3.Text = "100"
                      Answer()
                      f.BtnRibbonSpeed.PerformClick()
@@ -209,7 +174,7 @@ Public Class SyvoRiaSensorTests
                      Assert.Equal(Color.DarkGray, f.BtnSenYellowLed.BackColor)
                      Bench.Scene("FwVersion=1.00.01")
                      f.BtnCalibSenYellowLed.PerformClick()
-                     Printer("mFp 2") ' the operator turns the ribbon so that its cyan panel lies under the sensors
+                     Ask("mFp 2") ' the operator turns the ribbon so that its cyan panel lies under the sensors
                      f.BtnCalibSenBlueLed.PerformClick()
                      AllColoured(Color.LightGreen, f.BtnSenYellowLed, f.BtnSenBlueLed)
                      Assert.Equal({"60", "170", "60", "170"}, {f.LblSenYellowLed, f.LblPwmYellowLed, f.LblSenBlueLed, f.LblPwmBlueLed}.Select(Function(l) l.Text))

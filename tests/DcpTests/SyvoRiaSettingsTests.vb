@@ -1,51 +1,6 @@
 ' 002_SyvoRia: printer identity and serial number, firmware and LCD firmware updates, Write Settings,
 ' the Ethernet and USB host checks, Open USB and New Test.
 Public Class SyvoRiaSettingsTests
-    Implements IDisposable
-
-    ' The operator at the two dialogs the infra leaves alone. Mono's InputBox is a plain Form with a
-    ' Label (the prompt), a TextBox and OK/Cancel: Typed is entered and OK pressed. The file dialog
-    ' (CommonDialog's DialogForm) is cancelled, so the jobs take their configured file.
-    Private Typed As String
-    Private WithEvents Desk As Timer
-
-    Private Sub Desk_Tick(sender As Object, e As EventArgs) Handles Desk.Tick
-        For Each d As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If d.GetType() Is GetType(Form) AndAlso d.Controls.OfType(Of TextBox)().Any() Then
-                d.Controls.OfType(Of TextBox)().First().Text = Typed
-                d.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
-            ElseIf d.GetType().Name = "DialogForm" Then
-                d.Close()
-            End If
-        Next
-    End Sub
-
-    ''' <summary>Starts the window (tab 1 entered); the answers go to the message boxes from the start on.</summary>
-    Private Sub Run(test As Action(Of SyvoRia.Form1), ParamArray answers As String())
-        OnUi(Sub()
-                 Desk = New Timer With {.Interval = 150}
-                 Desk.Start()
-                 Answer(answers)
-                 Using f As New SyvoRia.Form1()
-                     f.Show()
-                     test(f)
-                     f.Close()
-                 End Using
-             End Sub)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        OnUi(Sub() Desk?.Dispose())
-    End Sub
-
-    ''' <summary>What the printer answers to cmd now, without its terminator.</summary>
-    Private Shared Function Printer(cmd As String) As String
-        Dim reply As String = "", sent, len As Integer
-        Dim h As Integer = SyvoRia.DCProutine.usb_open()
-        SyvoRia.DCProutine.SendCommand(h, cmd, reply, sent, len)
-        SyvoRia.DCProutine.usb_close(h)
-        Return reply.Substring(0, reply.Length - 1)
-    End Function
 
     Private Shared Sub Setting(name As String, value As String)
         Dim xml As String = IO.Path.Combine(Application.StartupPath, "TalroVoSettings.xml")
@@ -58,16 +13,16 @@ Public Class SyvoRiaSettingsTests
     Public Sub TabOneShowsThePrinter()
         UseProgram("002_SyvoRia")
         Scene("PType=6", "WiFi=1")
-        Run(Sub(f)
-                Assert.Equal("0000000", f.TxtSn.Text)
-                Assert.Equal("MC210", f.printer_type.SelectedItem)
-                Assert.Equal("Fw loaded 1.00.05", f.LblFwInstalled.Text)
-                Assert.Contains("The printer with serial number 0000000 has the following options:", f.TxtOption.Text)
-                Assert.Contains("- Magnetic encoding module", f.TxtOption.Text)
-                Assert.Contains("- WiFi only print module", f.TxtOption.Text)
-                Assert.DoesNotContain("SOM", f.TxtOption.Text)
-                Assert.True(f.BtnWriteSettings.Enabled)
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      Assert.Equal("0000000", f.TxtSn.Text)
+                      Assert.Equal("MC210", f.printer_type.SelectedItem)
+                      Assert.Equal("Fw loaded 1.00.05", f.LblFwInstalled.Text)
+                      Assert.Contains("The printer with serial number 0000000 has the following options:", f.TxtOption.Text)
+                      Assert.Contains("- Magnetic encoding module", f.TxtOption.Text)
+                      Assert.Contains("- WiFi only print module", f.TxtOption.Text)
+                      Assert.DoesNotContain("SOM", f.TxtOption.Text)
+                      Assert.True(f.BtnWriteSettings.Enabled)
+                  End Sub, "No")
     End Sub
 
     <Theory>
@@ -75,14 +30,14 @@ Public Class SyvoRiaSettingsTests
     <InlineData("0002650", "S:150- I:1048-1060- P:95-80, K:109", True)>
     Public Sub AssignedSerialIsWrittenWithItsRibbonSetup(serial As String, ribbonSetup As String, speedChoice As Boolean)
         UseProgram("002_SyvoRia")
-        Typed = serial
-        Run(Sub(f)
-                Assert.Equal(serial, f.TxtSn.Text)
-                Assert.Contains("serial number " & serial & " has", f.TxtOption.Text)
-                Assert.Equal(speedChoice, f.GrpSpeed.Enabled)
-                Assert.Equal(serial, Printer("pGSN"))
-                Assert.Equal(ribbonSetup, Printer("pGSF"))
-            End Sub, "Yes")
+        Typing(serial)
+        InSyvoRia(Sub(f)
+                      Assert.Equal(serial, f.TxtSn.Text)
+                      Assert.Contains("serial number " & serial & " has", f.TxtOption.Text)
+                      Assert.Equal(speedChoice, f.GrpSpeed.Enabled)
+                      Assert.Equal(serial, Ask("pGSN"))
+                      Assert.Equal(ribbonSetup, Ask("pGSF"))
+                  End Sub, "Yes")
     End Sub
 
     <Theory>
@@ -90,37 +45,37 @@ Public Class SyvoRiaSettingsTests
     <InlineData("123456", "Please insert a valid serial number XXXXXXX, where X could be 0 to 9")>
     Public Sub BadSerialIsRefused(serial As String, message As String)
         UseProgram("002_SyvoRia")
-        Typed = serial
-        Run(Sub(f)
-                Assert.True(Said(message))
-                Assert.Equal("0000000", Printer("pGSN"))
-            End Sub, "Yes")
+        Typing(serial)
+        InSyvoRia(Sub(f)
+                      Assert.True(Said(message))
+                      Assert.Equal("0000000", Ask("pGSN"))
+                  End Sub, "Yes")
     End Sub
 
     <Fact>
     Public Sub NextRefusesWithoutSerialAndWritesATypedOne()
         UseProgram("002_SyvoRia")
-        Run(Sub(f)
-                Answer()
-                f.BtnNext1.PerformClick()
-                Assert.True(Said("Please enter a valid printer serial number before continue"))
-                Assert.Equal(0, f.TabControlDCP.SelectedIndex)
-                f.TxtSn.Text = "2651"
-                f.BtnNext1.PerformClick()
-                Assert.Equal(1, f.TabControlDCP.SelectedIndex)
-                Assert.Equal("0002651", Printer("pGSN"))
-                Assert.Equal("S:130- I:1045-1052- P:80-66, K:92", Printer("pGSF"))
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      Answer()
+                      f.BtnNext1.PerformClick()
+                      Assert.True(Said("Please enter a valid printer serial number before continue"))
+                      Assert.Equal(0, f.TabControlDCP.SelectedIndex)
+                      f.TxtSn.Text = "2651"
+                      f.BtnNext1.PerformClick()
+                      Assert.Equal(1, f.TabControlDCP.SelectedIndex)
+                      Assert.Equal("0002651", Ask("pGSN"))
+                      Assert.Equal("S:130- I:1045-1052- P:80-66, K:92", Ask("pGSF"))
+                  End Sub, "No")
     End Sub
 
     <Fact>
     Public Sub LeavingTabOneWithoutSerialIsSaid()
         UseProgram("002_SyvoRia")
-        Run(Sub(f)
-                Answer()
-                f.GetType().GetMethod("TabPage1_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.TabPage1, EventArgs.Empty})
-                Assert.True(Said("Please enter a valid printer serial number before continue"))
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      Answer()
+                      f.GetType().GetMethod("TabPage1_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.TabPage1, EventArgs.Empty})
+                      Assert.True(Said("Please enter a valid printer serial number before continue"))
+                  End Sub, "No")
     End Sub
 
     ' --- firmware ---
@@ -128,14 +83,14 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub FirmwareUpdateLoadsTheConfiguredFile()
         UseProgram("002_SyvoRia")
-        Run(Sub(f)
-                Answer("OK")
-                f.BtnFwUpdate.PerformClick()
-                Assert.True(Said("Do you want to download the fw version Fw_1.00.06.bin released with this software"))
-                Assert.Equal("FW loaded 1.00.06", f.LblFwInstalled.Text)
-                Assert.Equal(100, SyvoRia.My.Forms.FrmFwDownload.PrgBarFwDownload.Value)
-                Assert.Equal(1, Messages.Count)
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      Answer("OK")
+                      f.BtnFwUpdate.PerformClick()
+                      Assert.True(Said("Do you want to download the fw version Fw_1.00.06.bin released with this software"))
+                      Assert.Equal("FW loaded 1.00.06", f.LblFwInstalled.Text)
+                      Assert.Equal(100, SyvoRia.My.Forms.FrmFwDownload.PrgBarFwDownload.Value)
+                      Assert.Equal(1, Messages.Count)
+                  End Sub, "No")
     End Sub
 
     <Fact>
@@ -143,51 +98,51 @@ Public Class SyvoRiaSettingsTests
         UseProgram("002_SyvoRia")
         Setting("FWAutoUpdate", "True")
         Setting("FWResetCold", "False")
-        Run(Sub(f)
-                Assert.Equal("FW loaded 1.00.06", f.LblFwInstalled.Text)
-                Assert.True(f.BtnWriteSettings.Enabled)
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      Assert.Equal("FW loaded 1.00.06", f.LblFwInstalled.Text)
+                      Assert.True(f.BtnWriteSettings.Enabled)
+                  End Sub, "No")
     End Sub
 
     <Fact>
     Public Sub BadOrMissingFirmwareFileIsSaid()
         UseProgram("002_SyvoRia")
         Dim fw As String = IO.Path.Combine(Application.StartupPath, "Fw_1.00.06.bin")
-        Run(Sub(f)
-                IO.File.WriteAllText(fw, "this is no firmware file")
-                Answer("OK")
-                f.BtnFwUpdate.PerformClick()
-                Assert.True(Said("The file Fw_1.00.06.bin is not a valid fw file"))
-                IO.File.Delete(fw)
-                Answer()
-                f.BtnFwUpdate.PerformClick()
-                Assert.True(Said("Fw file Fw_1.00.06.bin not found in folder " & Application.StartupPath))
-                Assert.Equal("Fw loaded 1.00.05", f.LblFwInstalled.Text)
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      IO.File.WriteAllText(fw, "this is no firmware file")
+                      Answer("OK")
+                      f.BtnFwUpdate.PerformClick()
+                      Assert.True(Said("The file Fw_1.00.06.bin is not a valid fw file"))
+                      IO.File.Delete(fw)
+                      Answer()
+                      f.BtnFwUpdate.PerformClick()
+                      Assert.True(Said("Fw file Fw_1.00.06.bin not found in folder " & Application.StartupPath))
+                      Assert.Equal("Fw loaded 1.00.05", f.LblFwInstalled.Text)
+                  End Sub, "No")
     End Sub
 
     <Fact>
     Public Sub LcdFirmwareUpdateSendsTheConfiguredFileAndReopens()
         UseProgram("002_SyvoRia")
-        Run(Sub(f)
-                Dim before As Integer = CInt(Field(f, "DCPHandle"))
-                Answer("OK")
-                f.ButtonLCDFwUpdate.PerformClick()
-                Assert.Equal({"Do you want to download the fw version LcdFw_1.00.02.bin released with this software or Cancel the fw download?"}, Messages.ToArray())
-                Assert.True(CInt(Field(f, "DCPHandle")) > before)
-                Assert.True(f.ButtonLCDFwUpdate.Enabled)
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      Dim before As Integer = CInt(Field(f, "DCPHandle"))
+                      Answer("OK")
+                      f.ButtonLCDFwUpdate.PerformClick()
+                      Assert.Equal({"Do you want to download the fw version LcdFw_1.00.02.bin released with this software or Cancel the fw download?"}, Messages.ToArray())
+                      Assert.True(CInt(Field(f, "DCPHandle")) > before)
+                      Assert.True(f.ButtonLCDFwUpdate.Enabled)
+                  End Sub, "No")
     End Sub
 
     <Fact>
     Public Sub LcdFileWithoutItsHeaderIsSaid()
         UseProgram("002_SyvoRia")
         IO.File.Copy(IO.Path.Combine(Application.StartupPath, "Fw_1.00.06.bin"), IO.Path.Combine(Application.StartupPath, "LcdFw_1.00.02.bin"), True)
-        Run(Sub(f)
-                Answer("OK")
-                f.ButtonLCDFwUpdate.PerformClick()
-                Assert.True(Said("The file LcdFw_1.00.02.bin is not a valid fw file"))
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      Answer("OK")
+                      f.ButtonLCDFwUpdate.PerformClick()
+                      Assert.True(Said("The file LcdFw_1.00.02.bin is not a valid fw file"))
+                  End Sub, "No")
     End Sub
 
     ' --- Write Settings ---
@@ -195,27 +150,27 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub WriteSettingsStoresTheDefaults()
         UseProgram("002_SyvoRia")
-        Run(Sub(f)
-                Answer()
-                f.TxtSn.Text = "2651"
-                f.TxtHeadSn.Text = "123456789012"
-                f.BtnWriteSettings.PerformClick()
-                Assert.Empty(Messages)
-                Assert.Equal("0002651", Printer("pGSN"))
-                Assert.Equal("X:017 Y:010 End:039 Peel:042", Printer("pGOC"))
-                Assert.Equal("S:150- I:1048-1060- P:95-80, K:100", Printer("pGSF"))
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      Answer()
+                      f.TxtSn.Text = "2651"
+                      f.TxtHeadSn.Text = "123456789012"
+                      f.BtnWriteSettings.PerformClick()
+                      Assert.Empty(Messages)
+                      Assert.Equal("0002651", Ask("pGSN"))
+                      Assert.Equal("X:017 Y:010 End:039 Peel:042", Ask("pGOC"))
+                      Assert.Equal("S:150- I:1048-1060- P:95-80, K:100", Ask("pGSF"))
+                  End Sub, "No")
     End Sub
 
     <Fact>
     Public Sub RefusedSettingIsSaid()
         UseProgram("002_SyvoRia")
-        Run(Sub(f)
-                Answer()
-                f.TxtSn.Text = "0002651"
-                f.BtnWriteSettings.PerformClick() ' no printhead serial: pSHKN is refused
-                Assert.True(Said("An error occurs during parameter writing."))
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      Answer()
+                      f.TxtSn.Text = "0002651"
+                      f.BtnWriteSettings.PerformClick() ' no printhead serial: pSHKN is refused
+                      Assert.True(Said("An error occurs during parameter writing."))
+                  End Sub, "No")
     End Sub
 
     ' --- Ethernet and USB host ---
@@ -223,12 +178,12 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub EthernetCheckTalksToTheReportedAddress()
         UseProgram("002_SyvoRia")
-        Run(Sub(f)
-                Answer()
-                f.BtnCheckEth.PerformClick()
-                Assert.Equal({"Ethernet Connection OK"}, Messages.ToArray())
-                Assert.Equal("00:11:22:33:44:55", Field(Field(f, "MyDcpDbStruct"), "TcpipMAC"))
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      Answer()
+                      f.BtnCheckEth.PerformClick()
+                      Assert.Equal({"Ethernet Connection OK"}, Messages.ToArray())
+                      Assert.Equal("00:11:22:33:44:55", Field(Field(f, "MyDcpDbStruct"), "TcpipMAC"))
+                  End Sub, "No")
     End Sub
 
     <Theory>
@@ -236,27 +191,27 @@ Public Class SyvoRiaSettingsTests
     <InlineData("IP=0.0.0.0")>
     Public Sub EthernetCheckFailsWithoutDhcpOrAddress(printerSide As String)
         UseProgram("002_SyvoRia")
-        Run(Sub(f)
-                Scene(printerSide)
-                Answer()
-                f.BtnCheckEth.PerformClick()
-                Assert.True(Said("Check ethernet connection failed."))
-                Assert.True(f.BtnCheckEth.Enabled)
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      Scene(printerSide)
+                      Answer()
+                      f.BtnCheckEth.PerformClick()
+                      Assert.True(Said("Check ethernet connection failed."))
+                      Assert.True(f.BtnCheckEth.Enabled)
+                  End Sub, "No")
     End Sub
 
     ' No drive of this machine is labelled "USB DISK": the check's failure message is its result here.
     <Fact>
     Public Sub UsbHostCheckLooksForThePenDrive()
         UseProgram("002_SyvoRia")
-        Run(Sub(f)
-                Answer()
-                f.BtnUsbHost.PerformClick()
-                Assert.Equal(2, Messages.Count)
-                Assert.StartsWith("Please insert a pen drive named ""USB DISK""", Messages(0))
-                Assert.StartsWith("The USB host port doesn't work or pendrive is unplugged.", Messages(1))
-                Assert.True(f.BtnUsbHost.Enabled)
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      Answer()
+                      f.BtnUsbHost.PerformClick()
+                      Assert.Equal(2, Messages.Count)
+                      Assert.StartsWith("Please insert a pen drive named ""USB DISK""", Messages(0))
+                      Assert.StartsWith("The USB host port doesn't work or pendrive is unplugged.", Messages(1))
+                      Assert.True(f.BtnUsbHost.Enabled)
+                  End Sub, "No")
     End Sub
 
     ' --- Open USB and New Test ---
@@ -264,37 +219,37 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub OpenUsbButtonsReopenThePrinter()
         UseProgram("002_SyvoRia")
-        Run(Sub(f)
-                For Each b As Button In {f.BtnOpenUsb0, f.BtnOpenUsb1, f.BtnOpenUsb2_1, f.BtnOpenUsb3, f.BtnOpenUsb5, f.BtnOpenUsb6, f.Button15, f.Button16, f.Button17}
-                    Dim before As Integer = CInt(Field(f, "DCPHandle"))
-                    Answer("No")
-                    ClickOn(b) ' most are on other tabs
-                    Assert.True(CInt(Field(f, "DCPHandle")) > before, b.Name)
-                Next
-                Scene("Power=0")
-                Answer()
-                f.BtnOpenUsb0.PerformClick()
-                Assert.True(Said("USB communication KO. Press Open USB Communication after power OFF/ON"))
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      For Each b As Button In {f.BtnOpenUsb0, f.BtnOpenUsb1, f.BtnOpenUsb2_1, f.BtnOpenUsb3, f.BtnOpenUsb5, f.BtnOpenUsb6, f.Button15, f.Button16, f.Button17}
+                          Dim before As Integer = CInt(Field(f, "DCPHandle"))
+                          Answer("No")
+                          ClickOn(b) ' most are on other tabs
+                          Assert.True(CInt(Field(f, "DCPHandle")) > before, b.Name)
+                      Next
+                      Scene("Power=0")
+                      Answer()
+                      f.BtnOpenUsb0.PerformClick()
+                      Assert.True(Said("USB communication KO. Press Open USB Communication after power OFF/ON"))
+                  End Sub, "No")
     End Sub
 
     <Fact>
     Public Sub NewTestReopensAndResetsTheForm()
         UseProgram("002_SyvoRia")
-        Run(Sub(f)
-                Dim before As Integer = CInt(Field(f, "DCPHandle"))
-                f.TxtHeadSn.Text = "123456789012"
-                f.LblSenSynchro.Text = "150"
-                f.BtnNewTest.Enabled = True
-                ClickOn(f.BtnNewTest) ' on the Final Test tab
-                Assert.True(CInt(Field(f, "DCPHandle")) > before)
-                Assert.Equal("", f.TxtSn.Text)
-                Assert.Equal("", f.TxtHeadSn.Text)
-                Assert.Equal("000", f.LblSenSynchro.Text)
-                Assert.Equal(0, f.TabControlDCP.SelectedIndex)
-                Assert.False(f.BtnNewTest.Enabled)
-                Assert.False(f.BtnWriteSettings.Enabled)
-            End Sub, "No")
+        InSyvoRia(Sub(f)
+                      Dim before As Integer = CInt(Field(f, "DCPHandle"))
+                      f.TxtHeadSn.Text = "123456789012"
+                      f.LblSenSynchro.Text = "150"
+                      f.BtnNewTest.Enabled = True
+                      ClickOn(f.BtnNewTest) ' on the Final Test tab
+                      Assert.True(CInt(Field(f, "DCPHandle")) > before)
+                      Assert.Equal("", f.TxtSn.Text)
+                      Assert.Equal("", f.TxtHeadSn.Text)
+                      Assert.Equal("000", f.LblSenSynchro.Text)
+                      Assert.Equal(0, f.TabControlDCP.SelectedIndex)
+                      Assert.False(f.BtnNewTest.Enabled)
+                      Assert.False(f.BtnWriteSettings.Enabled)
+                  End Sub, "No")
     End Sub
 
 End Class

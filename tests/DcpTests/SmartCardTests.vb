@@ -112,28 +112,17 @@ End Class
 
 Public Class SyvoRiaSmartCardTests
 
+    ' The printer already has its serial number (else the window asks for one).
     Public Sub New()
-        UseProgram("002_SyvoRia")
+        UseSyvoRiaWithSerial()
         ReadersBeside(GetType(SyvoRia.Form1))
     End Sub
 
-    ' Starts the window on a printer that already has its serial number (else the window asks for one).
     Private Shared Function Started() As SyvoRia.Form1
         Dim f As New SyvoRia.Form1()
-        Send("pSSNUL")
-        Send("pSSNISO 0002651")
         Answer()
         f.Show()
         Return f
-    End Function
-
-    ' One command to the printer on a link of its own; the reply without its ACK.
-    Private Shared Function Send(command As String) As String
-        Dim reply As String = "", sent, len As Integer
-        Dim h As Integer = SyvoRia.DCProutine.usb_open()
-        SyvoRia.DCProutine.SendCommand(h, command, reply, sent, len)
-        SyvoRia.DCProutine.usb_close(h)
-        Return reply.TrimEnd(ChrW(6))
     End Function
 
     <Fact>
@@ -182,9 +171,9 @@ Public Class SyvoRiaSmartCardTests
                  Using f = Started()
                      f.TabControlDCP.SelectedTab = f.TabPage5
                      f.Button8.PerformClick()
-                     Assert.Equal("Prn:0 Flip:0 Smart:1", Send("pGPCard"))
+                     Assert.Equal("Prn:0 Flip:0 Smart:1", Ask("pGPCard"))
                      f.Button11.PerformClick()
-                     Assert.Equal("Prn:0 Flip:0 Smart:0", Send("pGPCard"))
+                     Assert.Equal("Prn:0 Flip:0 Smart:0", Ask("pGPCard"))
                      Assert.Empty(Messages)
                      Scene("FeederCards=0")
                      f.Button8.PerformClick()
@@ -207,11 +196,11 @@ Public Class SyvoRiaSmartCardTests
                      f.TabControlDCP.SelectedTab = f.TabPage5
                      f.Button8.PerformClick()
                      f.Button12.PerformClick()
-                     Assert.Equal("Prn:0 Flip:0 Smart:0", Send("pGPCard"))
+                     Assert.Equal("Prn:0 Flip:0 Smart:0", Ask("pGPCard"))
                      f.Button8.PerformClick()
                      f.TabControlDCP.SelectedTab = f.TabPage2
                      f.Button22.PerformClick()
-                     Assert.Equal("Prn:0 Flip:0 Smart:0", Send("pGPCard"))
+                     Assert.Equal("Prn:0 Flip:0 Smart:0", Ask("pGPCard"))
                      Assert.Empty(Messages)
                      f.Close()
                  End Using
@@ -276,7 +265,7 @@ Public Class SyvoRiaSmartCardTests
                      f.TabControlDCP.SelectedTab = f.TabPage2
                      f.Button21.PerformClick()
                      Assert.True(Said("FEEDER is empty"))
-                     Assert.Equal("Prn:0 Flip:0 Smart:0", Send("pGPCard"))
+                     Assert.Equal("Prn:0 Flip:0 Smart:0", Ask("pGPCard"))
                      f.printer_type.SelectedItem = "MC110" ' the MC110 has its own sensor tab
                      f.TabControlDCP.SelectedTab = f.TabPage9
                      f.Button66_MC110.PerformClick()

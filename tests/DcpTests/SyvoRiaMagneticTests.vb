@@ -3,27 +3,13 @@ Public Class SyvoRiaMagneticTests
 
     ' A printer with a serial (so no serial prompt), the window shown and the magnetic tab entered.
     Private Shared Sub OnMagneticTab(work As Action(Of SyvoRia.Form1), ParamArray sceneLines As String())
-        UseProgram("002_SyvoRia")
-        Scene(sceneLines)
-        Ask("pSSNISO 0002651")
-        OnUi(Sub()
-                 Answer()
-                 Using f As New SyvoRia.Form1()
-                     f.Show()
-                     Application.DoEvents() ' Shown (selects the first tab) comes through the message queue
-                     f.TabControlDCP.SelectedTab = f.TabPage3
-                     work(f)
-                     f.Close()
-                 End Using
-             End Sub)
+        UseSyvoRiaWithSerial(sceneLines)
+        InSyvoRia(Sub(f)
+                      Application.DoEvents() ' Shown (selects the first tab) comes through the message queue
+                      f.TabControlDCP.SelectedTab = f.TabPage3
+                      work(f)
+                  End Sub)
     End Sub
-
-    ' The printer's reply to a command, without its terminator.
-    Private Shared Function Ask(command As String) As String
-        Dim reply As String = "", sent, len As Integer
-        Assert.True(SyvoRia.DCProutine.SendCommand(SyvoRia.DCProutine.usb_open(), command, reply, sent, len))
-        Return reply.Substring(0, len - 1)
-    End Function
 
     <Fact>
     Public Sub EnteringTheTabReadsTheStripeSettingsAndFillsTheLists()

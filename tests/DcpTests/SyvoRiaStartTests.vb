@@ -4,14 +4,7 @@ Public Class SyvoRiaStartTests
     ' Tab 1 is entered at the start (and again on coming back to it); the fresh printer has no serial:
     ' the operator declines to assign one.
     Private Shared Sub Start(test As Action(Of SyvoRia.Form1))
-        OnUi(Sub()
-                 Answer("No", "No", "No")
-                 Using f As New SyvoRia.Form1()
-                     f.Show()
-                     test(f)
-                     f.Close()
-                 End Using
-             End Sub)
+        InSyvoRia(test, "No", "No", "No")
     End Sub
 
     Private Shared Function PageNames(f As SyvoRia.Form1) As String

@@ -70,18 +70,18 @@ Public Module TheOperator
 
     ''' <summary>Texts typed into the next InputBoxes, OK pressed; with none left, Cancel.</summary>
     Public Sub Typing(ParamArray entries As String())
-        SyncLock Answers
-            For Each t In entries
-                TheOperator.Entries.Enqueue(t)
-            Next
-        End SyncLock
+        Enqueue(TheOperator.Entries, entries)
     End Sub
 
     ''' <summary>File names chosen in the next open-file dialogs; with none left, the dialog is cancelled.</summary>
     Public Sub Choose(ParamArray files As String())
+        Enqueue(TheOperator.Files, files)
+    End Sub
+
+    Private Sub Enqueue(q As Queue(Of String), items As String())
         SyncLock Answers
-            For Each n In files
-                TheOperator.Files.Enqueue(n)
+            For Each i In items
+                q.Enqueue(i)
             Next
         End SyncLock
     End Sub

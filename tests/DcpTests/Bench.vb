@@ -35,11 +35,11 @@ Public Module Bench
         Ask("pSSNISO 0002651")
     End Sub
 
-    ''' <summary>On the UI thread: the answers queued, 002's window shown (its start runs), the test's work on it, the window closed.</summary>
-    Public Sub InSyvoRia(work As Action(Of SyvoRia.Form1), ParamArray answers As String())
+    ''' <summary>On the UI thread: the answers queued, the program's window shown (its start runs), the test's work on it, the window closed.</summary>
+    Public Sub InWindow(Of T As {Form, New})(work As Action(Of T), ParamArray answers As String())
         OnUi(Sub()
                  Answer(answers)
-                 Using f As New SyvoRia.Form1()
+                 Using f As New T()
                      f.Show()
                      work(f)
                      If Not f.IsDisposed Then f.Close()

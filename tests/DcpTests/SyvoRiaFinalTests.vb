@@ -26,7 +26,7 @@ Public Class SyvoRiaFinalTests
     Public Sub OffsetsAreLoadedAdjustedSavedAndPrinted()
         UseSyvoRiaWithSerial()
         Ask("pSOC 17 10 39 42")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.BtnNext1.PerformClick()
                       Assert.Equal({"17", "10", "39"}, {f.TxtXoffset.Text, f.TxtYoffset.Text, f.TxtEndOffset.Text})
                       Assert.Equal("17", f.TxtActualXoffset.Text)
@@ -49,7 +49,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub ArrowPastZeroIsSaidAndLeavesTheOffset()
         UseSyvoRiaWithSerial()
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.BtnNext1.PerformClick()
                       f.BtnOffsetLeft.PerformClick()
                       Assert.Single(Messages)
@@ -60,7 +60,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub MarginsFileIsSentThenPrintedAndEjected()
         UseSyvoRiaWithSerial()
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.BtnNext1.PerformClick()
                       f.BtnSendFileToPrint1.PerformClick()
                       Assert.True(f.BtnPrint1.Enabled)
@@ -75,7 +75,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub BlackOnlyPrinterSavesTheBlackFileAndPrintsOnlyBlack()
         UseSyvoRiaWithSerial("Type=4", "Ribbon=K")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.BtnNext1.PerformClick()
                       f.BtnSaveOffset.PerformClick()
                       Assert.Equal(FileBytes("Offset_black.prn"), PrinterImage())
@@ -92,7 +92,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub PrintStopsRedWithTheStagesMessageAndCleanPathClearsIt()
         UseSyvoRiaWithSerial("FeederCards=0")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.BtnNext1.PerformClick()
                       f.Button40.PerformClick()
                       f.BtnPrint1.PerformClick()
@@ -119,7 +119,7 @@ Public Class SyvoRiaFinalTests
     Public Sub SendFileWithoutPrinterSaysUsbKo()
         UseSyvoRiaWithSerial()
         Scene("Power=0")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.TabControlDCP.SelectedTab = f.TabPage6
                       Answer()
                       f.BtnSendFileToPrint1.PerformClick()
@@ -132,7 +132,7 @@ Public Class SyvoRiaFinalTests
     Public Sub NextOnOffsetPageWantsAGreenPrintAndRecordsTheOffsets()
         UseSyvoRiaWithSerial()
         Ask("pSOC 17 10 39 42")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.BtnNext1.PerformClick()
                       f.BtnNext6.PerformClick()
                       Heard("At least you have to print a card")
@@ -152,7 +152,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub FinalCleaningRunsTheCleaningCardAndClosesTheLink()
         UseSyvoRiaWithSerial("Ribbon=none", "BackCard=1")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.TabControlDCP.SelectedTab = f.TabPage7
                       Answer("OK", "OK")
                       f.BtnFinalClean.PerformClick()
@@ -166,7 +166,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub CleaningRefusalsAreSaidAndTurnRed()
         UseSyvoRiaWithSerial("BackCard=1")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.TabControlDCP.SelectedTab = f.TabPage7
                       Answer("OK")
                       f.BtnFinalClean.PerformClick()
@@ -184,7 +184,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub AdvancedCleaningTurnsGreen()
         UseSyvoRiaWithSerial("Ribbon=none", "BackCard=1")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.TabControlDCP.SelectedTab = f.TabPage7
                       Answer("OK", "OK")
                       f.AdvanceCleaningButton.PerformClick()
@@ -196,7 +196,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub CountersResetAndDefaultContrastAndBurns()
         UseSyvoRiaWithSerial()
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.TabControlDCP.SelectedTab = f.TabPage7
                       f.Button37.PerformClick()
                       Assert.Equal(Color.LightGreen, f.Button37.BackColor)
@@ -210,7 +210,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub PrintheadSerialMustHaveTwelveDigits()
         UseSyvoRiaWithSerial()
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.TxtHeadSn.Text = "123456789012"
                       f.BtnWritePhSn.PerformClick()
                       Assert.Empty(Messages)
@@ -223,7 +223,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub ProjectCodeIsPaddedSetAfterYesAndReadBack()
         UseSyvoRiaWithSerial()
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.TxtProjectCode.Text = "1234"
                       Answer("No")
                       f.BtnSetProjectCode.PerformClick()
@@ -245,7 +245,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub CommandBoxSendsOnButtonAndEnterAndClears()
         UseSyvoRiaWithSerial()
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.CmbCommand.Text = "pGOC - offsets"
                       f.BtnSendCommand.PerformClick()
                       f.CmbCommand.Text = "pSOC 1"
@@ -262,7 +262,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub FinalTestNextWantsGreenPrintsThenSkipsTheModulesNotFitted()
         UseSyvoRiaWithSerial()
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.TabControlDCP.SelectedTab = f.TabPage7
                       f.ButtonNxtFinalTest.PerformClick()
                       Heard("Some Prints have failed or undone")
@@ -298,7 +298,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub MagneticNextStopsOnAFailedWriteRead()
         UseSyvoRiaWithSerial()
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.TabControlDCP.SelectedTab = f.TabPage3
                       f.Button1.BackColor = Color.Red
                       f.ButtonNxtMag.PerformClick()
@@ -310,7 +310,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub Button25StepsOnePage()
         UseSyvoRiaWithSerial()
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       f.TabControlDCP.SelectedTab = f.TabPage7
                       f.Button25.PerformClick()
                       Assert.Same(f.TabPage3, f.TabControlDCP.SelectedTab)
@@ -320,7 +320,7 @@ Public Class SyvoRiaFinalTests
     <Fact>
     Public Sub FinalizeTestNoKeepsTheWindowYesEndsTheProgram()
         UseSyvoRiaWithSerial()
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       ' Yes calls Application.Exit, which closes every form and ends the message loop. Here the
                       ' close it asks for is recorded and refused, so the test host's UI thread lives on.
                       Dim reasons As New List(Of CloseReason)

@@ -4,7 +4,7 @@ Public Class SyvoRiaMagneticTests
     ' A printer with a serial (so no serial prompt), the window shown and the magnetic tab entered.
     Private Shared Sub OnMagneticTab(work As Action(Of SyvoRia.Form1), ParamArray sceneLines As String())
         UseSyvoRiaWithSerial(sceneLines)
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Application.DoEvents() ' Shown (selects the first tab) comes through the message queue
                       f.TabControlDCP.SelectedTab = f.TabPage3
                       work(f)

@@ -13,7 +13,7 @@ Public Class SyvoRiaSettingsTests
     Public Sub TabOneShowsThePrinter()
         UseProgram("002_SyvoRia")
         Scene("PType=6", "WiFi=1")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Assert.Equal("0000000", f.TxtSn.Text)
                       Assert.Equal("MC210", f.printer_type.SelectedItem)
                       Assert.Equal("Fw loaded 1.00.05", f.LblFwInstalled.Text)
@@ -31,7 +31,7 @@ Public Class SyvoRiaSettingsTests
     Public Sub AssignedSerialIsWrittenWithItsRibbonSetup(serial As String, ribbonSetup As String, speedChoice As Boolean)
         UseProgram("002_SyvoRia")
         Typing(serial)
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Assert.Equal(serial, f.TxtSn.Text)
                       Assert.Contains("serial number " & serial & " has", f.TxtOption.Text)
                       Assert.Equal(speedChoice, f.GrpSpeed.Enabled)
@@ -46,7 +46,7 @@ Public Class SyvoRiaSettingsTests
     Public Sub BadSerialIsRefused(serial As String, message As String)
         UseProgram("002_SyvoRia")
         Typing(serial)
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Assert.True(Said(message))
                       Assert.Equal("0000000", Ask("pGSN"))
                   End Sub, "Yes")
@@ -55,7 +55,7 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub NextRefusesWithoutSerialAndWritesATypedOne()
         UseProgram("002_SyvoRia")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Answer()
                       f.BtnNext1.PerformClick()
                       Assert.True(Said("Please enter a valid printer serial number before continue"))
@@ -71,7 +71,7 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub LeavingTabOneWithoutSerialIsSaid()
         UseProgram("002_SyvoRia")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Answer()
                       f.GetType().GetMethod("TabPage1_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.TabPage1, EventArgs.Empty})
                       Assert.True(Said("Please enter a valid printer serial number before continue"))
@@ -83,7 +83,7 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub FirmwareUpdateLoadsTheConfiguredFile()
         UseProgram("002_SyvoRia")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Answer("OK")
                       f.BtnFwUpdate.PerformClick()
                       Assert.True(Said("Do you want to download the fw version Fw_1.00.06.bin released with this software"))
@@ -98,7 +98,7 @@ Public Class SyvoRiaSettingsTests
         UseProgram("002_SyvoRia")
         Setting("FWAutoUpdate", "True")
         Setting("FWResetCold", "False")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Assert.Equal("FW loaded 1.00.06", f.LblFwInstalled.Text)
                       Assert.True(f.BtnWriteSettings.Enabled)
                   End Sub, "No")
@@ -108,7 +108,7 @@ Public Class SyvoRiaSettingsTests
     Public Sub BadOrMissingFirmwareFileIsSaid()
         UseProgram("002_SyvoRia")
         Dim fw As String = IO.Path.Combine(Application.StartupPath, "Fw_1.00.06.bin")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       IO.File.WriteAllText(fw, "this is no firmware file")
                       Answer("OK")
                       f.BtnFwUpdate.PerformClick()
@@ -124,7 +124,7 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub LcdFirmwareUpdateSendsTheConfiguredFileAndReopens()
         UseProgram("002_SyvoRia")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Dim before As Integer = CInt(Field(f, "DCPHandle"))
                       Answer("OK")
                       f.ButtonLCDFwUpdate.PerformClick()
@@ -138,7 +138,7 @@ Public Class SyvoRiaSettingsTests
     Public Sub LcdFileWithoutItsHeaderIsSaid()
         UseProgram("002_SyvoRia")
         IO.File.Copy(IO.Path.Combine(Application.StartupPath, "Fw_1.00.06.bin"), IO.Path.Combine(Application.StartupPath, "LcdFw_1.00.02.bin"), True)
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Answer("OK")
                       f.ButtonLCDFwUpdate.PerformClick()
                       Assert.True(Said("The file LcdFw_1.00.02.bin is not a valid fw file"))
@@ -150,7 +150,7 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub WriteSettingsStoresTheDefaults()
         UseProgram("002_SyvoRia")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Answer()
                       f.TxtSn.Text = "2651"
                       f.TxtHeadSn.Text = "123456789012"
@@ -165,7 +165,7 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub RefusedSettingIsSaid()
         UseProgram("002_SyvoRia")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Answer()
                       f.TxtSn.Text = "0002651"
                       f.BtnWriteSettings.PerformClick() ' no printhead serial: pSHKN is refused
@@ -178,7 +178,7 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub EthernetCheckTalksToTheReportedAddress()
         UseProgram("002_SyvoRia")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Answer()
                       f.BtnCheckEth.PerformClick()
                       Assert.Equal({"Ethernet Connection OK"}, Messages.ToArray())
@@ -191,7 +191,7 @@ Public Class SyvoRiaSettingsTests
     <InlineData("IP=0.0.0.0")>
     Public Sub EthernetCheckFailsWithoutDhcpOrAddress(printerSide As String)
         UseProgram("002_SyvoRia")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Scene(printerSide)
                       Answer()
                       f.BtnCheckEth.PerformClick()
@@ -204,7 +204,7 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub UsbHostCheckLooksForThePenDrive()
         UseProgram("002_SyvoRia")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Answer()
                       f.BtnUsbHost.PerformClick()
                       Assert.Equal(2, Messages.Count)
@@ -219,7 +219,7 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub OpenUsbButtonsReopenThePrinter()
         UseProgram("002_SyvoRia")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       For Each b As Button In {f.BtnOpenUsb0, f.BtnOpenUsb1, f.BtnOpenUsb2_1, f.BtnOpenUsb3, f.BtnOpenUsb5, f.BtnOpenUsb6, f.Button15, f.Button16, f.Button17}
                           Dim before As Integer = CInt(Field(f, "DCPHandle"))
                           Answer("No")
@@ -236,7 +236,7 @@ Public Class SyvoRiaSettingsTests
     <Fact>
     Public Sub NewTestReopensAndResetsTheForm()
         UseProgram("002_SyvoRia")
-        InSyvoRia(Sub(f)
+        InWindow(Of SyvoRia.Form1)(Sub(f)
                       Dim before As Integer = CInt(Field(f, "DCPHandle"))
                       f.TxtHeadSn.Text = "123456789012"
                       f.LblSenSynchro.Text = "150"

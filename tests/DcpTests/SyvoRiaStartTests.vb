@@ -4,7 +4,7 @@ Public Class SyvoRiaStartTests
     ' Tab 1 is entered at the start (and again on coming back to it); the fresh printer has no serial:
     ' the operator declines to assign one.
     Private Shared Sub Start(test As Action(Of SyvoRia.Form1))
-        InSyvoRia(test, "No", "No", "No")
+        InWindow(Of SyvoRia.Form1)(test, "No", "No", "No")
     End Sub
 
     Private Shared Function PageNames(f As SyvoRia.Form1) As String

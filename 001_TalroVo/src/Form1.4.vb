@@ -162,13 +162,15 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub TabPage1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage1.Enter
+    Private Sub TabPage1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControlDCP.SelectedIndexChanged, Me.Shown
         Dim tmp As New MonthCalendar
         Dim ResultCodeLen, ino As Integer
         Dim ResultData(63) As Byte
         Dim boolcmd As Boolean
         Dim StringVers As String
         Dim pos As Integer
+        ' Runs when the tab is selected, and at the start, where no selection change is raised.
+        If TabControlDCP.SelectedTab IsNot TabPage1 Then Exit Sub
         'detect DCP handle
         If (DCPHandle > 0) Then
             'check installed fw version
@@ -306,10 +308,11 @@ Partial Public Class Form1
         End If 'if DCPHandle > 0
     End Sub
 
-    Private Sub TabPage2_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage2.Enter
+    Private Sub TabPage2_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControlDCP.SelectedIndexChanged
         Dim ResultCodeLen, ino As Integer
         Dim StatStr1 As String
         Dim bit As Byte
+        If TabControlDCP.SelectedTab IsNot TabPage2 Then Exit Sub
         'detect DCP handle and open if needed
         If DCPHandle < 1 Then DCPHandle = usb_open()
         Get_Vers1_value()
@@ -381,13 +384,14 @@ Partial Public Class Form1
         End If 'if magnetic > 0 
     End Sub
 
-    Private Sub TabPage3_1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPage3_1.Enter
+    Private Sub TabPage3_1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControlDCP.SelectedIndexChanged
         Dim data, error1 As Integer
         Dim StatStr1(63) As Byte
         Dim msec As Integer
         Dim Error2 As Integer
         Dim ReaderStr1 As New String(ControlChars.NullChar, 1024)
         Dim SmartFound As Integer
+        If TabControlDCP.SelectedTab IsNot TabPage3_1 Then Exit Sub
         ' Runs only when tabs are unlocked or the current tab is index 2. With tabs locked on
         ' another index, entering does nothing.
         If TabLocked = False Or TabSelected = 2 Then

@@ -432,10 +432,11 @@ Partial Public Class Form1
 
             If ControlInit Then
                 ' When Smart is 1 the next tab is the smart module test. Otherwise +2 skips it.
-                ' TabSelected must always move by the same step as SelectedIndex.
+                ' TabSelected must always move by the same step as SelectedIndex; it moves first
+                ' here, since the smart tab's entry code tests it when the tab is selected.
                 If Vers1.Smart = 1 Then
-                    TabControlDCP.SelectedIndex = TabControlDCP.SelectedIndex + 1
                     TabSelected = TabSelected + 1
+                    TabControlDCP.SelectedIndex = TabControlDCP.SelectedIndex + 1
                 Else
                     TabControlDCP.SelectedIndex = TabControlDCP.SelectedIndex + 2
                     TabSelected = TabSelected + 2

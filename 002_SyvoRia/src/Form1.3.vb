@@ -4,10 +4,12 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub TabPage1_Enter(sender As Object, e As EventArgs) Handles TabPage1.Enter
+    Private Sub TabPage1_Enter(sender As Object, e As EventArgs) Handles TabControlDCP.SelectedIndexChanged, Me.Shown
         Dim MonthCalendar1 As New MonthCalendar
         Dim rxdByteArray() As Byte
         Dim rxdLen, rxdFrom As Integer
+        ' Runs when the tab is selected, and at the start, where no selection change is raised.
+        If TabControlDCP.SelectedTab IsNot TabPage1 Then Exit Sub
 
         ' The printer is queried only with an open handle. Otherwise the handle is reset to 0.
         If DCPHandle > 0 Then
@@ -243,7 +245,9 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub TabPage1_Leave(sender As Object, e As EventArgs) Handles TabPage1.Leave
+    Private Sub TabPage1_Leave(sender As Object, e As EventArgs) Handles TabControlDCP.Deselecting
+        ' Runs when another tab is about to be selected, while this one still is.
+        If TabControlDCP.SelectedTab IsNot TabPage1 Then Exit Sub
         Get_pGSN_value()
         If TxtSn.Text = "0000000" And pGSN.SerialNumber = "0000000" Then
             MsgBox("Please enter a valid printer serial number before continue")
@@ -287,9 +291,10 @@ Partial Public Class Form1
 
 
 
-    Private Sub TabPage2_Enter(sender As Object, e As EventArgs) Handles TabPage2.Enter
+    Private Sub TabPage2_Enter(sender As Object, e As EventArgs) Handles TabControlDCP.SelectedIndexChanged
         Dim rxd As String
         Dim rxdOutLen, rxdFrom As Integer
+        If TabControlDCP.SelectedTab IsNot TabPage2 Then Exit Sub
 
         ' Reopens the printer if the handle is not open.
         If DCPHandle < 1 Then DCPHandle = usb_open()
@@ -444,7 +449,8 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub TabPage4_Enter(sender As Object, e As EventArgs) Handles TabPage4.Enter
+    Private Sub TabPage4_Enter(sender As Object, e As EventArgs) Handles TabControlDCP.SelectedIndexChanged
+        If TabControlDCP.SelectedTab IsNot TabPage4 Then Exit Sub
         If Get_Vers_value() Then
             ' This is a plain string comparison, so it orders versions correctly only while every
             ' part keeps the same digit count, as in "1.00.02" > "1.00.01".
@@ -469,7 +475,8 @@ Partial Public Class Form1
         PrintEnabled = False
     End Sub
 
-    Private Sub TabPage7_Enter(sender As Object, e As EventArgs) Handles TabPage7.Enter
+    Private Sub TabPage7_Enter(sender As Object, e As EventArgs) Handles TabControlDCP.SelectedIndexChanged
+        If TabControlDCP.SelectedTab IsNot TabPage7 Then Exit Sub
         Get_PrinterInfo()
 
     End Sub

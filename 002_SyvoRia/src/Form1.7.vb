@@ -365,7 +365,8 @@ Partial Public Class Form1
     ''' Enables the manual input, magnetic and jam sensor controls only for the parts the printer
     ''' reports.
     ''' </summary>
-    Private Sub TabPage9_Enter(sender As Object, e As EventArgs) Handles TabPage9.Enter
+    Private Sub TabPage9_Enter(sender As Object, e As EventArgs) Handles TabControlDCP.SelectedIndexChanged
+        If TabControlDCP.SelectedTab IsNot TabPage9 Then Exit Sub
         If DCPHandle < 1 Then
             DCPHandle = usb_open()
         End If
@@ -455,10 +456,11 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Runs when TabPage3 is entered. It reads the current settings and module versions before
+    ''' Runs when TabPage3 is selected. It reads the current settings and module versions before
     ''' setting up the track controls.
     ''' </summary>
-    Private Sub TabPage8_Enter(sender As Object, e As EventArgs) Handles TabPage3.Enter
+    Private Sub TabPage8_Enter(sender As Object, e As EventArgs) Handles TabControlDCP.SelectedIndexChanged
+        If TabControlDCP.SelectedTab IsNot TabPage3 Then Exit Sub
         If DCPHandle < 1 Then
             DCPHandle = usb_open()
         End If

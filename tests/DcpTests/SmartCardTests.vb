@@ -42,14 +42,19 @@ Public Class TalroVoSmartCardTests
         End Sub)
     End Sub
 
+    ' Clicks move the focus inside the tab: its entry code (reader check, Insertions back to 1) runs only on entering it.
     <Fact>
     Public Sub StartSmartPassesThroughBothModules()
+        Scene("FeederCards=4")
         InWindow(Of TalroVo.Form1)(Sub(f)
             AtSmartTab(f)
+            f.TxtSmartInsertion.Select()
             f.TxtSmartInsertion.Text = "2"
-            f.BtnStartSmart.PerformClick()
-            Assert.Equal(Color.LightGreen, f.BtnStartSmart.BackColor)
+            Press(f.BtnStartSmart)
+            Assert.StartsWith("Feed:001", Ask("pGS 3")) ' two cards through each module: the feeder is empty
             Assert.Equal("3B8F8001804F0CA000000306030001000000006A", f.TxtATR.Text)
+            f.TxtSmartInsertion.Select()
+            Assert.Equal(Color.LightGreen, f.BtnStartSmart.BackColor)
             Assert.Empty(Messages)
             f.BtnNext3_1.PerformClick()
             Assert.Equal(3, f.TabControlDCP.SelectedIndex)

@@ -99,6 +99,24 @@ Public Class SyvoRiaMagneticTests
                       End Sub, "FeederCards=2")
     End Sub
 
+    ' Clicks move the focus inside the tab: the lists keep the operator's choice (the tab sets them on entering).
+    <Fact>
+    Public Sub EncodeTestSendsTheCardsToTheChosenOutput()
+        OnMagneticTab(Sub(f)
+                          f.LstOutputSource.Select()
+                          f.LstOutputSource.SelectedItem = SyvoRia.DCProutine.DcpOutputSource.FrontSlot
+                          f.TxtMagCycle.Select()
+                          f.TxtMagCycle.Text = "2"
+                          f.ChkRandomData.Checked = True
+                          Press(f.Button1)
+                          Assert.Equal("0", f.TxtMagCycle.Text)
+                          Assert.Equal(Color.LightGreen, f.TxtTrack1.BackColor)
+                          Assert.Equal("Prn:0 Flip:0 Smart:0", Ask("pGPCard")) ' both cards left at the front
+                          Assert.StartsWith("Feed:001", Ask("pGS 3"))
+                          Assert.Empty(Messages)
+                      End Sub, "FeederCards=2")
+    End Sub
+
     <Fact>
     Public Sub TrackThatDoesNotReadBackTurnsRed()
         OnMagneticTab(Sub(f)

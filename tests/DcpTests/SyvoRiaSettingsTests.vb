@@ -52,19 +52,21 @@ Public Class SyvoRiaSettingsTests
                   End Sub, "Yes")
     End Sub
 
+    ' Clicks move the focus inside the tab: the serial prompt comes once, on entering it, and a typed serial stays.
     <Fact>
     Public Sub NextRefusesWithoutSerialAndWritesATypedOne()
         UseProgram("002_SyvoRia")
         InWindow(Of SyvoRia.Form1)(Sub(f)
-                      Answer()
-                      f.BtnNext1.PerformClick()
+                      Press(f.BtnNext1)
                       Assert.True(Said("Please enter a valid printer serial number before continue"))
                       Assert.Equal(0, f.TabControlDCP.SelectedIndex)
+                      f.TxtSn.Select()
                       f.TxtSn.Text = "2651"
-                      f.BtnNext1.PerformClick()
+                      Press(f.BtnNext1)
                       Assert.Equal(1, f.TabControlDCP.SelectedIndex)
                       Assert.Equal("0002651", Ask("pGSN"))
                       Assert.Equal("S:130- I:1045-1052- P:80-66, K:92", Ask("pGSF"))
+                      Assert.Equal(1, Messages.Where(Function(m) m.StartsWith("No serial number assigned")).Count())
                   End Sub, "No")
     End Sub
 
@@ -73,7 +75,7 @@ Public Class SyvoRiaSettingsTests
         UseProgram("002_SyvoRia")
         InWindow(Of SyvoRia.Form1)(Sub(f)
                       Answer()
-                      f.GetType().GetMethod("TabPage1_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.TabPage1, EventArgs.Empty})
+                      f.TabControlDCP.SelectedTab = f.TabPage6
                       Assert.True(Said("Please enter a valid printer serial number before continue"))
                   End Sub, "No")
     End Sub

@@ -4,7 +4,9 @@ Public Class TalroVoCalibrationTests
     <Fact>
     Public Sub SensorsAllGreenMoveOnToTheSmartTab()
         UseProgram("001_TalroVo")
+        ReadersBeside(GetType(TalroVo.Form1))
         InWindow(Of TalroVo.Form1)(Sub(f)
+            f.GetType().GetField("TabSelected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, CByte(1)) ' as Next on tab 1 leaves it
             f.TabControlDCP.SelectedTab = f.TabPage2
             Assert.True(f.BtnCalibSenInsert.Enabled)
             Assert.True(f.BtnCalibSensMag.Enabled)
@@ -24,6 +26,7 @@ Public Class TalroVoCalibrationTests
             Assert.True(Said("Printhead cooling fan is on?"))
             f.BtnNext2.PerformClick()
             Assert.Same(f.TabPage3_1, f.TabControlDCP.SelectedTab)
+            Assert.Equal("DCP Contact Reader 0" & vbCrLf & "DCP Contactless Reader 0" & vbCrLf, f.TxtReaders.Text) ' the smart tab's entry ran
         End Sub)
     End Sub
 

@@ -14,16 +14,28 @@ Public Class TalroVoSettingsTests
         End Sub)
     End Sub
 
+    ' The requested version differs from the one the file brings: the download runs when the tab is entered
+    ' (here at the start), not again at each click inside it.
     <Fact>
-    Public Sub FwAutoUpdateRunsWhenTheTabIsEntered()
+    Public Sub FwAutoUpdateRunsOnceWhenTheTabIsEntered()
         UseProgram("001_TalroVo")
+        Dim xml As String = IO.Path.Combine(Application.StartupPath, "TalroVoSettings.xml")
+        IO.File.WriteAllText(xml, IO.File.ReadAllText(xml).Replace("<FWAutoUpdate>False<", "<FWAutoUpdate>True<").Replace("<LastFW>1.00.06<", "<LastFW>1.00.07<"))
+        Dim downloads As Integer = 0
+        Dim shown As EventHandler = Sub(o, e) downloads += If(CType(o, Form).Visible, 1, 0)
+        OnUi(Sub() AddHandler TalroVo.My.Forms.FrmFwDownload.VisibleChanged, shown) ' the progress window of a download
         InWindow(Of TalroVo.Form1)(Sub(f)
-            f.ChkFwAutoUpdate.Checked = True
-            Assert.False(f.BtnFwUpdate.Enabled)
-            ' Open USB enters the tab again
-            f.BtnOpenUsb0.PerformClick()
             Assert.Equal("FW loaded 1.00.06", f.LblFwInstalled.Text)
+            Type(f.TxtSn, "42")
+            f.TxtHeadSn.Select()
+            f.TxtHeadSn.Text = "123456789012"
+            f.RBtnMoca.Checked = True
+            Press(f.BtnWriteSettings)
+            Press(f.BtnNext1)
+            Assert.Same(f.TabPage2, f.TabControlDCP.SelectedTab)
+            Assert.Equal(1, downloads)
             Assert.Empty(Messages)
+            RemoveHandler TalroVo.My.Forms.FrmFwDownload.VisibleChanged, shown
         End Sub)
     End Sub
 
@@ -130,8 +142,9 @@ Public Class TalroVoSettingsTests
             f.LblFwInstalled.Text = ""
             f.BtnOpenUsb0.PerformClick()
             Assert.Equal("Fw loaded 1.00.05", f.LblFwInstalled.Text)
+            f.TabControlDCP.SelectedTab = f.TabPage2
             Scene("ManualFeeder=0")
-            ClickOn(f.BtnOpenUsb1)
+            f.BtnOpenUsb1.PerformClick()
             Assert.Equal("Manual Card Input NOT PRESENT", f.BtnSenInsert.Text)
             For Each b In {f.BtnOpenUsb2_1, f.BtnOpenUsb3, f.BtnOpenUsb5, f.BtnOpenUsb6}
                 ClickOn(b)

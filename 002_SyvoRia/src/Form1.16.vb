@@ -388,7 +388,10 @@ Partial Public Class Form1
     End Sub
 
     Private Sub BtnWriteSettings_Click(sender As Object, e As EventArgs) Handles BtnWriteSettings.Click
-        DCP_DefaultSettings(False)
+        Dim WriteOk As Boolean
+        DCP_DefaultSettings(WriteOk)
+        ' As in 001, Next is enabled once the settings are written.
+        If WriteOk Then BtnNext1.Enabled = True
     End Sub
 
 

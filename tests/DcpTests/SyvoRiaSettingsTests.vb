@@ -164,15 +164,23 @@ Public Class SyvoRiaSettingsTests
                   End Sub, "No")
     End Sub
 
+    ' After New Test, Next >> on Configure stays off until Write Settings has written the settings.
     <Fact>
-    Public Sub RefusedSettingIsSaid()
-        UseProgram("002_SyvoRia")
+    Public Sub NewTestThenWriteSettingsEnablesNext()
+        UseSyvoRiaWithSerial()
         InWindow(Of SyvoRia.Form1)(Sub(f)
-                      Answer()
-                      f.TxtSn.Text = "0002651"
-                      f.BtnWriteSettings.PerformClick() ' no printhead serial: pSHKN is refused
+                      f.TabControlDCP.SelectedTab = f.TabPage7
+                      f.BtnNewTest.Enabled = True
+                      Press(f.BtnNewTest)
+                      Assert.False(f.BtnNext1.Enabled)
+                      Press(f.BtnWriteSettings) ' no printhead serial: pSHKN is refused
                       Assert.True(Said("An error occurs during parameter writing."))
-                  End Sub, "No")
+                      Assert.False(f.BtnNext1.Enabled)
+                      f.TxtHeadSn.Text = "123456789012"
+                      Press(f.BtnWriteSettings)
+                      Press(f.BtnNext1)
+                      Assert.Same(f.TabPage6, f.TabControlDCP.SelectedTab)
+                  End Sub)
     End Sub
 
     ' --- Ethernet and USB host ---

@@ -247,7 +247,7 @@ Partial Public Class Form1
     Private Sub BtnBrowseAll_Click(sender As Object, e As EventArgs) Handles BtnBrowseAll.Click
         BtnBrowseToBack.BackColor = Color.DarkGray
         BtnBrowseToFront.BackColor = Color.DarkGray
-        Button1.BackColor = Color.DarkGray
+        Button13.BackColor = Color.DarkGray
         If printer_type.SelectedItem <> "MC110" Then
             BtnBrowseToBack_Click(sender, e)
         End If

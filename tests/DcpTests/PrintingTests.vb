@@ -244,7 +244,13 @@ Public Class SyvoRiaPrintingTests
                      Upon("INSERT", "FeederCards=10") ' the operator puts 10 cards into the empty feeder, at each of the three prompts
                      Upon("INSERT", "FeederCards=10")
                      Upon("INSERT", "FeederCards=10")
+                     f.Button13.BackColor = Color.Red ' an earlier failed double side test
+                     f.Button1.BackColor = Color.LightGreen ' the magnetic tab's encode test passed
+                     Dim promptsBeforeReset As Integer = -1
+                     AddHandler f.Button13.BackColorChanged, Sub() If promptsBeforeReset < 0 Then promptsBeforeReset = Messages.Count
                      Browse(f, f.BtnBrowseAll)
+                     Assert.Equal(0, promptsBeforeReset) ' the double side colour is reset before the first test runs
+                     Assert.Equal(Color.LightGreen, f.Button1.BackColor)
                      Assert.Equal(3, Messages.Where(Function(m) m.StartsWith("INSERT")).Count())
                      Assert.Equal(Color.LightGreen, f.BtnBrowseToBack.BackColor)
                      Assert.Equal(Color.LightGreen, f.BtnBrowseToFront.BackColor)

@@ -330,12 +330,18 @@ Friend Class Printer
     End Function
 
     ' mCM src dst. No card to move: 11 feeder empty, 08 manual/back insertion, s4 output error
-    ' of station s (24, 34, 54). Station taken: d3 input error of station d (23, 33, 53).
+    ' of station s (24, 34, 54). Station taken: d3 input error of station d (23, 33, 53); a card
+    ' waiting in the flip-over is sent out to the out bin as the move is refused with 23, so the
+    ' same move sent again goes through.
     Private Sub MoveCard(src As Integer, dst As Integer)
         Need(src <> dst AndAlso "12356".Contains(CStr(src)) AndAlso "23567".Contains(CStr(dst)), 2)
         Need(Not Scene.CoverOpen, 57)
         Need(dst <> 3 OrElse Opt("Smart") > 0, 9)
         Need((src <> 2 AndAlso dst <> 2) OrElse Rotation <> 2, 74)
+        If dst = 2 AndAlso Stations(2) IsNot Nothing Then
+            Stations(2) = Nothing
+            Throw New Refusal(23)
+        End If
         Need(dst > 5 OrElse Stations(dst) Is Nothing, dst * 10 + 3)
         Dim c As Card
         Select Case src

@@ -83,8 +83,7 @@ Public Class SyvoRiaMagneticTests
                           f.ChkLowCoercitivity.Checked = True
                           Assert.False(f.ChkHighCoercivity.Checked)
                           f.ChkRandomData.Checked = True
-                          f.LstOutputSource.SelectedIndex = 1
-                          f.TxtMagCycle.Text = "2"
+                          f.TxtMagCycle.Text = "3" ' the tab's output (OutBin): each card waits in the flip-over until the next feed sends it out
                           f.Button1.PerformClick()
                           Assert.Equal("0", f.TxtMagCycle.Text)
                           Assert.Equal("0", f.TxtMagWriteError.Text)
@@ -94,9 +93,10 @@ Public Class SyvoRiaMagneticTests
                               Assert.StartsWith("0002651=", t.Text)
                           Next
                           Assert.Equal({76, 37, 104}, {f.TxtTrack1.Text.Length, f.TxtTrack2.Text.Length, f.TxtTrack3.Text.Length})
-                          Assert.Equal("Prn:0 Flip:0 Smart:0", Ask("pGPCard"))
+                          Assert.Equal("Prn:0 Flip:1 Smart:0", Ask("pGPCard"))
+                          Assert.StartsWith("Feed:001", Ask("pGS 3"))
                           Assert.Empty(Messages)
-                      End Sub, "FeederCards=2")
+                      End Sub, "FeederCards=3")
     End Sub
 
     ' Clicks move the focus inside the tab: the lists keep the operator's choice (the tab sets them on entering).

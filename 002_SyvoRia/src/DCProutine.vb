@@ -36,6 +36,33 @@ Module DCProutine
         OutBin
     End Enum
 
+    ''' <summary>
+    ''' The refusal codes' texts, by code (NN of NN + NAK), for both programs' Form1. Empty strings
+    ''' hold their places so each later message stays at its position. Do not remove or reorder
+    ''' entries.
+    ''' </summary>
+    Public ReadOnly DCPErrorCode() As String = {
+        "Unknown Error", "Command Error", "Parameter Error", "Coordinates Error",
+        "Number of parameters Error", "Font Error", "Flash memory Error", "Security memory Error",
+        "Manual Insertion Error", "Absent Option Error", "Sensor Error", "Feeder is empty",
+        "WiFi communication Error", "Out of ribbon Error", "Ribbon detection Error", "No Ribbon Error",
+        "Magnetic communication Error", "Auth Auth Error", "Tag Read Error", "Tag Write Error",
+        "Tag Lock Error", "Tag Wrong Ribbon Error", "Tag End Ribbon Error", "Input card error in flipover station",
+        "Output card error in flipover station", "Tag project code error", "", "", "",
+        "", "", "", "", "Input card error in contact station",
+        "Output card error in contact station", "", "", "", "",
+        "", "", "", "", "", "", "", "", "",
+        "", "", "", "", "", "Input card error in print station",
+        "Output card error in print station", "Edge input card error in print module", "Move back card error in print module", "Print head cover open error",
+          "Temperature error in print module", "Head transportation error in print module", "",
+          "", "", "Input card error in laminator station", "Output card error in laminator station", "",
+          "Move back card error in laminator module", "", "", "",
+          "", "", "", "", "Rotation error in flip-over module",
+        "Contact error in contact module", "", "", "", "",
+        "", "Magnetic card detection error in encoder module", "Magnetic card reading error in encoder module", "Magnetic card writing error in encoder module",
+          "Output hopper full Error", "Bitmap timeout Error", "Special tag Error", "Forbidenn ribbon Error", "Unknown ribbon Error", "Fw version Error"
+    }
+
     Private Const DefaultTimeout_ms As Integer = 5000
 
     ''' <summary>

@@ -338,11 +338,9 @@ Friend Class Printer
         Need(Not Scene.CoverOpen, 57)
         Need(dst <> 3 OrElse Opt("Smart") > 0, 9)
         Need((src <> 2 AndAlso dst <> 2) OrElse Rotation <> 2, 74)
-        If dst = 2 AndAlso Stations(2) IsNot Nothing Then
-            Stations(2) = Nothing
-            Throw New Refusal(23)
-        End If
-        Need(dst > 5 OrElse Stations(dst) Is Nothing, dst * 10 + 3)
+        Dim taken As Boolean = dst <= 5 AndAlso Stations(dst) IsNot Nothing
+        If taken AndAlso dst = 2 Then Stations(2) = Nothing
+        Need(Not taken, dst * 10 + 3)
         Dim c As Card
         Select Case src
             Case 1

@@ -47,6 +47,12 @@ Public Module Bench
              End Sub)
     End Sub
 
+    ''' <summary>Sets one value of the program's settings file (laid out by UseProgram).</summary>
+    Public Sub Setting(name As String, value As String)
+        Dim xml As String = IO.Path.Combine(Application.StartupPath, "TalroVoSettings.xml")
+        IO.File.WriteAllText(xml, Text.RegularExpressions.Regex.Replace(IO.File.ReadAllText(xml), "<" & name & ">[^<]*<", "<" & name & ">" & value & "<"))
+    End Sub
+
     ''' <summary>Writes the operator's side of the printer: key=value lines; none = a ready printer.</summary>
     Public Sub Scene(ParamArray lines As String())
         IO.File.WriteAllLines(Environment.GetEnvironmentVariable("DCP_SCENE"), lines)

@@ -2,11 +2,6 @@
 ' the Ethernet and USB host checks, Open USB and New Test.
 Public Class SyvoRiaSettingsTests
 
-    Private Shared Sub Setting(name As String, value As String)
-        Dim xml As String = IO.Path.Combine(Application.StartupPath, "TalroVoSettings.xml")
-        IO.File.WriteAllText(xml, Text.RegularExpressions.Regex.Replace(IO.File.ReadAllText(xml), "<" & name & ">[^<]*<", "<" & name & ">" & value & "<"))
-    End Sub
-
     ' --- printer identity and serial number ---
 
     <Fact>

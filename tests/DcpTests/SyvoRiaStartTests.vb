@@ -55,8 +55,7 @@ Public Class SyvoRiaStartTests
     <InlineData("False", 3)>
     Public Sub LockedTabsPutTheCurrentTabBack(locked As String, stays As Integer)
         UseProgram("002_SyvoRia")
-        Dim xml As String = IO.Path.Combine(Application.StartupPath, "TalroVoSettings.xml")
-        IO.File.WriteAllText(xml, IO.File.ReadAllText(xml).Replace("<TabLocked>True<", "<TabLocked>" & locked & "<"))
+        Setting("TabLocked", locked)
         Start(Sub(f)
                   f.TabControlDCP.SelectedIndex = 3
                   ClickOn(f.TabControlDCP)

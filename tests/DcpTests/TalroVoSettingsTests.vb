@@ -19,8 +19,8 @@ Public Class TalroVoSettingsTests
     <Fact>
     Public Sub FwAutoUpdateRunsOnceWhenTheTabIsEntered()
         UseProgram("001_TalroVo")
-        Dim xml As String = IO.Path.Combine(Application.StartupPath, "TalroVoSettings.xml")
-        IO.File.WriteAllText(xml, IO.File.ReadAllText(xml).Replace("<FWAutoUpdate>False<", "<FWAutoUpdate>True<").Replace("<LastFW>1.00.06<", "<LastFW>1.00.07<"))
+        Setting("FWAutoUpdate", "True")
+        Setting("LastFW", "1.00.07")
         Dim downloads As Integer = 0
         Dim shown As EventHandler = Sub(o, e) downloads += If(CType(o, Form).Visible, 1, 0)
         OnUi(Sub() AddHandler TalroVo.My.Forms.FrmFwDownload.VisibleChanged, shown) ' the progress window of a download

@@ -62,7 +62,9 @@ Friend Class Printer
     ' One command frame's text (without ESC and CR) -> the reply with its terminator.
     Friend Function Execute(text As String) As String
         Dim a() As String = text.Split(" "c)
+        Dim fault As String = Scene.Str("Refuse", "") ' a fault at the printer: "NN text" refuses the commands starting with text
         Try
+            Need(fault.Length < 4 OrElse Not text.StartsWith(fault.Substring(3)), CInt(Val(fault)))
             Return Answer(a, text) & ACK
         Catch r As Refusal
             Return r.Code.ToString("00") & If(a(0) = "pGFV" OrElse a(0) = "Clean", EOT, NAK)

@@ -11,7 +11,7 @@ Partial Public Class Form1
     ''' for any other signature.
     ''' </summary>
     Friend Function SendFw(fd As OpenFileDialog) As Boolean
-        Dim fileStream As FileStream = New FileStream(fd.FileName, FileMode.Open)
+        Dim fileStream As FileStream = New FileStream(fd.FileName, FileMode.Open, FileAccess.Read)
         Dim binaryReader As BinaryReader = New BinaryReader(fileStream)
         Dim myBytes As Byte() = binaryReader.ReadBytes(fileStream.Length)
         Dim datalength(4) As Byte
@@ -48,7 +48,7 @@ Partial Public Class Form1
             ans = SendFileToUsb(DCPHandle, tempBuff, tempBuff.Count, bytesWritten, 1000)
             binaryReader.Close()
             fileStream.Close()
-            Return True
+            Return ans <> 0
         Else
             MsgBox("The file " & fd.SafeFileName & " is not a valid fw file")
             Return False
@@ -58,7 +58,7 @@ Partial Public Class Form1
     ''' Same packet layout as SendFw, with the "DCLCD " signature.
     ''' </summary>
     Friend Function SendLCDFw(fd As OpenFileDialog) As Boolean
-        Dim fileStream As FileStream = New FileStream(fd.FileName, FileMode.Open)
+        Dim fileStream As FileStream = New FileStream(fd.FileName, FileMode.Open, FileAccess.Read)
         Dim binaryReader As BinaryReader = New BinaryReader(fileStream)
         Dim myBytes As Byte() = binaryReader.ReadBytes(fileStream.Length)
         Dim datalength(4) As Byte
@@ -86,7 +86,7 @@ Partial Public Class Form1
             ans = SendFileToUsb(DCPHandle, tempBuff, tempBuff.Count, bytesWritten, 1000)
             binaryReader.Close()
             fileStream.Close()
-            Return True
+            Return ans <> 0
         Else
             MsgBox("The file " & fd.SafeFileName & " is not a valid fw file")
             Return False
@@ -96,7 +96,7 @@ Partial Public Class Form1
     ''' Sends a font file that begins with "DFONT ".
     ''' </summary>
     Friend Function SendFont(fd As OpenFileDialog) As Boolean
-        Dim fileStream As FileStream = New FileStream(fd.FileName, FileMode.Open)
+        Dim fileStream As FileStream = New FileStream(fd.FileName, FileMode.Open, FileAccess.Read)
         Dim binaryReader As BinaryReader = New BinaryReader(fileStream)
         Dim myBytes As Byte() = binaryReader.ReadBytes(fileStream.Length)
         Dim datalength(4) As Byte
@@ -105,10 +105,10 @@ Partial Public Class Form1
         Dim bytesWritten As Integer
         binaryReader.Close()
         If System.Text.Encoding.ASCII.GetString(myBytes, 0, 6) = "DFONT " Then
-            Dim tempBuff(myBytes.Count - 4) As Byte
+            Dim tempBuff(myBytes.Count - 3) As Byte
             ' Unlike the firmware senders, the first nine file bytes go out unchanged, no ESC is
-            ' inserted and no checksum byte is added. The length goes at 9 to 12 and the payload
-            ' starts at 13.
+            ' inserted and no checksum byte is added. The length goes at 9 to 12, the payload
+            ' starts at 13 and the CR follows it.
             Array.Copy(myBytes, 0, tempBuff, 0, 9)
             datalength = BitConverter.GetBytes(myBytes.Count - 16)
             If BitConverter.IsLittleEndian Then
@@ -120,7 +120,7 @@ Partial Public Class Form1
             ans = SendFileToUsb(DCPHandle, tempBuff, tempBuff.Count, bytesWritten, 1000)
             binaryReader.Close()
             fileStream.Close()
-            Return True
+            Return ans <> 0
         Else
             MsgBox("The file " & fd.SafeFileName & " is not a valid font file")
             Return False
@@ -282,7 +282,7 @@ Partial Public Class Form1
             MsgBox("Configuration file TalroVoSettings.xml not found", MsgBoxStyle.Critical)
         Else
             printer_type.SelectedItem = "MC310"
-            Dim ValXmlParameter As XmlReader = New XmlTextReader(XmlFileName)
+            Dim ValXmlParameter As XmlReader = New XmlTextReader(Application.StartupPath & "\" & XmlFileName)
 
             While ValXmlParameter.Read()
 
@@ -370,10 +370,9 @@ Partial Public Class Form1
                 End Select
 
             End While
-            ' The font is sent on every start-up. The name is relative, so it resolves against the
-            ' current directory, and a missing file throws from the FileStream constructor.
+            ' The font is sent on every start-up, from the program's folder like the settings.
             Dim fd = New OpenFileDialog()
-            fd.FileName = "MCPSpol12.bin"
+            fd.FileName = Application.StartupPath & "\MCPSpol12.bin"
             SendFont(fd)
             ValXmlParameter.Close()
 

@@ -134,7 +134,7 @@ Partial Public Class Form1
                                 If File.Exists(Application.StartupPath & "\" & FwFile) Then
                                     Dim FwAutoFileName As OpenFileDialog
                                     FwAutoFileName = New OpenFileDialog
-                                    FwAutoFileName.FileName = FwFile
+                                    FwAutoFileName.FileName = Application.StartupPath & "\" & FwFile
                                     'set fw auto download
                                     If SendFw(FwAutoFileName) Then
                                         'close the communication with the printer
@@ -178,7 +178,8 @@ Partial Public Class Form1
                                             ' update stops here without reading the version.
                                             If rxdLen = 0 Then
                                                 MsgBox("Download FW failed. Try to manually update fw after Power OFF/ON the printer")
-                                                If DCPHandle > 1 Then usb_close(DCPHandle)
+                                                If DCPHandle > 0 Then usb_close(DCPHandle)
+                                                DCPHandle = 0
                                                 Cursor.Current = Cursors.Default
                                                 Exit Sub
                                             End If
@@ -262,6 +263,11 @@ Partial Public Class Form1
             ' The serial is padded to seven digits, e.g. "2651" becomes "0002651", before it is
             ' written.
             TxtSn.Text = TxtSn.Text.PadLeft(7, "0"c)
+            ' Text pasted into the box can hold other characters than digits: it is not written.
+            If Not TxtSn.Text Like "#######" Then
+                MsgBox("Please insert a valid serial number XXXXXXX, where X could be 0 to 9")
+                Exit Sub
+            End If
             If SendCommand(DCPHandle, "pSSNUL", rxdByteArray, rxdLen, rxdFrom, 2000) Then
                 If Not SendCommand(DCPHandle, "pSSNISO " & TxtSn.Text, rxdByteArray, rxdLen, rxdFrom, 2000) Then
                     MsgBox("Problem during parameter write. Press Open USB Communication after power OFF/ON and retry")

@@ -469,8 +469,11 @@ Partial Public Class Form1
                         ' A DcpStatus of 0 after RCold is treated as a failed download.
                         If DcpStatus = 0 Then
                             MsgBox("Download FW failed. Try to manually update fw after Power OFF/ON the printer")
-                            If DCPHandle > 1 Then DCProutine.usb_close(DCPHandle)
+                            If DCPHandle > 0 Then DCProutine.usb_close(DCPHandle)
+                            DCPHandle = 0
                             Cursor.Current = Cursors.Default
+                            BtnFwUpdate.Enabled = True
+                            BtnWriteSettings.Enabled = True
                             Exit Sub
                         End If
                         Wait_ms(4000)

@@ -31,6 +31,7 @@ Partial Public Class Form1
         If Get_pGS3_value() = True Then
             If pGS3.Cover = 0 Then
                 MsgBox("Cover NOT closed, CLOSE Ribbon-Printhead Cover and RETRY")
+                BtnSenRibbonFlag.BackColor = Color.Red
             ElseIf SendCommand(DCPHandle, "pGTF", RxBuffer, RxCnt, RxIndex, 2000) Then
                 ' The final received byte must be ACK (6); anything else marks the sensor failed.
                 If RxBuffer(RxIndex - 1) = 6 Then 'response is ack
@@ -55,8 +56,11 @@ Partial Public Class Form1
                 End If
             Else
                 MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
+                BtnSenRibbonFlag.BackColor = Color.Red
             End If
 
+            ' An open cover or a tag query without reply is red too, so the encoder and fan
+            ' checks run only after the tag was read.
             If BtnSenRibbonFlag.BackColor <> Color.Red Then
                 ' The reading for 150 must reach at least 1.4 times the reading for 100. For
                 ' example, a 100 reading of 500 needs a 150 reading of 700 or more; anything less
@@ -96,6 +100,7 @@ Partial Public Class Form1
         If Get_pGS3_value() = True Then
             If pGS3.Cover = 0 Then
                 MsgBox("Cover NOT closed, CLOSE Ribbon-Printhead Cover and RETRY")
+                BtnSenRibbonFlag.BackColor = Color.Red
             ElseIf SendCommand(DCPHandle, "pGTF", RxBuffer, RxCnt, RxIndex, 2000) Then
                 If RxBuffer(RxIndex - 1) = 6 Then 'response is ack
                     ResponseString = Encoding.ASCII.GetString(RxBuffer, 0, RxIndex - 1)
@@ -270,6 +275,12 @@ Partial Public Class Form1
                 ' Shorter input is padded to seven digits, so "2651" becomes "0002651". Longer
                 ' input is kept as typed.
                 TxtSn.Text = TxtSn.Text.PadLeft(7, "0"c)
+                ' Text pasted into the box can hold other characters than digits: it is not written.
+                If Not TxtSn.Text Like "#######" Then
+                    MsgBox("Please insert a valid serial number XXXXXXX, where X could be 0 to 9")
+                    BtnNext1.Enabled = True
+                    Exit Sub
+                End If
                 ' pSSNISO is sent only if pSSNUL succeeds. Only its return value is checked here,
                 ' not an ACK byte.
                 If SendCommand(DCPHandle, "pSSNUL", RxBuffer, RxCnt, RxIndex, 2000) Then
@@ -282,8 +293,7 @@ Partial Public Class Form1
 
                 Dim cmd As String = ""
                 ' The text is compared as a number here, so after padding "0002651" counts as 2651
-                ' and takes the JohnsonPwm branch, while 2650 takes DimaPwm. Text that is not a
-                ' number throws an InvalidCastException.
+                ' and takes the JohnsonPwm branch, while 2650 takes DimaPwm.
                 If TxtSn.Text >= 2651 Then
                     cmd = JohnsonPwm
                     GrpSpeed.Enabled = False
@@ -561,10 +571,13 @@ Partial Public Class Form1
             Next
 
             If RetVal Then
-                ' When locked, a pass advances only if Vers1.Smart is 1. With any other value the
-                ' tab stays where it is.
+                ' When locked, a pass advances the same way as below, with or without the smart
+                ' module.
                 If Vers1.Smart = 1 Then
                     'test if smart module is enabled
+                    TabControlDCP.SelectedIndex = TabControlDCP.SelectedIndex + 1
+                    TabSelected += 1
+                Else
                     TabControlDCP.SelectedIndex = TabControlDCP.SelectedIndex + 1
                     TabSelected += 1
                 End If

@@ -436,7 +436,7 @@ Partial Public Class Form1
 
             ' MarginsPrnFile must name an existing file, because FileMode.Open throws when it does
             ' not.
-            fs = New FileStream(ofde.FileName, FileMode.Open)
+            fs = New FileStream(ofde.FileName, FileMode.Open, FileAccess.Read)
             binaryread = New BinaryReader(fs)
             ' The whole file is read into one buffer. CInt limits the length to Integer range.
             FileBuf = binaryread.ReadBytes(CInt(fs.Length))

@@ -255,8 +255,8 @@ Friend Class Printer
                 ColdReset()
             End If ' DCLCD: the LCD firmware, nothing reads it back
         ElseIf StartsWith(d, "DFONT ") Then
-            ' 9 header bytes, length L (4, big-endian), L-1 payload bytes, CR
-            If d.Length < 14 OrElse d.Length <> 13 + BigEndian(d, 9) OrElse d(d.Length - 1) <> CR Then Return False
+            ' 9 header bytes, length L (4, big-endian), L payload bytes, CR
+            If d.Length < 14 OrElse d.Length <> 14 + BigEndian(d, 9) OrElse d(d.Length - 1) <> CR Then Return False
         Else
             Image = d ' a print image (.prn / .k), printed by Prp
         End If

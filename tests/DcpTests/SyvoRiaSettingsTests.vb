@@ -65,6 +65,23 @@ Public Class SyvoRiaSettingsTests
                   End Sub, "No")
     End Sub
 
+    ' Keys typed take digits only; pasted text can hold letters, and is not written.
+    <Fact>
+    Public Sub PastedSerialWithLettersIsRefused()
+        UseProgram("002_SyvoRia")
+        InWindow(Of SyvoRia.Form1)(Sub(f)
+                      f.TxtSn.Text = "12A4567"
+                      Answer()
+                      Press(f.BtnNext1)
+                      Assert.True(Said("Please insert a valid serial number XXXXXXX, where X could be 0 to 9"))
+                      Assert.True(f.BtnNext1.Enabled)
+                      Answer()
+                      f.TabControlDCP.SelectedTab = f.TabPage6
+                      Assert.True(Said("Please insert a valid serial number XXXXXXX, where X could be 0 to 9"))
+                      Assert.Equal("0000000", Ask("pGSN"))
+                  End Sub, "No")
+    End Sub
+
     <Fact>
     Public Sub LeavingTabOneWithoutSerialIsSaid()
         UseProgram("002_SyvoRia")
@@ -87,6 +104,32 @@ Public Class SyvoRiaSettingsTests
                       Assert.Equal("FW loaded 1.00.06", f.LblFwInstalled.Text)
                       Assert.Equal(100, SyvoRia.My.Forms.FrmFwDownload.PrgBarFwDownload.Value)
                       Assert.Equal(1, Messages.Count)
+                  End Sub, "No")
+    End Sub
+
+    ' The printer is switched off while the update is confirmed: the send goes nowhere, the cold reset finds no printer.
+    <Fact>
+    Public Sub PrinterGoneAfterTheFirmwareSendIsSaidAndTheButtonsComeBack()
+        UseProgram("002_SyvoRia")
+        InWindow(Of SyvoRia.Form1)(Sub(f)
+                      Answer("OK")
+                      Upon("Do you want to download the fw version", "Power=0")
+                      f.BtnFwUpdate.PerformClick()
+                      Assert.True(Said("Download FW failed. Try to manually update fw after Power OFF/ON the printer"))
+                      Assert.True(f.BtnFwUpdate.Enabled And f.BtnWriteSettings.Enabled)
+                  End Sub, "No")
+    End Sub
+
+    ' The USB link drops before the update: the firmware does not go out, and nothing is read back as loaded.
+    <Fact>
+    Public Sub FirmwareThatDoesNotGoOutIsNotTakenAsLoaded()
+        UseProgram("002_SyvoRia")
+        InWindow(Of SyvoRia.Form1)(Sub(f)
+                      TalroVo.DCProutine.usb_close(CInt(Field(f, "DCPHandle")))
+                      Answer("OK")
+                      f.BtnFwUpdate.PerformClick()
+                      Assert.Equal("Fw loaded 1.00.05", f.LblFwInstalled.Text)
+                      Assert.True(f.BtnFwUpdate.Enabled)
                   End Sub, "No")
     End Sub
 

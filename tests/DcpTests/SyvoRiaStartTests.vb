@@ -40,6 +40,17 @@ Public Class SyvoRiaStartTests
         Start(Sub(f) Assert.True(Said("The file MCPSpol12.bin is not a valid font file")))
     End Sub
 
+    ' Started from another folder: the settings and the font are still taken from the program's folder, and the font goes out whole.
+    <Fact>
+    Public Sub StartFromAnotherFolderReadsTheProgramsFiles()
+        UseProgram("002_SyvoRia")
+        IO.Directory.SetCurrentDirectory(IO.Path.GetTempPath())
+        Start(Sub(f)
+                  Assert.Equal("Fw_1.00.06.bin", Field(f, "FwFile"))
+                  Assert.True(CBool(f.GetType().GetMethod("SendFont", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {New OpenFileDialog With {.FileName = IO.Path.Combine(Application.StartupPath, "MCPSpol12.bin")}})))
+              End Sub)
+    End Sub
+
     <Fact>
     Public Sub MissingSettingsFileIsSaidAndTheWindowStillOpens()
         UseProgram("002_SyvoRia")

@@ -181,7 +181,7 @@ Partial Public Class Form1
                         openFileDialog1.FileName = OffsetFile & ".k"
                     End If
                     ' FileMode.Open requires the file to exist already.
-                    Dim fs As New FileStream(openFileDialog1.FileName, FileMode.Open)
+                    Dim fs As New FileStream(openFileDialog1.FileName, FileMode.Open, FileAccess.Read)
                     Dim br As New BinaryReader(fs)
                     Dim Filebuff As Byte() = br.ReadBytes(fs.Length)
 
@@ -625,7 +625,8 @@ Partial Public Class Form1
         ' costs one reading instead of six.
         If CurrentPwmSpeed < Speed Then Return 0
 
-        Step1 = CInt((EndPwm - StartPwm) / 5)
+        ' At least 1, so a range of one or two still moves the probe on to EndPwm.
+        Step1 = Math.Max(1, CInt((EndPwm - StartPwm) / 5))
 
         Dim i As Integer = StartPwm
         CurrentPwmSpeed = 0

@@ -217,7 +217,7 @@ Partial Public Class Form1
                 Else
                     ' Every level passed, so the fixed default set is prepared instead of searched
                     ' values.
-                    pSSF = "pSSF 130 " & "1099 1099 80 66 109"
+                    pSSF = "pSSF 130 " & "1099 1099 80 66 92"
 
                 End If
             End If

@@ -60,9 +60,13 @@ Partial Public Class Form1
                         Exit Sub
                     End If
                     ' EndConnect throws a SocketException when the connect completed with an
-                    ' error, such as a refused port; the Catch below shows its message.
+                    ' error, such as a refused port; the Catch below shows its message and
+                    ' closes the socket.
                     client.EndConnect(result)
                     networkStream = client.GetStream()
+                    ' A printer that takes the connection but does not answer ends the Read
+                    ' after 2 s with an IOException, shown by the Catch below.
+                    client.ReceiveTimeout = 2000
                     networkStream.Write(sendBytes, 0, sendBytes.Length)
                     networkStream.Flush()
                     Lecture = networkStream.Read(readBytes, 0, readBytes.Length)
@@ -72,7 +76,8 @@ Partial Public Class Form1
                     ' Keeps the text after the first space up to, but not including, the last byte
                     ' read, then takes its last space-separated word. With Lecture = 20 and the
                     ' first space at 5, Substring(6, 13) covers bytes 6 to 18. An empty last word
-                    ' counts as a failed check.
+                    ' counts as a failed check. A closed connection or a reply without a space
+                    ' gives a negative length, and the Catch below shows the failure.
                     Reponse = Split(Reponse.Substring(Reponse.IndexOf(" ") + 1, Lecture - 2 - Reponse.IndexOf(" ")), " ").Last()
 
                     networkStream.Close()
@@ -84,7 +89,8 @@ Partial Public Class Form1
                     End If
 
 
-                Catch ex As Sockets.SocketException
+                Catch ex As Exception
+                    client.Close()
                     MessageBox.Show(ex.Message)
                 End Try
                 BtnCheckEth.Enabled = True

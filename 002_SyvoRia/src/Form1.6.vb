@@ -60,6 +60,9 @@ Partial Public Class Form1
                     Else
                         digit += 1
                     End If
+                Else
+                    MsgBox(DCPErrorCode(CommandReply.Substring(ReplyLenght - 3, 1) + CommandReply.Substring(ReplyLenght - 2, 1)))
+                    Return False
                 End If
             Else
                 MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -70,7 +73,8 @@ Partial Public Class Form1
         'dopo il loop inseriamo qui la lettura del PWM letto con la command pGST
         Get_pGST_value()
         ' This returns True even when the loop ended on the PWM cap rather than on the reading, so
-        ' callers must judge the result against MinThSensValue themselves.
+        ' callers must judge the result against MinThSensValue themselves. A send that fails or
+        ' that the printer refuses returns False.
         Return True
     End Function
     ''' <summary>
@@ -134,6 +138,9 @@ Partial Public Class Form1
                     ElseIf NewThSensValue > MinValue Then
                         digit += 1
                     End If
+                Else
+                    MsgBox(DCPErrorCode(CommandReply.Substring(ReplyLenght - 3, 1) + CommandReply.Substring(ReplyLenght - 2, 1)))
+                    Return False
                 End If
             Else
                 MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")

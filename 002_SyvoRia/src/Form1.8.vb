@@ -225,7 +225,7 @@ Partial Public Class Form1
                     Exit Sub
                 ' Firmware above 1.00.01 accepts this wider set of ribbon codes. Older firmware,
                 ' below, accepts only the three five-panel codes.
-                Case "000031", "000032", "000237", "000033", "000257", "000233", "000234", "000166", "000235", "000239", "20305301", "20307301", "20319301", "20306383", "20306381", "20307302", "21307301"
+                Case "000031", "000032", "000237", "000238", "000033", "000257", "000233", "000234", "000166", "000235", "000239", "20305301", "20307301", "20319301", "20306383", "20306381", "20307302", "21307301"
 
                 Case Else
                     Select Case Vers1.Type
@@ -308,9 +308,9 @@ Partial Public Class Form1
             LblPwmBlueLed.Text = pGST.PWMBlue
 
             LblSenYellowLed.Text = pAS2.YY
-            ' The blue LED reading shown here is the black-panel value BB, the same value as
-            ' LblBK.
-            LblSenBlueLed.Text = pAS2.BB
+            ' The blue LED reading shown here is the blue sensor on the cyan panel, as the yellow
+            ' one is the yellow sensor on the yellow panel.
+            LblSenBlueLed.Text = pAS2.BC
             ' Set green before the checks; the final colour is chosen after all panel checks.
             BtnAutoCalibPanelSensor.BackColor = Color.LightGreen
             LblYY.Text = pAS2.YY
@@ -344,26 +344,31 @@ Partial Public Class Form1
             ' example, YY = 82 passes and YY = 83 fails.
             If pAS2.YY >= 83 Then
                 LblYY.BackColor = Color.Red
+                Error_found = True
             Else
                 TextLogFiles = "Yellow panel,Yellow sensor: " + pAS2.YY.ToString + " Passed"
             End If
             If pAS2.BY <= 173 Then
                 LblBY.BackColor = Color.Red
+                Error_found = True
             Else
                 TextLogFiles = "Yellow panel,Blue sensor: " + pAS2.BY.ToString + " Passed"
             End If
             If pAS2.YM <= 173 Then
                 LblYM.BackColor = Color.Red
+                Error_found = True
             Else
                 TextLogFiles = "Majenta panel,Yellow sensor: " + pAS2.YM.ToString + " Passed"
             End If
             If pAS2.BM <= 173 Then
                 LblBM.BackColor = Color.Red
+                Error_found = True
             Else
                 TextLogFiles = "Majenta panel,Blue sensor: " + pAS2.BM.ToString + " Passed"
             End If
             If pAS2.YC <= 173 Then
                 LblYC.BackColor = Color.Red
+                Error_found = True
             Else
                 TextLogFiles = "Cyan panel,Yellow sensor: " + pAS2.YC.ToString + " Passed"
             End If
@@ -397,8 +402,7 @@ Partial Public Class Form1
             Else
                 TextLogFiles = "Overlay panel,Blue sensor: " + pAS2.BO.ToString + " Passed"
             End If
-            ' Only checks that set Error_found decide the button colour; a label turned red by the
-            ' other checks leaves the button green.
+            ' Any label turned red by the checks above turns the button red.
             If Error_found = True Then
                 BtnAutoCalibPanelSensor.BackColor = Color.Red
             Else

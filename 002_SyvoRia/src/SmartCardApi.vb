@@ -85,7 +85,8 @@ Public Class SmartCardApi
         Dim dwState As Integer
         Dim dwProtocol As Integer
         Dim ATRLen As Integer
-        ATRLen = 256
+        ' The reader name's buffer holds RrdName's characters.
+        ATRLen = RrdName.Length
         ' The caller must allocate ATR, since its length is passed as the buffer size.
         SCStatus = SCardStatus(hCard, RrdName, ATRLen, dwState, dwProtocol, ATR, ATR.Count())
     End Function
@@ -96,7 +97,7 @@ Public Class SmartCardApi
         Dim dwProtocol As Integer
         Dim ATRBytesLen As Integer
         Dim ReaderLen As Integer
-        ReaderLen = 256
+        ReaderLen = RrdName.Length
         SCardStatus(hCard, RrdName, ReaderLen, dwState, dwProtocol, ATR, ATRBytesLen)
         ' Returns the ATR length reported by SCardStatus, not its result code.
         SCATRCount = ATRBytesLen

@@ -16,15 +16,18 @@ Public Class SyvoRiaSensorTests
         Next
     End Sub
 
-    <Fact>
-    Public Sub SenAllCalibratesTheMc310SensorsAndNext2MovesOn()
+    ' The tabs are locked: Next moves on with or without the smart module.
+    <Theory>
+    <InlineData("Smart=1")>
+    <InlineData("Smart=0")>
+    Public Sub SenAllCalibratesTheMc310SensorsAndNext2MovesOn(smart As String)
         OnUi(Sub()
-                 Using f = Started("BackCard=1")
+                 Using f = Started("BackCard=1", smart)
                      f.TabControlDCP.SelectedTab = f.TabPage2
                      Assert.Equal("37", f.TxtSSTrack1.Text)
-                     Upon("into manual feeder", "BackCard=1", "ManualFeederCard=1")
-                     Upon("OPEN Ribbon", "BackCard=1", "ManualFeederCard=1", "Cover=open")
-                     Upon("CLOSE Ribbon", "BackCard=1", "ManualFeederCard=1")
+                     Upon("into manual feeder", "BackCard=1", "ManualFeederCard=1", smart)
+                     Upon("OPEN Ribbon", "BackCard=1", "ManualFeederCard=1", "Cover=open", smart)
+                     Upon("CLOSE Ribbon", "BackCard=1", "ManualFeederCard=1", smart)
                      f.BtnSenAll.PerformClick()
                      Assert.Empty(Pending())
                      AllColoured(Color.LightGreen, f.PanelSen.Controls.OfType(Of Button)().ToArray())
@@ -57,6 +60,38 @@ Public Class SyvoRiaSensorTests
                      f.BtnNext2.PerformClick()
                      Assert.True(Said("Please run another time calibration in red"))
                      Assert.Same(f.TabPage2, f.TabControlDCP.SelectedTab)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    ' A printer in an error state refuses the sensor's PWM: the calibration ends with the printer's error.
+    <Fact>
+    Public Sub RefusedSensorPwmEndsTheCalibration()
+        OnUi(Sub()
+                 Using f = Started()
+                     f.TabControlDCP.SelectedTab = f.TabPage2
+                     Scene("Refuse=10 pSST")
+                     Answer()
+                     f.BtnCalibSenSynchro.PerformClick()
+                     f.BtnCalibSensMag.PerformClick()
+                     Assert.Equal({"Sensor Error", "Sensor Error"}, Messages)
+                     Assert.True(f.BtnCalibSenSynchro.Enabled And f.BtnCalibSensMag.Enabled)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CoverLeftOpenAtTheRibbonFlagCheckIsRed()
+        OnUi(Sub()
+                 Using f = Started()
+                     f.TabControlDCP.SelectedTab = f.TabPage2
+                     Upon("INSERT a ribbon WITH tag", "Cover=open")
+                     f.BtnCheckSenRibbonFlag.PerformClick()
+                     Assert.True(Said("Cover NOT closed"))
+                     Assert.False(Said("Printhead cooling fan is on?"))
+                     Assert.Equal(Color.Red, f.BtnSenRibbonFlag.BackColor)
                      f.Close()
                  End Using
              End Sub)
@@ -206,6 +241,34 @@ Public Class SyvoRiaSensorTests
                      Assert.Equal(1, CInt(Field(f, "TabSelected"))) ' moved on (the LED tab is the last one here, so the shown tab stays)
                      Dim record = CType(Field(f, "MyDcpDbStruct"), SyvoRia.DcpDBStruct)
                      Assert.Equal({50, 180, 250, 50}, {record.SensLedGiallo, record.PwmLedGiallo, record.CheckYB, record.CheckOB})
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    ' A ribbon without its Y, M and C panels: the panels read wrong, and so does the auto calibration.
+    <Fact>
+    Public Sub PanelsReadingOutOfTheirBandFailTheAutoCalibration()
+        OnUi(Sub()
+                 Using f = Started("Ribbon=KO")
+                     f.TabControlDCP.SelectedTab = f.TabPage4
+                     f.BtnAutoCalibPanelSensor.PerformClick()
+                     AllColoured(Color.Red, f.LblBY, f.LblYM, f.LblBM, f.LblYC)
+                     AllColoured(Color.LightGreen, f.LblYY, f.LblBC, f.LblYK, f.LblBK, f.LblYO, f.LblBO)
+                     Assert.Equal(Color.Red, f.BtnAutoCalibPanelSensor.BackColor)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub YmckokRibbonIsTakenOnTheType2Printer()
+        OnUi(Sub()
+                 Using f = Started("Type=2", "RibbonTag=000238")
+                     f.TabControlDCP.SelectedTab = f.TabPage4
+                     f.BtnAutoCalibPanelSensor.PerformClick()
+                     Assert.False(Said("WRONG RIBBON"))
+                     Assert.Equal(Color.LightGreen, f.BtnAutoCalibPanelSensor.BackColor)
                      f.Close()
                  End Using
              End Sub)

@@ -225,7 +225,7 @@ Partial Public Class Form1
     Dim EnableDSbrowse As Boolean = False
 
     Dim ByPassATR As Boolean = False
-    Friend iCardContext As Integer = 0
+    Friend iCardContext As IntPtr = 0
 
     Dim DongleHID As Integer = 0
     Dim DongleUID As Integer = 0

@@ -144,7 +144,7 @@ Module DCProutine
     ''' mode: 0 contact, 1 contactless (pSPSC 1 mode). atr gets the last ATR in hex.
     ''' </summary>
     Public Function TestSmartModule(ByVal handle As Integer, ByVal readerName As String, ByVal wait_ms As Integer, ByVal insertions As Integer, ByRef atr As String, ByVal mode As Integer, ByVal byPassATR As Boolean) As Boolean
-        Dim context As Integer
+        Dim context As IntPtr
         Dim firstAtr As String = Nothing
         Dim i, idx, atrLen As Integer
         Dim passed As Boolean = True

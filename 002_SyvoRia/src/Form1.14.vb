@@ -5,7 +5,7 @@ Partial Public Class Form1
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
         Dim readername As String = New String(Chr(0), 1)
         Dim status As Long
-        Dim context_estab As Integer
+        Dim context_estab As IntPtr
         Dim readerstate As Long
         Dim selected_reader As String
         Dim CMD(63) As Byte
@@ -52,7 +52,7 @@ Partial Public Class Form1
         Dim rdrname As String
         Dim l As Long
         Dim rlen As Integer
-        Dim context_estab As Integer
+        Dim context_estab As IntPtr
         Dim readerstate As Long
         Dim ConnectState As Long
         Dim byteAtrCount As Integer

@@ -172,7 +172,7 @@ Partial Public Class Form1
     Private ByPassMagRead As Boolean = False
     Private EnableDSbrowse As Boolean
     Private ByPassATR As Boolean
-    Friend iCardContext As Integer
+    Friend iCardContext As IntPtr
     Private DongleHID As Integer
     Private DongleUID As Integer
     Private DongleSeedCode As Integer

@@ -56,13 +56,13 @@ Public Class SmartCardApi
     ''' Returns the WinSCard result code. Only SCARD_SUCCESS (0) means a context handle was written
     ''' to iCardContext.
     ''' </summary>
-    Friend Shared Function SCEstablishContext(ByRef iCardContext As Integer) As Integer
+    Friend Shared Function SCEstablishContext(ByRef iCardContext As IntPtr) As Integer
         ' Establish a context to the smart card service
         ' need SCARD_SCOPE_SYSTEM=2
         SCEstablishContext = SCardEstablishContext(SCARD_SCOPE_SYSTEM, 0, 0, iCardContext)
     End Function
 
-    Friend Shared Function SCListReaders(ByRef iCardContext As Integer, ByRef sReaderList As String) As Integer
+    Friend Shared Function SCListReaders(ByRef iCardContext As IntPtr, ByRef sReaderList As String) As Integer
         ' Get Smart Card READER List
         Dim mzGroup As String = New String("" & Chr(0))
         ' The reader names are written into sReaderList, so the caller has to pre-fill it to the
@@ -71,7 +71,7 @@ Public Class SmartCardApi
         SCListReaders = SCardListReaders(iCardContext, mzGroup, sReaderList, returnbufferlen)
     End Function
 
-    Friend Shared Function SCconnect(ByRef iCardContext As Integer, ByVal RrdName As String) As Integer
+    Friend Shared Function SCconnect(ByRef iCardContext As IntPtr, ByVal RrdName As String) As Integer
         ' Establish a connection to a card in a given reader in the list of readers
         Dim ActProtocol As Integer
         ' SCARD_PROTOCOL_T0orT1 = 3

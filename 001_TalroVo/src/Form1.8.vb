@@ -21,7 +21,7 @@ Partial Public Class Form1
             LblPwmYellowLed.Text = pGST.PWMYellow
             LblPwmBlueLed.Text = pGST.PWMBlue
             LblSenYellowLed.Text = pAS2.YY
-            LblSenBlueLed.Text = pAS2.BB
+            LblSenBlueLed.Text = pAS2.BC
             BtnAutoCalibPanelSensor.BackColor = Color.LightGreen
             LblYY.Text = pAS2.YY
             LblYM.Text = pAS2.YM

@@ -326,6 +326,9 @@ Partial Public Class Form1
                             End If
                         End If
                     End If
+                Else
+                    MsgBox(DCPErrorCode(Convert.ToByte(DCPReply.Substring(LenDCPReply - 3, 2))))
+                    Return False
                 End If
             Else
                 MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -335,8 +338,8 @@ Partial Public Class Form1
         ' Reads back the drive levels the printer holds, so callers can show the final PWM next to
         ' the reading.
         Get_pGST_value()
-        ' Returns False only when a send fails. Reaching MaxPWMValue without hitting the target
-        ' still returns True.
+        ' Returns False only when a send fails or the printer refuses a step. Reaching MaxPWMValue
+        ' without hitting the target still returns True.
         Return True
     End Function
 
@@ -390,6 +393,9 @@ Partial Public Class Form1
                             End If
                         End If
                     End If
+                Else
+                    MsgBox(DCPErrorCode(Convert.ToByte(DCPReply.Substring(LenDCPReply - 3, 2))))
+                    Return False
                 End If
             Else
                 MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")

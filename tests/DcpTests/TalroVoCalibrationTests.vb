@@ -49,6 +49,32 @@ Public Class TalroVoCalibrationTests
     End Sub
 
     <Fact>
+    Public Sub ARefusedSensorStepIsSaidAndEndsTheCalibration()
+        UseProgram("001_TalroVo")
+        Scene("Refuse=10 pSST")
+        InWindow(Of TalroVo.Form1)(Sub(f)
+            f.TabControlDCP.SelectedTab = f.TabPage2
+            f.BtnCalibSenSynchro.PerformClick()
+            Assert.True(Said("Sensor Error"))
+            Assert.NotEqual(Color.LightGreen, f.BtnSenSynchro.BackColor)
+            Assert.True(f.BtnCalibSenSynchro.Enabled)
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ARefusedOutbinStepIsSaidAndEndsTheCalibration()
+        UseProgram("001_TalroVo")
+        Scene("Refuse=10 pSST")
+        InWindow(Of TalroVo.Form1)(Sub(f)
+            f.TabControlDCP.SelectedTab = f.TabPage2
+            f.BtnCalibSenOutbin.PerformClick()
+            Assert.True(Said("Sensor Error"))
+            Assert.NotEqual(Color.LightGreen, f.BtnSenOutbin.BackColor)
+            Assert.True(f.BtnCalibSenOutbin.Enabled)
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub WithoutManualFeederMagneticAndSmartModuleTheirStepsAndTabAreSkipped()
         UseProgram("001_TalroVo")
         Scene("ManualFeeder=0", "Magnetic=0", "Smart=0")

@@ -164,6 +164,7 @@ Partial Public Class Form1
         If (ReturnVal = True) Then
             If (pGS3.Cover = 0) Then
                 MsgBox("Cover NOT closed, CLOSE Ribbon-Printhead Cover and RETRY")
+                BtnSenRibbonFlag.BackColor = Color.Red
             Else
                 ReturnVal = SendCommand(DCPHandle, "pGTF", ReadBuff, Errore, Tmp, 2000)
                 If (ReturnVal = True) Then
@@ -189,10 +190,11 @@ Partial Public Class Form1
 
                 Else
                     MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
+                    BtnSenRibbonFlag.BackColor = Color.Red
                 End If
             End If
-            ' The button colour carries the result between steps. Any colour but Red, including
-            ' the starting DarkSlateGray, lets the next step run.
+            ' The button colour carries the result between steps. Any colour but Red lets the next
+            ' step run; a cover left open or a tag not read is Red.
             If (BtnSenRibbonFlag.BackColor <> Color.Red) Then
                 ' The reading for 150 must be at least 1.4 times the reading for 100. For example,
                 ' if the 100 reading is 50, the 150 reading must be 70 or more.

@@ -96,6 +96,19 @@ Public Class TalroVoCalibrationTests
     End Sub
 
     <Fact>
+    Public Sub RibbonFlagCheckWithTheCoverOpenIsRed()
+        UseProgram("001_TalroVo")
+        Scene("Cover=open")
+        InWindow(Of TalroVo.Form1)(Sub(f)
+            f.TabControlDCP.SelectedTab = f.TabPage2
+            f.BtnCheckSenRibbonFlag.PerformClick()
+            Assert.True(Said("Cover NOT closed"))
+            Assert.False(Said("Printhead cooling fan is on?"))
+            Assert.Equal(Color.Red, f.BtnSenRibbonFlag.BackColor)
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub StartSentinelsAreReadTypedAndWritten()
         UseProgram("001_TalroVo")
         InWindow(Of TalroVo.Form1)(Sub(f)

@@ -418,14 +418,14 @@ Partial Public Class Form1
         MyDcpDbStruct.SerialNumber = CommandTextString
         CommandTextString = "pSSNISO " & CommandTextString
         ' A command counts only if the call succeeds and the reply's last byte is 6 (ACK).
-        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) And bufresp(ReadBfl - 1) = 6)
+        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = 6)
 
         MyDcpDbStruct.PrintHeadSn = TxtHeadSn.Text
         CommandTextString = "pSHKN " & TxtHeadSn.Text
-        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) And bufresp(ReadBfl - 1) = 6)
+        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = 6)
 
         CommandTextString = "pSOC 17 10 39 " & PeelOffset.ToString()
-        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) And bufresp(ReadBfl - 1) = 6)
+        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = 6)
 
         CommandTextString = "pSFOO 0"
         ' This command's result uses only the call's return value; the reply's last byte is not
@@ -433,7 +433,7 @@ Partial Public Class Form1
         WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000))
 
         CommandTextString = "pSPUSB 1"
-        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) And bufresp(ReadBfl - 1) = 6)
+        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = 6)
 
         If Not WriteOk Then
             MsgBox("An error occurs during parameter writing." & vbLf & vbCr & "Please retry pressing another time Write Settings button")

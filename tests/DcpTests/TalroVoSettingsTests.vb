@@ -76,6 +76,21 @@ Public Class TalroVoSettingsTests
     End Sub
 
     <Fact>
+    Public Sub WriteSettingsWithThePrinterOffSaysTheWriteFailed()
+        UseProgram("001_TalroVo")
+        InWindow(Of TalroVo.Form1)(Sub(f)
+            Type(f.TxtSn, "42")
+            f.TxtHeadSn.Text = "123456789012"
+            f.RBtnMoca.Checked = True
+            Scene("Power=0")
+            f.BtnWriteSettings.PerformClick()
+            Assert.True(Said("An error occurs during parameter writing"))
+            Assert.True(f.BtnWriteSettings.Enabled)
+            Assert.False(f.BtnNext1.Enabled)
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub WriteSettingsForEspressoChecksTheLanThenStopsAtThePendrive()
         UseProgram("001_TalroVo")
         InWindow(Of TalroVo.Form1)(Sub(f)

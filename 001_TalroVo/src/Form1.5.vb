@@ -589,6 +589,10 @@ Partial Public Class Form1
                     Catch ex As System.Net.Sockets.SocketException
 
                         MessageBox.Show(ex.Message)
+                        BtnWriteSettings.Enabled = True
+                        Cursor.Current = Cursors.Default
+
+                        Exit Sub
 
                     End Try
 

@@ -108,6 +108,23 @@ Public Class TalroVoSettingsTests
     End Sub
 
     <Fact>
+    Public Sub WriteSettingsForEspressoStopsWhenTheLanConnectFails()
+        UseProgram("001_TalroVo")
+        Scene("IP=127.0.0.2") ' nothing listens there: the connect is refused
+        InWindow(Of TalroVo.Form1)(Sub(f)
+            Type(f.TxtSn, "4567")
+            f.TxtHeadSn.Text = "123456789012"
+            f.RBtnEspresso.Checked = True
+            f.BtnWriteSettings.PerformClick()
+            Assert.Equal("DHCP-127.0.0.2", f.CmbEspressoTCPIP.Text)
+            Assert.True(Said("refused"))
+            Assert.False(Said("pendrive is unplugged"))
+            Assert.False(f.BtnNext1.Enabled)
+            Assert.True(f.BtnWriteSettings.Enabled)
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub WriteSettingsNeedsSevenDigitSerialsAndAPrinterType()
         UseProgram("001_TalroVo")
         InWindow(Of TalroVo.Form1)(Sub(f)

@@ -306,9 +306,9 @@ Partial Public Class Form1
         BtnSetProjectCode.Enabled = False
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         Dim RxBytes As String = New String(Chr(32), 64), RxLen As Integer, EndPos As Integer
-        ' A code at full length is sent as typed, a shorter numeric code goes to the padding
-        ' branch below, and anything else is refused.
-        If TxtProjectCode.TextLength = TxtProjectCode.MaxLength And IsNumeric(TxtProjectCode.Text) Then
+        ' A code at full length is sent as typed, a shorter whole-number code goes to the padding
+        ' branch below, and anything else (a decimal point too) is refused.
+        If TxtProjectCode.TextLength = TxtProjectCode.MaxLength And Integer.TryParse(TxtProjectCode.Text, Nothing) Then
             If DCPHandle > 0 Then
                 If DCProutine.usb_close(DCPHandle) Then DCPHandle = DCProutine.usb_open()
             Else
@@ -333,7 +333,7 @@ Partial Public Class Form1
             If Not DCProutine.SendCommand(DCPHandle, "pSMCode " & TxtProjectCode.Text, RxBytes, EndPos, RxLen) Then
                 MsgBox("Project code is not correctly writed. Please restart the printer and retry", MsgBoxStyle.OkOnly)
             End If
-        ElseIf TxtProjectCode.TextLength < TxtProjectCode.MaxLength And IsNumeric(TxtProjectCode.Text) Then
+        ElseIf TxtProjectCode.TextLength < TxtProjectCode.MaxLength And Integer.TryParse(TxtProjectCode.Text, Nothing) Then
             Dim StrToSend As String = TxtProjectCode.Text
             ' Left-pads with zeros up to MaxLength, so with MaxLength 8 the input "1234" is sent
             ' as "00001234".

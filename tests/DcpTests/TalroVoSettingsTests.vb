@@ -233,6 +233,18 @@ Public Class TalroVoSettingsTests
     End Sub
 
     <Fact>
+    Public Sub ProjectCodeWithADecimalPointIsRefused()
+        UseProgram("001_TalroVo")
+        InWindow(Of TalroVo.Form1)(Sub(f)
+            f.TxtProjectCode.Text = "12.5"
+            f.BtnSetProjectCode.PerformClick()
+            Assert.True(Said("Wrong Project Code"))
+            Assert.Equal("MCode:00000000", Ask("pGMCode"))
+            Assert.True(f.BtnSetProjectCode.Enabled)
+        End Sub, "Yes")
+    End Sub
+
+    <Fact>
     Public Sub CommandBoxSendsTheCommandAndShowsTheReply()
         UseProgram("001_TalroVo")
         InWindow(Of TalroVo.Form1)(Sub(f)

@@ -16,7 +16,7 @@ Partial Public Class Form1
     Dim idx As Integer
     Dim res As Integer
     Dim cks As Byte
-    Dim sender As New FileStream(fd.FileName, FileMode.Open)
+    Dim sender As New FileStream(fd.FileName, FileMode.Open, FileAccess.Read)
     Dim reader As New BinaryReader(sender)
     Dim siz As Integer = sender.Length
     ' The whole file is read into memory at once.

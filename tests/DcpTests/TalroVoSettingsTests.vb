@@ -40,6 +40,19 @@ Public Class TalroVoSettingsTests
     End Sub
 
     <Fact>
+    Public Sub FwUpdateSendsAFileThatMayOnlyBeRead()
+        UseProgram("001_TalroVo")
+        ' held open by another reader that lets others read it, not write it
+        Using held As New IO.FileStream(IO.Path.Combine(Application.StartupPath, "Fw_1.00.06.bin"), IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+            InWindow(Of TalroVo.Form1)(Sub(f)
+                Choose("Fw_1.00.06.bin")
+                f.BtnFwUpdate.PerformClick()
+                Assert.Equal("FW loaded 1.00.06", f.LblFwInstalled.Text)
+            End Sub)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FwUpdateSaysAMissingFileAndRefusesAFileWithoutHeader()
         UseProgram("001_TalroVo")
         Dim elsewhere As String = IO.Path.Combine(IO.Path.GetTempPath(), "Fw_9.99.99.bin")

@@ -215,7 +215,7 @@ Partial Public Class Form1
             ' when OffsetFile is not a full path.
             ofd.FileName = OffsetFile
 
-            fs = New FileStream(ofd.FileName, FileMode.Open)
+            fs = New FileStream(ofd.FileName, FileMode.Open, FileAccess.Read)
             br2 = New BinaryReader(fs)
             ' The whole file is read into one buffer and sent in a single transfer.
             byFile2 = br2.ReadBytes(fs.Length)

@@ -115,7 +115,7 @@ Partial Public Class Form1
                     ' The dialog is never shown; only its FileName is used. A relative name
                     ' resolves against the process current directory, not against
                     ' InitialDirectory.
-                    Dim fs As New System.IO.FileStream(FileOpenDialog.FileName, IO.FileMode.Open)
+                    Dim fs As New System.IO.FileStream(FileOpenDialog.FileName, IO.FileMode.Open, IO.FileAccess.Read)
                     Dim br As New BinaryReader(fs)
                     Dim FileContentBytes() As Byte = br.ReadBytes(fs.Length)
                     ' A return of 0 from SendFileToUsb means the upload failed. The offsets

@@ -241,6 +241,22 @@ Public Class TalroVoCalibrationTests
     End Sub
 
     <Fact>
+    Public Sub OffsetFilesThatMayOnlyBeReadAreSent()
+        UseProgram("001_TalroVo")
+        Dim prn As String = IO.Path.Combine(Application.StartupPath, "Offset.prn")
+        ' held open by another reader that lets others read them, not write them
+        Using held As New IO.FileStream(prn, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read), heldK As New IO.FileStream(prn & ".k", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+            InWindow(Of TalroVo.Form1)(Sub(f)
+                f.TabControlDCP.SelectedTab = f.TabPage6
+                Press(f.BtnSaveOffset)
+                Press(f.BtnSendFileToPrint1)
+                Assert.True(f.BtnPrint1.Enabled)
+                Assert.Empty(Messages)
+            End Sub)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PrintWithAnEmptyFeederFailsUntilThePathIsCleaned()
         UseProgram("001_TalroVo")
         Scene("FeederCards=0")

@@ -236,11 +236,13 @@ Partial Public Class Form1
                                     If ChkFwResetCold.Checked Then 'Reset cold the printer
                                         SendCommand(DCPHandle, "RCold", ResultData, ino, ResultCodeLen, 2000)
                                         ' After RCold, an ino of 0 is taken as a failed download.
-                                        ' The handle is closed and the tab is left without
-                                        ' enabling the settings button.
+                                        ' The handle is closed and cleared, so later tabs open it
+                                        ' again, and the tab is left without enabling the settings
+                                        ' button.
                                         If ino = 0 Then
                                             MsgBox("Download FW failed. Try to manually update fw after Power OFF/ON the printer")
-                                            If DCPHandle > 1 Then usb_close(DCPHandle)
+                                            If DCPHandle > 0 Then usb_close(DCPHandle)
+                                            DCPHandle = 0
                                             Cursor.Current = Cursors.Default
                                             Exit Sub
                                         Else

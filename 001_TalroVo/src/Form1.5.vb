@@ -321,9 +321,10 @@ Partial Public Class Form1
 
                         If DCPErr = 0 Then
                             MsgBox("Download FW failed. Try to manually update fw after Power OFF/ON the printer")
-                            If DCPHandle > 1 Then
+                            If DCPHandle > 0 Then
                                 DCProutine.usb_close(DCPHandle)
                             End If
+                            DCPHandle = 0
                             Cursor.Current = Cursors.Default
                             BtnFwUpdate.Enabled = True
                             BtnWriteSettings.Enabled = True

@@ -432,8 +432,9 @@ Partial Public Class Form1
         End If
         If e.KeyChar <> ChrW(Keys.Back) Then
             ' Rejects non-digits, a full box, or a result above 255, which keeps each start
-            ' sentinel in byte range. For example, "25" followed by '6' gives 256 and is blocked.
-            If IsNumeric(e.KeyChar) = False OrElse TxtSSTrack1.TextLength = TxtSSTrack1.MaxLength OrElse Convert.ToInt32(TxtSSTrack1.Text & e.KeyChar) > 255 Then
+            ' sentinel in byte range. The digit is judged where the caret puts it: "25" followed
+            ' by '6' gives 256, and '3' typed before "25" gives 325; both are blocked.
+            If IsNumeric(e.KeyChar) = False OrElse TxtSSTrack1.TextLength = TxtSSTrack1.MaxLength OrElse Convert.ToInt32(TxtSSTrack1.Text.Insert(TxtSSTrack1.SelectionStart, e.KeyChar)) > 255 Then
                 e.Handled = True
             End If
         End If
@@ -445,7 +446,7 @@ Partial Public Class Form1
             TxtSSTrack2.DeselectAll()
         End If
         If e.KeyChar <> ChrW(Keys.Back) Then
-            If IsNumeric(e.KeyChar) = False OrElse TxtSSTrack2.TextLength = TxtSSTrack2.MaxLength OrElse Convert.ToInt32(TxtSSTrack2.Text & e.KeyChar) > 255 Then
+            If IsNumeric(e.KeyChar) = False OrElse TxtSSTrack2.TextLength = TxtSSTrack2.MaxLength OrElse Convert.ToInt32(TxtSSTrack2.Text.Insert(TxtSSTrack2.SelectionStart, e.KeyChar)) > 255 Then
                 e.Handled = True
             End If
         End If
@@ -457,7 +458,7 @@ Partial Public Class Form1
             TxtSSTrack3.DeselectAll()
         End If
         If e.KeyChar <> ChrW(Keys.Back) Then
-            If IsNumeric(e.KeyChar) = False OrElse TxtSSTrack3.TextLength = TxtSSTrack3.MaxLength OrElse Convert.ToInt32(TxtSSTrack3.Text & e.KeyChar) > 255 Then
+            If IsNumeric(e.KeyChar) = False OrElse TxtSSTrack3.TextLength = TxtSSTrack3.MaxLength OrElse Convert.ToInt32(TxtSSTrack3.Text.Insert(TxtSSTrack3.SelectionStart, e.KeyChar)) > 255 Then
                 e.Handled = True
             End If
         End If

@@ -190,11 +190,10 @@ Partial Public Class Form1
                         BtnWriteSettings.Enabled = True
                         Exit Sub
                     End If
-                    ' The requested version is the label text from its first "1" to the end. For
-                    ' "Requested FW 1.05", InStr gives 14 and Right takes 17-14+1 = 4 characters,
-                    ' "1.05". An update runs only when that text is not found in the installed
-                    ' label.
-                    If InStr(LblFwInstalled.Text, Microsoft.VisualBasic.Right(LblRequestedFW.Text, LblRequestedFW.Text.Length - InStr(LblRequestedFW.Text, "1") + 1)) = 0 Then
+                    ' The requested version is the label text after its last space. For
+                    ' "Requested FW 2.05", InStrRev gives 13 and Mid takes from 14, "2.05". An
+                    ' update runs only when that text is not found in the installed label.
+                    If InStr(LblFwInstalled.Text, Mid(LblRequestedFW.Text, InStrRev(LblRequestedFW.Text, " ") + 1)) = 0 Then
                         If ChkFwAutoUpdate.Checked Then
                             If File.Exists(Application.StartupPath + "\" + FwFile) Then
                                 Dim OpenFile1 As New OpenFileDialog

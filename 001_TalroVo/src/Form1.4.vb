@@ -95,11 +95,12 @@ Partial Public Class Form1
         Dim MyXmlReader As XmlReader
         Dim tmp As String
         ' Load stops maticaman.exe and FormClosing starts it again. /F forces the stop and /T
-        ' includes child processes. Process.Start does not wait, so TASKKILL may still be running
-        ' when usb_open is called.
+        ' includes child processes. TASKKILL is waited for, so the device is free when usb_open
+        ' is called.
         Dim ProcessInfo As New ProcessStartInfo("TASKKILL", "/F /IM maticaman.exe /T")
         ProcessInfo.WindowStyle = ProcessWindowStyle.Hidden
         MyProcess = System.Diagnostics.Process.Start(ProcessInfo)
+        MyProcess.WaitForExit()
         If (DCPHandle = 0) Then DCPHandle = usb_open()
         ' USB is already opened above, so when the file is missing the handle stays open and all
         ' settings keep their defaults.

@@ -202,6 +202,7 @@ Partial Public Class Form1
                                 If SendFw(OpenFile1) Then
                                     ' DCPHandle is cleared only when the close succeeds.
                                     If usb_close(DCPHandle) Then DCPHandle = 0
+                                    OpenFile1.Dispose()
                                     FrmFwDownload.Show()
                                     ' Ten steps one second apart. The bar moves by time only, not
                                     ' by any reading from the printer; with the 5 s wait below,

@@ -95,11 +95,12 @@ Partial Public Class Form1
         Dim MyXmlReader As XmlReader
         Dim tmp As String
         ' Load stops maticaman.exe and FormClosing starts it again. /F forces the stop and /T
-        ' includes child processes. Process.Start does not wait, so TASKKILL may still be running
-        ' when usb_open is called.
+        ' includes child processes. TASKKILL is waited for, so the device is free when usb_open
+        ' is called.
         Dim ProcessInfo As New ProcessStartInfo("TASKKILL", "/F /IM maticaman.exe /T")
         ProcessInfo.WindowStyle = ProcessWindowStyle.Hidden
         MyProcess = System.Diagnostics.Process.Start(ProcessInfo)
+        MyProcess.WaitForExit()
         If (DCPHandle = 0) Then DCPHandle = usb_open()
         ' USB is already opened above, so when the file is missing the handle stays open and all
         ' settings keep their defaults.
@@ -190,11 +191,10 @@ Partial Public Class Form1
                         BtnWriteSettings.Enabled = True
                         Exit Sub
                     End If
-                    ' The requested version is the label text from its first "1" to the end. For
-                    ' "Requested FW 1.05", InStr gives 14 and Right takes 17-14+1 = 4 characters,
-                    ' "1.05". An update runs only when that text is not found in the installed
-                    ' label.
-                    If InStr(LblFwInstalled.Text, Microsoft.VisualBasic.Right(LblRequestedFW.Text, LblRequestedFW.Text.Length - InStr(LblRequestedFW.Text, "1") + 1)) = 0 Then
+                    ' The requested version is the label text after its last space. For
+                    ' "Requested FW 2.05", InStrRev gives 13 and Mid takes from 14, "2.05". An
+                    ' update runs only when that text is not found in the installed label.
+                    If InStr(LblFwInstalled.Text, Mid(LblRequestedFW.Text, InStrRev(LblRequestedFW.Text, " ") + 1)) = 0 Then
                         If ChkFwAutoUpdate.Checked Then
                             If File.Exists(Application.StartupPath + "\" + FwFile) Then
                                 Dim OpenFile1 As New OpenFileDialog
@@ -202,6 +202,7 @@ Partial Public Class Form1
                                 If SendFw(OpenFile1) Then
                                     ' DCPHandle is cleared only when the close succeeds.
                                     If usb_close(DCPHandle) Then DCPHandle = 0
+                                    OpenFile1.Dispose()
                                     FrmFwDownload.Show()
                                     ' Ten steps one second apart. The bar moves by time only, not
                                     ' by any reading from the printer; with the 5 s wait below,
@@ -236,11 +237,13 @@ Partial Public Class Form1
                                     If ChkFwResetCold.Checked Then 'Reset cold the printer
                                         SendCommand(DCPHandle, "RCold", ResultData, ino, ResultCodeLen, 2000)
                                         ' After RCold, an ino of 0 is taken as a failed download.
-                                        ' The handle is closed and the tab is left without
-                                        ' enabling the settings button.
+                                        ' The handle is closed and cleared, so later tabs open it
+                                        ' again, and the tab is left without enabling the settings
+                                        ' button.
                                         If ino = 0 Then
                                             MsgBox("Download FW failed. Try to manually update fw after Power OFF/ON the printer")
-                                            If DCPHandle > 1 Then usb_close(DCPHandle)
+                                            If DCPHandle > 0 Then usb_close(DCPHandle)
+                                            DCPHandle = 0
                                             Cursor.Current = Cursors.Default
                                             Exit Sub
                                         Else

@@ -321,9 +321,10 @@ Partial Public Class Form1
 
                         If DCPErr = 0 Then
                             MsgBox("Download FW failed. Try to manually update fw after Power OFF/ON the printer")
-                            If DCPHandle > 1 Then
+                            If DCPHandle > 0 Then
                                 DCProutine.usb_close(DCPHandle)
                             End If
+                            DCPHandle = 0
                             Cursor.Current = Cursors.Default
                             BtnFwUpdate.Enabled = True
                             BtnWriteSettings.Enabled = True
@@ -418,14 +419,14 @@ Partial Public Class Form1
         MyDcpDbStruct.SerialNumber = CommandTextString
         CommandTextString = "pSSNISO " & CommandTextString
         ' A command counts only if the call succeeds and the reply's last byte is 6 (ACK).
-        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) And bufresp(ReadBfl - 1) = 6)
+        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = 6)
 
         MyDcpDbStruct.PrintHeadSn = TxtHeadSn.Text
         CommandTextString = "pSHKN " & TxtHeadSn.Text
-        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) And bufresp(ReadBfl - 1) = 6)
+        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = 6)
 
         CommandTextString = "pSOC 17 10 39 " & PeelOffset.ToString()
-        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) And bufresp(ReadBfl - 1) = 6)
+        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = 6)
 
         CommandTextString = "pSFOO 0"
         ' This command's result uses only the call's return value; the reply's last byte is not
@@ -433,7 +434,7 @@ Partial Public Class Form1
         WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000))
 
         CommandTextString = "pSPUSB 1"
-        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) And bufresp(ReadBfl - 1) = 6)
+        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = 6)
 
         If Not WriteOk Then
             MsgBox("An error occurs during parameter writing." & vbLf & vbCr & "Please retry pressing another time Write Settings button")
@@ -589,6 +590,10 @@ Partial Public Class Form1
                     Catch ex As System.Net.Sockets.SocketException
 
                         MessageBox.Show(ex.Message)
+                        BtnWriteSettings.Enabled = True
+                        Cursor.Current = Cursors.Default
+
+                        Exit Sub
 
                     End Try
 

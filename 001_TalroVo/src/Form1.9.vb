@@ -115,7 +115,7 @@ Partial Public Class Form1
                     ' The dialog is never shown; only its FileName is used. A relative name
                     ' resolves against the process current directory, not against
                     ' InitialDirectory.
-                    Dim fs As New System.IO.FileStream(FileOpenDialog.FileName, IO.FileMode.Open)
+                    Dim fs As New System.IO.FileStream(FileOpenDialog.FileName, IO.FileMode.Open, IO.FileAccess.Read)
                     Dim br As New BinaryReader(fs)
                     Dim FileContentBytes() As Byte = br.ReadBytes(fs.Length)
                     ' A return of 0 from SendFileToUsb means the upload failed. The offsets
@@ -306,9 +306,9 @@ Partial Public Class Form1
         BtnSetProjectCode.Enabled = False
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         Dim RxBytes As String = New String(Chr(32), 64), RxLen As Integer, EndPos As Integer
-        ' A code at full length is sent as typed, a shorter numeric code goes to the padding
-        ' branch below, and anything else is refused.
-        If TxtProjectCode.TextLength = TxtProjectCode.MaxLength And IsNumeric(TxtProjectCode.Text) Then
+        ' A code at full length is sent as typed, a shorter whole-number code goes to the padding
+        ' branch below, and anything else (a decimal point too) is refused.
+        If TxtProjectCode.TextLength = TxtProjectCode.MaxLength And Integer.TryParse(TxtProjectCode.Text, Nothing) Then
             If DCPHandle > 0 Then
                 If DCProutine.usb_close(DCPHandle) Then DCPHandle = DCProutine.usb_open()
             Else
@@ -333,7 +333,7 @@ Partial Public Class Form1
             If Not DCProutine.SendCommand(DCPHandle, "pSMCode " & TxtProjectCode.Text, RxBytes, EndPos, RxLen) Then
                 MsgBox("Project code is not correctly writed. Please restart the printer and retry", MsgBoxStyle.OkOnly)
             End If
-        ElseIf TxtProjectCode.TextLength < TxtProjectCode.MaxLength And IsNumeric(TxtProjectCode.Text) Then
+        ElseIf TxtProjectCode.TextLength < TxtProjectCode.MaxLength And Integer.TryParse(TxtProjectCode.Text, Nothing) Then
             Dim StrToSend As String = TxtProjectCode.Text
             ' Left-pads with zeros up to MaxLength, so with MaxLength 8 the input "1234" is sent
             ' as "00001234".
@@ -432,8 +432,9 @@ Partial Public Class Form1
         End If
         If e.KeyChar <> ChrW(Keys.Back) Then
             ' Rejects non-digits, a full box, or a result above 255, which keeps each start
-            ' sentinel in byte range. For example, "25" followed by '6' gives 256 and is blocked.
-            If IsNumeric(e.KeyChar) = False OrElse TxtSSTrack1.TextLength = TxtSSTrack1.MaxLength OrElse Convert.ToInt32(TxtSSTrack1.Text & e.KeyChar) > 255 Then
+            ' sentinel in byte range. The digit is judged where the caret puts it: "25" followed
+            ' by '6' gives 256, and '3' typed before "25" gives 325; both are blocked.
+            If IsNumeric(e.KeyChar) = False OrElse TxtSSTrack1.TextLength = TxtSSTrack1.MaxLength OrElse Convert.ToInt32(TxtSSTrack1.Text.Insert(TxtSSTrack1.SelectionStart, e.KeyChar)) > 255 Then
                 e.Handled = True
             End If
         End If
@@ -445,7 +446,7 @@ Partial Public Class Form1
             TxtSSTrack2.DeselectAll()
         End If
         If e.KeyChar <> ChrW(Keys.Back) Then
-            If IsNumeric(e.KeyChar) = False OrElse TxtSSTrack2.TextLength = TxtSSTrack2.MaxLength OrElse Convert.ToInt32(TxtSSTrack2.Text & e.KeyChar) > 255 Then
+            If IsNumeric(e.KeyChar) = False OrElse TxtSSTrack2.TextLength = TxtSSTrack2.MaxLength OrElse Convert.ToInt32(TxtSSTrack2.Text.Insert(TxtSSTrack2.SelectionStart, e.KeyChar)) > 255 Then
                 e.Handled = True
             End If
         End If
@@ -457,7 +458,7 @@ Partial Public Class Form1
             TxtSSTrack3.DeselectAll()
         End If
         If e.KeyChar <> ChrW(Keys.Back) Then
-            If IsNumeric(e.KeyChar) = False OrElse TxtSSTrack3.TextLength = TxtSSTrack3.MaxLength OrElse Convert.ToInt32(TxtSSTrack3.Text & e.KeyChar) > 255 Then
+            If IsNumeric(e.KeyChar) = False OrElse TxtSSTrack3.TextLength = TxtSSTrack3.MaxLength OrElse Convert.ToInt32(TxtSSTrack3.Text.Insert(TxtSSTrack3.SelectionStart, e.KeyChar)) > 255 Then
                 e.Handled = True
             End If
         End If

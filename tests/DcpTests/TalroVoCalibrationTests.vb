@@ -49,6 +49,32 @@ Public Class TalroVoCalibrationTests
     End Sub
 
     <Fact>
+    Public Sub ARefusedSensorStepIsSaidAndEndsTheCalibration()
+        UseProgram("001_TalroVo")
+        Scene("Refuse=10 pSST")
+        InWindow(Of TalroVo.Form1)(Sub(f)
+            f.TabControlDCP.SelectedTab = f.TabPage2
+            f.BtnCalibSenSynchro.PerformClick()
+            Assert.True(Said("Sensor Error"))
+            Assert.NotEqual(Color.LightGreen, f.BtnSenSynchro.BackColor)
+            Assert.True(f.BtnCalibSenSynchro.Enabled)
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ARefusedOutbinStepIsSaidAndEndsTheCalibration()
+        UseProgram("001_TalroVo")
+        Scene("Refuse=10 pSST")
+        InWindow(Of TalroVo.Form1)(Sub(f)
+            f.TabControlDCP.SelectedTab = f.TabPage2
+            f.BtnCalibSenOutbin.PerformClick()
+            Assert.True(Said("Sensor Error"))
+            Assert.NotEqual(Color.LightGreen, f.BtnSenOutbin.BackColor)
+            Assert.True(f.BtnCalibSenOutbin.Enabled)
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub WithoutManualFeederMagneticAndSmartModuleTheirStepsAndTabAreSkipped()
         UseProgram("001_TalroVo")
         Scene("ManualFeeder=0", "Magnetic=0", "Smart=0")
@@ -66,6 +92,19 @@ Public Class TalroVoCalibrationTests
             Assert.Equal(Color.DarkGray, f.BtnSenInsert.BackColor)
             f.BtnNext2.PerformClick()
             Assert.Same(f.TabPage4, f.TabControlDCP.SelectedTab)
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RibbonFlagCheckWithTheCoverOpenIsRed()
+        UseProgram("001_TalroVo")
+        Scene("Cover=open")
+        InWindow(Of TalroVo.Form1)(Sub(f)
+            f.TabControlDCP.SelectedTab = f.TabPage2
+            f.BtnCheckSenRibbonFlag.PerformClick()
+            Assert.True(Said("Cover NOT closed"))
+            Assert.False(Said("Printhead cooling fan is on?"))
+            Assert.Equal(Color.Red, f.BtnSenRibbonFlag.BackColor)
         End Sub)
     End Sub
 
@@ -199,6 +238,22 @@ Public Class TalroVoCalibrationTests
             f.TabControlDCP.SelectedTab = f.TabPage6
             Assert.Equal("5", f.TxtActualYoffset.Text)
         End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OffsetFilesThatMayOnlyBeReadAreSent()
+        UseProgram("001_TalroVo")
+        Dim prn As String = IO.Path.Combine(Application.StartupPath, "Offset.prn")
+        ' held open by another reader that lets others read them, not write them
+        Using held As New IO.FileStream(prn, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read), heldK As New IO.FileStream(prn & ".k", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+            InWindow(Of TalroVo.Form1)(Sub(f)
+                f.TabControlDCP.SelectedTab = f.TabPage6
+                Press(f.BtnSaveOffset)
+                Press(f.BtnSendFileToPrint1)
+                Assert.True(f.BtnPrint1.Enabled)
+                Assert.Empty(Messages)
+            End Sub)
+        End Using
     End Sub
 
     <Fact>

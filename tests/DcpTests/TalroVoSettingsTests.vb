@@ -40,6 +40,19 @@ Public Class TalroVoSettingsTests
     End Sub
 
     <Fact>
+    Public Sub FwUpdateSendsAFileThatMayOnlyBeRead()
+        UseProgram("001_TalroVo")
+        ' held open by another reader that lets others read it, not write it
+        Using held As New IO.FileStream(IO.Path.Combine(Application.StartupPath, "Fw_1.00.06.bin"), IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+            InWindow(Of TalroVo.Form1)(Sub(f)
+                Choose("Fw_1.00.06.bin")
+                f.BtnFwUpdate.PerformClick()
+                Assert.Equal("FW loaded 1.00.06", f.LblFwInstalled.Text)
+            End Sub)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FwUpdateSaysAMissingFileAndRefusesAFileWithoutHeader()
         UseProgram("001_TalroVo")
         Dim elsewhere As String = IO.Path.Combine(IO.Path.GetTempPath(), "Fw_9.99.99.bin")
@@ -76,6 +89,21 @@ Public Class TalroVoSettingsTests
     End Sub
 
     <Fact>
+    Public Sub WriteSettingsWithThePrinterOffSaysTheWriteFailed()
+        UseProgram("001_TalroVo")
+        InWindow(Of TalroVo.Form1)(Sub(f)
+            Type(f.TxtSn, "42")
+            f.TxtHeadSn.Text = "123456789012"
+            f.RBtnMoca.Checked = True
+            Scene("Power=0")
+            f.BtnWriteSettings.PerformClick()
+            Assert.True(Said("An error occurs during parameter writing"))
+            Assert.True(f.BtnWriteSettings.Enabled)
+            Assert.False(f.BtnNext1.Enabled)
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub WriteSettingsForEspressoChecksTheLanThenStopsAtThePendrive()
         UseProgram("001_TalroVo")
         InWindow(Of TalroVo.Form1)(Sub(f)
@@ -89,6 +117,23 @@ Public Class TalroVoSettingsTests
             ' no drive labelled "USB DISK" here: the pendrive message ends the path
             Assert.True(Said("pendrive is unplugged"))
             Assert.False(f.BtnNext1.Enabled)
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WriteSettingsForEspressoStopsWhenTheLanConnectFails()
+        UseProgram("001_TalroVo")
+        Scene("IP=127.0.0.2") ' nothing listens there: the connect is refused
+        InWindow(Of TalroVo.Form1)(Sub(f)
+            Type(f.TxtSn, "4567")
+            f.TxtHeadSn.Text = "123456789012"
+            f.RBtnEspresso.Checked = True
+            f.BtnWriteSettings.PerformClick()
+            Assert.Equal("DHCP-127.0.0.2", f.CmbEspressoTCPIP.Text)
+            Assert.True(Said("refused"))
+            Assert.False(Said("pendrive is unplugged"))
+            Assert.False(f.BtnNext1.Enabled)
+            Assert.True(f.BtnWriteSettings.Enabled)
         End Sub)
     End Sub
 
@@ -198,6 +243,18 @@ Public Class TalroVoSettingsTests
             f.BtnSetProjectCode.PerformClick()
             Assert.Equal("MCode:00000000", Ask("pGMCode"))
         End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ProjectCodeWithADecimalPointIsRefused()
+        UseProgram("001_TalroVo")
+        InWindow(Of TalroVo.Form1)(Sub(f)
+            f.TxtProjectCode.Text = "12.5"
+            f.BtnSetProjectCode.PerformClick()
+            Assert.True(Said("Wrong Project Code"))
+            Assert.Equal("MCode:00000000", Ask("pGMCode"))
+            Assert.True(f.BtnSetProjectCode.Enabled)
+        End Sub, "Yes")
     End Sub
 
     <Fact>

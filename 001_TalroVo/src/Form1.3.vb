@@ -6,8 +6,8 @@ Partial Public Class Form1
 
   ''' <summary>
   ''' Uploads a firmware file over USB. A valid file starts with "DCODE " and has a 16-byte header;
-  ''' only the bytes after the header are sent. Returns True once the send is issued, whatever res
-  ''' holds.
+  ''' only the bytes after the header are sent. Returns True when the USB transfer took the frame
+  ''' (res not 0).
   ''' </summary>
   Friend Function SendFw(fd As OpenFileDialog) As Boolean
     Dim FileContent As Integer
@@ -46,7 +46,7 @@ Partial Public Class Form1
       res = DCProutine.SendFileToUsb(DCPHandle, data, data.Count, FileContent, 1000)
       reader.Close()
       sender.Close()
-      Return True
+      Return res <> 0
     Else
       MsgBox("The file " & fd.SafeFileName & " is not a valid fw file")
       Return False

@@ -560,6 +560,9 @@ Partial Public Class Form1
                         TcpClientLocal.EndConnect(PendingConnAsyn)
 
                         Dim conStr As Net.Sockets.NetworkStream = TcpClientLocal.GetStream()
+                        ' A printer that takes the connection but does not answer ends the Read
+                        ' after 2 s with an IOException, shown by the Catch below.
+                        TcpClientLocal.ReceiveTimeout = 2000
 
                         conStr.Write(TcpClientWriteBuffer, 0, TcpClientWriteBuffer.Length)
                         conStr.Flush()
@@ -567,7 +570,8 @@ Partial Public Class Form1
                         RxString = System.Text.Encoding.ASCII.GetString(TcpClientReadBuffer)
                         ' This takes the text after the first space and leaves out the last
                         ' received byte. For "V 12"+ACK, 5 bytes with the space at 1, it gives
-                        ' Substring(2, 2) = "12".
+                        ' Substring(2, 2) = "12". A closed connection or a reply without a space
+                        ' gives a negative length, and the Catch below shows the failure.
                         Fwstring = RxString.Substring(RxString.IndexOf(" ") + 1, ReadBufferLenth - 2 - RxString.IndexOf(" "))
                         conStr.Close()
                         TcpClientLocal.Close()
@@ -587,8 +591,8 @@ Partial Public Class Form1
                         End If
 
 
-                    Catch ex As System.Net.Sockets.SocketException
-
+                    Catch ex As Exception
+                        TcpClientLocal.Close()
                         MessageBox.Show(ex.Message)
                         BtnWriteSettings.Enabled = True
                         Cursor.Current = Cursors.Default

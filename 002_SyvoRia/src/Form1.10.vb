@@ -399,7 +399,7 @@ Partial Public Class Form1
         ' A code of exactly MaxLength digits is sent unchanged. A shorter one is left-padded with
         ' zeros below, so with MaxLength 8, "1234" is sent as "00001234".
         If TxtProjectCode.TextLength = TxtProjectCode.MaxLength And
-            IsNumeric(TxtProjectCode.Text) Then
+            Integer.TryParse(TxtProjectCode.Text, Nothing) Then
             If DCPHandle > 0 Then
                 If DCProutine.usb_close(DCPHandle) Then
                     DCPHandle = DCProutine.usb_open()
@@ -431,7 +431,7 @@ Partial Public Class Form1
             End If
 
         ElseIf TxtProjectCode.TextLength < TxtProjectCode.MaxLength And
-            IsNumeric(TxtProjectCode.Text) Then
+            Integer.TryParse(TxtProjectCode.Text, Nothing) Then
 
             Dim newNumber As String = TxtProjectCode.Text
             Dim myMissedDigits As Integer

@@ -8,7 +8,7 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Sends a firmware file whose first six bytes read "DCODE " over DCPHandle, and returns False
-    ''' for any other signature.
+    ''' for any other signature or when the USB transfer does not take the frame.
     ''' </summary>
     Friend Function SendFw(fd As OpenFileDialog) As Boolean
         Dim fileStream As FileStream = New FileStream(fd.FileName, FileMode.Open, FileAccess.Read)
@@ -266,12 +266,13 @@ Partial Public Class Form1
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        ' /T also ends child processes. Process.Start does not wait, so the kill may still be
-        ' running when usb_open is called.
+        ' /T also ends child processes. The kill is waited for, so the device is free when
+        ' usb_open is called.
         Dim myprocessstart As ProcessStartInfo = New ProcessStartInfo("TASKKILL", "/F /IM maticaman.exe /T")
         Dim MyProcess As Process
         myprocessstart.WindowStyle = ProcessWindowStyle.Hidden
         MyProcess = Process.Start(myprocessstart)
+        MyProcess.WaitForExit()
         ' Removed from the collection, so this page is never shown.
         TabControlDCP.TabPages.Remove(TabPage3_1)
         Text = Text + " - Ver 1.00.15.05"

@@ -239,6 +239,10 @@ Public Class SyvoRiaFinalTests
                       Answer()
                       f.BtnSetProjectCode.PerformClick()
                       Heard("Please insert a valid project code")
+                      f.TxtProjectCode.Text = "12.5"
+                      Answer()
+                      f.BtnSetProjectCode.PerformClick()
+                      Heard("Wrong Project Code")
                   End Sub)
     End Sub
 

@@ -527,10 +527,10 @@ Partial Public Class Form1
         End If
         If (e.KeyChar <> ChrW(Keys.Back)) Then
             ' Accepts a digit only while the box is below MaxLength and the value stays at or
-            ' below 255, as a start sentinel must fit in a byte. Example: "25" then "6" gives 256
-            ' and is rejected. The check assumes the character is appended at the end, whatever
-            ' the caret position.
-            If Not (Not IsNumeric(e.KeyChar) OrElse TxtSSTrack1.TextLength = TxtSSTrack1.MaxLength OrElse Convert.ToInt32(TxtSSTrack1.Text & e.KeyChar) > 255) Then
+            ' below 255, as a start sentinel must fit in a byte. The digit is judged where the
+            ' caret puts it: "25" then "6" gives 256, and "3" typed before "25" gives 325; both
+            ' are rejected.
+            If Not (Not IsNumeric(e.KeyChar) OrElse TxtSSTrack1.TextLength = TxtSSTrack1.MaxLength OrElse Convert.ToInt32(TxtSSTrack1.Text.Insert(TxtSSTrack1.SelectionStart, e.KeyChar)) > 255) Then
             Else
                 e.Handled = True
             End If
@@ -543,7 +543,7 @@ Partial Public Class Form1
             TxtSSTrack2.DeselectAll()
         End If
         If (e.KeyChar <> ChrW(Keys.Back)) Then
-            If Not (Not IsNumeric(e.KeyChar) OrElse TxtSSTrack2.TextLength = TxtSSTrack2.MaxLength OrElse Convert.ToInt32(TxtSSTrack2.Text & e.KeyChar) > 255) Then
+            If Not (Not IsNumeric(e.KeyChar) OrElse TxtSSTrack2.TextLength = TxtSSTrack2.MaxLength OrElse Convert.ToInt32(TxtSSTrack2.Text.Insert(TxtSSTrack2.SelectionStart, e.KeyChar)) > 255) Then
             Else
                 e.Handled = True
             End If
@@ -556,7 +556,7 @@ Partial Public Class Form1
             TxtSSTrack3.DeselectAll()
         End If
         If (e.KeyChar <> ChrW(Keys.Back)) Then
-            If Not (Not IsNumeric(e.KeyChar) OrElse TxtSSTrack3.TextLength = TxtSSTrack3.MaxLength OrElse Convert.ToInt32(TxtSSTrack3.Text & e.KeyChar) > 255) Then
+            If Not (Not IsNumeric(e.KeyChar) OrElse TxtSSTrack3.TextLength = TxtSSTrack3.MaxLength OrElse Convert.ToInt32(TxtSSTrack3.Text.Insert(TxtSSTrack3.SelectionStart, e.KeyChar)) > 255) Then
             Else
                 e.Handled = True
             End If

@@ -146,13 +146,22 @@ Partial Public Class Form1
                 End If
             Else
                 ' Device error 23 on the first step is not reported. mCM 1 2 is sent once more,
-                ' and only an error on that retry is shown.
+                ' and only an error on that retry is shown; after it mCM 2 5 follows as above.
                 If CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2))) = "23" Then
                     If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, ByteLength, DataOffset, 10000) Then
                         If ByteBuffer(DataOffset - 1) <> 6 Then
                             MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
                             Button4.BackColor = Color.Red
+                        ElseIf DCProutine.SendCommand(DCPHandle, "mCM 2 5", ByteBuffer, ByteLength, DataOffset, 10000) Then
+                            If ByteBuffer(DataOffset - 1) <> 6 Then
+                                MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
+                                Button4.BackColor = Color.Red
+                            End If
+                        Else
+                            Button4.BackColor = Color.Red
                         End If
+                    Else
+                        Button4.BackColor = Color.Red
                     End If
                 Else
                     MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore

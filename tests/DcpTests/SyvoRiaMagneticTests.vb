@@ -164,6 +164,17 @@ Public Class SyvoRiaMagneticTests
     End Sub
 
     <Fact>
+    Public Sub MotorTestSendsTheCardOnAfterAResentFeed()
+        OnMagneticTab(Sub(f)
+                          Ask("mCM 1 2") ' a card waits in the flip-over: the feed is refused with 23 once
+                          f.Button4.PerformClick()
+                          Assert.Equal("Prn:1 Flip:0 Smart:0", Ask("pGPCard"))
+                          Assert.NotEqual(Color.Red, f.Button4.BackColor)
+                          Assert.Empty(Messages)
+                      End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CleanPathClearsTheEncoder()
         OnMagneticTab(Sub(f)
                           f.Button4.PerformClick()

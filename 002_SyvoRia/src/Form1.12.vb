@@ -548,6 +548,8 @@ Partial Public Class Form1
                     paramstring = "mCM 5 2"
                 Case 2
                     paramstring = "mCM 5 2"
+                Case Else
+                    paramstring = "mCM 5 2"
             End Select
             ' After a failed write the failure branch has already sent "mCM 5 2" and "mCM 2 7", so
             ' they are skipped here rather than sent twice. WriteMagFailed goes back to False only
@@ -576,7 +578,8 @@ Partial Public Class Form1
                         Exit Sub
                     End If
                 End If
-                ' Only output choices 0 and 1 also send "mCM 2 7". Choice 2 stops after "mCM 5 2".
+                ' Only output choices 0 and 1 also send "mCM 2 7". Choice 2, or no choice, stops after
+                ' "mCM 5 2".
                 If LstOutputSource.SelectedIndex = 0 Or LstOutputSource.SelectedIndex = 1 Then
                     If SendCommand(DCPHandle, "mCM 2 7", resp, rniBytesWritten, rniBytesRead, 30000) Then
                         If Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then

@@ -118,6 +118,21 @@ Public Class SyvoRiaMagneticTests
     End Sub
 
     <Fact>
+    Public Sub EncodeTestWithNoOutputChosenTakesTheCardOutOfTheEncoder()
+        OnMagneticTab(Sub(f)
+                          f.LstOutputSource.Select()
+                          f.LstOutputSource.SelectedIndex = -1
+                          f.LstOutputSource.SelectedIndex = -1 ' the bound list keeps no selection at the second set
+                          Assert.Equal(-1, f.LstOutputSource.SelectedIndex)
+                          f.ChkRandomData.Checked = True
+                          Press(f.Button1)
+                          Assert.Equal("Prn:0 Flip:1 Smart:0", Ask("pGPCard")) ' as with the out bin: the card waits in the flip-over
+                          Assert.NotEqual(Color.Red, f.Button1.BackColor)
+                          Assert.Empty(Messages)
+                      End Sub, "FeederCards=1")
+    End Sub
+
+    <Fact>
     Public Sub TrackThatDoesNotReadBackTurnsRed()
         OnMagneticTab(Sub(f)
                           f.TxtTrack1.Text = "ABC123"

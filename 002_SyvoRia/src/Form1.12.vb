@@ -20,7 +20,8 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
         Dim resp As String = New String(" "c, 128)
         Dim paramstring As String = ""
-        Dim indexCmd As Byte
+        Dim indexCmd As Integer
+        Dim MagCycles As Byte
         Dim Vers As Byte = 1
 
 
@@ -187,8 +188,15 @@ Partial Public Class Form1
 
             End If
         End If
-        ' The count must convert to a Byte from 0 to 255, or CByte throws. "0" runs no cycles.
-        For indexCmd = 1 To CByte(TxtMagCycle.Text)
+        ' The count must be a whole number from 0 to 255, else the run ends with a message. "0"
+        ' runs no cycles.
+        If Not Byte.TryParse(TxtMagCycle.Text, MagCycles) Then
+            MsgBox("Please insert a valid number of cycles, from 0 to 255")
+            Button1.Enabled = True
+            Cursor.Current = Cursors.Default
+            Exit Sub
+        End If
+        For indexCmd = 1 To MagCycles
             ' Track colors are reset for each card, so they show only the current card's result.
             TxtTrack1.BackColor = Color.White
             TxtTrack2.BackColor = Color.White

@@ -133,6 +133,16 @@ Public Class SyvoRiaMagneticTests
     End Sub
 
     <Fact>
+    Public Sub EncodeTestWithACountThatIsNoNumberIsSaid()
+        OnMagneticTab(Sub(f)
+                          f.TxtMagCycle.Text = "x"
+                          f.Button1.PerformClick()
+                          Assert.True(Said("valid number of cycles"))
+                          Assert.True(f.Button1.Enabled)
+                      End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TrackThatDoesNotReadBackTurnsRed()
         OnMagneticTab(Sub(f)
                           f.TxtTrack1.Text = "ABC123"

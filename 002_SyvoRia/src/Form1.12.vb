@@ -377,6 +377,8 @@ Partial Public Class Form1
                     TxtMagCycle.Text -= 1
                     If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
                         WriteMagFailed = True
+                        ' The write's error code, kept before the card moves below overwrite resp.
+                        Dim WriteErrCode As String = resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)
                         ' With one operand a String, + adds numerically here, so "0" becomes "1".
                         ' The count was reset to "0" at the start of the click.
                         TxtMagWriteError.Text += 1
@@ -424,9 +426,9 @@ Partial Public Class Form1
                                 Exit Sub
                             End If
                         End If
-                        ' Without ByPassMagRead a failed write ends the run.
+                        ' Without ByPassMagRead a failed write ends the run, showing the write's error.
                         If Not ByPassMagRead Then
-                            MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
+                            MsgBox(DCPErrorCode(WriteErrCode))
                             Button1.BackColor = Color.Red
                             Button1.Enabled = True
                             Cursor.Current = Cursors.Default

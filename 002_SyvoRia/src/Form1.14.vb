@@ -242,6 +242,10 @@ Partial Public Class Form1
                 ' "pSCIO 0 0" must be acknowledged before the feed command "mCM 1 2" is sent.
                 If DCProutine.SendCommand(DCPHandle, "pSCIO 0 0", CMD, len_send, len_read, 2000) = True Then
                     If CMD(len_read - 1) <> ACK Then
+                        MsgBox(DCPErrorCode(System.Convert.ToByte(Chr(CMD(len_read - 3)) & Chr(CMD(len_read - 2)))))
+                        Button21.BackColor = Color.Red
+                        Button21.Enabled = True
+                        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
                         Exit Sub
                     End If
 
@@ -260,6 +264,8 @@ Partial Public Class Form1
             Catch ex As Exception
                 MsgBox(" " & vbCrLf & ex.Message)
             End Try
+            Button21.Enabled = True
+            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         End If
     End Sub
 

@@ -243,6 +243,21 @@ Public Class SyvoRiaSmartCardTests
     End Sub
 
     <Fact>
+    Public Sub RefusedInputSourceIsSaidAndTheFeedButtonWorksAgain()
+        OnUi(Sub()
+                 Using f = Started()
+                     Scene("Refuse=02 pSCIO")
+                     f.TabControlDCP.SelectedTab = f.TabPage2
+                     f.Button21.PerformClick()
+                     Assert.True(Said("Parameter Error"))
+                     Assert.Equal(Color.Red, f.Button21.BackColor)
+                     Assert.True(f.Button21.Enabled)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FeedingFromAnEmptyFeederIsSaid()
         OnUi(Sub()
                  Using f = Started()

@@ -614,11 +614,16 @@ Partial Public Class Form1
                         End If
                         Button66_MC110.Enabled = True
                     End If
+                Else
+                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(by(iRxSize - 3)) & Chr(by(iRxSize - 2)))))
+                    Button66_MC110.BackColor = Color.Red
                 End If
             End If
         Catch ex As Exception
             MsgBox(" " & vbCrLf & ex.Message)
         End Try
+        Button66_MC110.Enabled = True
+        Cursor.Current = Cursors.Default
     End Sub
 
     Private Sub Card_detection_flipover_MC110_Click(sender As Object, e As EventArgs) Handles Card_detection_flipover_MC110.Click

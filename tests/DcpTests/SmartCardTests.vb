@@ -258,6 +258,22 @@ Public Class SyvoRiaSmartCardTests
     End Sub
 
     <Fact>
+    Public Sub RefusedInputSourceIsSaidAndTheMC110FeedButtonWorksAgain()
+        OnUi(Sub()
+                 Using f = Started()
+                     Scene("Refuse=02 pSCIO")
+                     f.printer_type.SelectedItem = "MC110"
+                     f.TabControlDCP.SelectedTab = f.TabPage9
+                     f.Button66_MC110.PerformClick()
+                     Assert.True(Said("Parameter Error"))
+                     Assert.Equal(Color.Red, f.Button66_MC110.BackColor)
+                     Assert.True(f.Button66_MC110.Enabled)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FeedingFromAnEmptyFeederIsSaid()
         OnUi(Sub()
                  Using f = Started()

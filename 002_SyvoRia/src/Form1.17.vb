@@ -59,7 +59,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub BtnCalibSenInsert_MC110_Click(sender As Object, e As EventArgs) Handles BtnCalibSenInsert_MC110.Click
 
-        BtnCalibSenSynchro_MC110.Enabled = False
+        BtnCalibSenInsert_MC110.Enabled = False
         Cursor.Current = Cursors.WaitCursor
 
 
@@ -75,7 +75,7 @@ Partial Public Class Form1
             stringa = "PWM Used:" & LblPwmInsert_MC110.Text
         Else
             Cursor.Current = Cursors.Default
-            BtnCalibSenSynchro_MC110.Enabled = True
+            BtnCalibSenInsert_MC110.Enabled = True
             Exit Sub
         End If
 
@@ -103,7 +103,7 @@ Partial Public Class Form1
         End If
 
         Cursor.Current = Cursors.Default
-        BtnCalibSenSynchro_MC110.Enabled = True
+        BtnCalibSenInsert_MC110.Enabled = True
 
     End Sub
 

@@ -288,7 +288,16 @@ Partial Public Class Form1
                                                         myOutput = "Feeder to Front outbin: failed :" & DCPErrorCode(Convert.ToByte(Chr(answerBuffer(numOfBytesRead - 3)) & Chr(answerBuffer(numOfBytesRead - 2))))
                                                         BtnCleanPath2.Enabled = True
                                                     End If
+                                                Else
+                                                    BtnBrowseToFront.BackColor = Color.Red
+                                                    myOutput = "Feeder to Front outbin: failed"
+                                                    BtnCleanPath2.Enabled = True
                                                 End If
+                                            Else
+                                                MsgBox(DCPErrorCode(Convert.ToByte(Chr(answerBuffer(numOfBytesRead - 3)) & Chr(answerBuffer(numOfBytesRead - 2)))))
+                                                BtnBrowseToFront.BackColor = Color.Red
+                                                myOutput = "Feeder to Front outbin: failed :" & DCPErrorCode(Convert.ToByte(Chr(answerBuffer(numOfBytesRead - 3)) & Chr(answerBuffer(numOfBytesRead - 2))))
+                                                BtnCleanPath2.Enabled = True
                                             End If
                                         Else
                                             BtnBrowseToFront.BackColor = Color.Red

@@ -236,6 +236,21 @@ Public Class SyvoRiaPrintingTests
     End Sub
 
     <Fact>
+    Public Sub BrowseToFrontStopsRedWhenTheMoveBackIsRefused()
+        UseProgram("002_SyvoRia")
+        Scene("FeederCards=0")
+        OnUi(Sub()
+                 Using f = Started()
+                     Upon("INSERT", "FeederCards=10", "Refuse=54 mCM 5 2")
+                     Browse(f, f.BtnBrowseToFront)
+                     Assert.Equal("Output card error in print station", Messages(1))
+                     Assert.Equal(Color.Red, f.BtnBrowseToFront.BackColor)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub BrowseAllRunsTheThreeTests()
         UseProgram("002_SyvoRia")
         Scene("FeederCards=0")

@@ -124,9 +124,12 @@ Partial Public Class Form1
                                                                     'SEND COMMAND TO MOVE FROM ENCODING STATION TO OUTPUT
                                                                     If SendCommand(DCPHandle, "mCM 2 7", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 10000) Then 'Here if ACK or NACK is returned
                                                                         If DCPbufferRX(DCPbufferRXTot - 1) = 6 Then 'is an ACK
-                                                                            Button13.BackColor = Color.LightGreen
-                                                                            retString = "Double side card movement: passed"
-                                                                            grossness -= 1
+                                                                            ' A failure of the flip steps above stays: the card goes out, but is not counted.
+                                                                            If Button13.BackColor <> Color.Red Then
+                                                                                Button13.BackColor = Color.LightGreen
+                                                                                retString = "Double side card movement: passed"
+                                                                                grossness -= 1
+                                                                            End If
                                                                         Else
                                                                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(DCPbufferRX(DCPbufferRXTot - 3)) & Chr(DCPbufferRX(DCPbufferRXTot - 2)))))
                                                                             Button13.BackColor = Color.Red
@@ -165,6 +168,11 @@ Partial Public Class Form1
                                                             End If
                                                         End If
                                                     End If
+                                                Else
+                                                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(DCPbufferRX(DCPbufferRXTot - 3)) & Chr(DCPbufferRX(DCPbufferRXTot - 2)))))
+                                                    Button13.BackColor = Color.Red
+                                                    retString = "Double side card movement: failed: " & DCPErrorCode(Convert.ToByte(Chr(DCPbufferRX(DCPbufferRXTot - 3)) & Chr(DCPbufferRX(DCPbufferRXTot - 2))))
+                                                    BtnCleanPath2.Enabled = True
                                                 End If
                                             Else
                                                 Button13.BackColor = Color.Red

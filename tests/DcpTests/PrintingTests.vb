@@ -251,6 +251,37 @@ Public Class SyvoRiaPrintingTests
     End Sub
 
     <Fact>
+    Public Sub DoubleSideTestStopsRedWhenTheMoveBackIsRefused()
+        UseProgram("002_SyvoRia")
+        Scene("FeederCards=0")
+        OnUi(Sub()
+                 Using f = Started()
+                     Upon("INSERT", "FeederCards=10", "Refuse=54 mCM 5 2")
+                     Browse(f, f.Button13)
+                     Assert.Equal("Output card error in print station", Messages(1))
+                     Assert.Equal(Color.Red, f.Button13.BackColor)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DoubleSideTestStaysRedWhenTheFlipBackIsRefused()
+        UseProgram("002_SyvoRia")
+        Setting("EnableDSBrowse", "True")
+        Scene("FeederCards=0")
+        OnUi(Sub()
+                 Using f = Started()
+                     Upon("INSERT", "FeederCards=10", "Refuse=74 mRp 1")
+                     Browse(f, f.Button13)
+                     Assert.Equal(1, Messages.Where(Function(m) m = "Rotation error in flip-over module").Count())
+                     Assert.Equal(Color.Red, f.Button13.BackColor)
+                     f.Close()
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub BrowseAllRunsTheThreeTests()
         UseProgram("002_SyvoRia")
         Scene("FeederCards=0")

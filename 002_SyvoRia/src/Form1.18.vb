@@ -196,31 +196,36 @@ Partial Public Class Form1
             openFileDialogAtDesktop.InitialDirectory = System.Windows.Forms.Application.StartupPath
             openFileDialogAtDesktop.FileName = OffsetFile 'assign file
 
-            ' The dialog is never shown. It only carries OffsetFile as the path, so OffsetFile
-            ' must name an existing file, or FileMode.Open throws here.
-            Dim fs As New System.IO.FileStream(openFileDialogAtDesktop.FileName, FileMode.Open)
-            Dim binr As New BinaryReader(fs)
-            Dim BytArr As Byte()
+            ' The dialog is never shown. It only carries OffsetFile as the path. A missing file, or a
+            ' read or send that throws, is said as a failed download, and the file is closed.
+            Try
+                Using fs As New System.IO.FileStream(openFileDialogAtDesktop.FileName, FileMode.Open)
+                    Dim binr As New BinaryReader(fs)
+                    Dim BytArr As Byte()
 
-            ' ReadBytes takes an Integer count, so fs.Length is narrowed. A file longer than
-            ' Integer.MaxValue bytes would overflow.
-            BytArr = binr.ReadBytes(fs.Length)
+                    ' ReadBytes takes an Integer count, so fs.Length is narrowed. A file longer than
+                    ' Integer.MaxValue bytes would overflow.
+                    BytArr = binr.ReadBytes(fs.Length)
 
-            Dim BytesSent As Integer
-            ' A return of 0 from SendFileToUsb counts as failure, and any other value counts as
-            ' success.
-            If SendFileToUsb(DCPHandle, BytArr, BytArr.Count, BytesSent, 5000) = 0 Then
-                MsgBox("File download failed, restart the printer and retry")
-                StrTemp = "Download of file: " & openFileDialogAtDesktop.FileName & " failed. Restart the printer and retry or check if the file exists in the file path"
-            Else
-                BtnPrint1.Enabled = True
-                ' PrintEnabled records that a file reached the printer. It is cleared only when no
-                ' link is open.
-                PrintEnabled = True
-                StrTemp = "Download of file: " & openFileDialogAtDesktop.FileName & " passed"
-            End If
-            binr.Close()
-            fs.Close()
+                    Dim BytesSent As Integer
+                    ' A return of 0 from SendFileToUsb counts as failure, and any other value counts as
+                    ' success.
+                    If SendFileToUsb(DCPHandle, BytArr, BytArr.Count, BytesSent, 5000) = 0 Then
+                        MsgBox("File download failed, restart the printer and retry")
+                        StrTemp = "Download of file: " & openFileDialogAtDesktop.FileName & " failed. Restart the printer and retry or check if the file exists in the file path"
+                    Else
+                        BtnPrint1.Enabled = True
+                        ' PrintEnabled records that a file reached the printer. It is cleared only when no
+                        ' link is open.
+                        PrintEnabled = True
+                        StrTemp = "Download of file: " & openFileDialogAtDesktop.FileName & " passed"
+                    End If
+                    binr.Close()
+                    fs.Close()
+                End Using
+            Catch ex As Exception
+                MsgBox("File download failed, restart the printer and retry or check if the file exists in the file path" & vbLf & vbCr & ex.Message)
+            End Try
         Else
             MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
             PrintEnabled = False

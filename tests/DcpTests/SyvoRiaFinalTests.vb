@@ -116,6 +116,18 @@ Public Class SyvoRiaFinalTests
     End Sub
 
     <Fact>
+    Public Sub SendOffsetFileWithoutTheFileIsSaid()
+        UseSyvoRiaWithSerial()
+        IO.File.Delete(IO.Path.Combine(Application.StartupPath, "Offset.prn"))
+        InWindow(Of SyvoRia.Form1)(Sub(f)
+                      f.BtnNext1.PerformClick()
+                      f.Button40.PerformClick()
+                      Heard("File download failed")
+                      Assert.True(f.BtnSendFileToPrint1.Enabled)
+                  End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SendFileWithoutPrinterSaysUsbKo()
         UseSyvoRiaWithSerial()
         Scene("Power=0")

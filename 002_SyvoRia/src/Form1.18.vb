@@ -233,7 +233,8 @@ Partial Public Class Form1
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         BtnSendFileToPrint1.Enabled = True
-        BtnPrint1.Enabled = True
+        ' Print comes back only when a file reached the printer.
+        BtnPrint1.Enabled = PrintEnabled
 
     End Sub
 

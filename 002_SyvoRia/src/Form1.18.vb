@@ -275,6 +275,8 @@ Partial Public Class Form1
         If SendCommand(DCPHandle, "pSCPISO", BufReceived, ReceivedCount, VarIndex, 10000) = False Then
             BtnFinalClean.BackColor = Color.Red
             MsgBox("Reset of COUNTERS failed, restart the printer and retry", MsgBoxStyle.OkOnly, "User operation needed")
+            usb_close(DCPHandle)
+            DCPHandle = 0
             BtnFinalClean.Enabled = True
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             Exit Sub
@@ -295,6 +297,8 @@ Partial Public Class Form1
                         MsgBox(DCPErrorCode(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2)))))
                     End If
                     BtnFinalClean.BackColor = Color.Red
+                    usb_close(DCPHandle)
+                    DCPHandle = 0
                     BtnFinalClean.Enabled = True
                     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
                     Exit Sub
@@ -310,6 +314,8 @@ Partial Public Class Form1
         If SendCommand(DCPHandle, "CleanP", BufReceived, ReceivedCount, VarIndex, 10000) = False Then
             BtnFinalClean.BackColor = Color.Red
             MsgBox("Flipover reset failed, restart the printer and retry", MsgBoxStyle.OkOnly, "User operation needed")
+            usb_close(DCPHandle)
+            DCPHandle = 0
             BtnFinalClean.Enabled = True
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             Exit Sub
@@ -342,6 +348,8 @@ Partial Public Class Form1
         If SendCommand(DCPHandle, "pSCPISO", BufReceived, ReceivedCount, VarIndex, 10000) = False Then
             AdvanceCleaningButton.BackColor = Color.Red
             MsgBox("Reset of COUNTERS failed, restart the printer and retry", MsgBoxStyle.OkOnly, "User operation needed")
+            usb_close(DCPHandle)
+            DCPHandle = 0
             AdvanceCleaningButton.Enabled = True
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             Exit Sub
@@ -357,6 +365,8 @@ Partial Public Class Form1
                         MsgBox(DCPErrorCode(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2)))))
                     End If
                     AdvanceCleaningButton.BackColor = Color.Red
+                    usb_close(DCPHandle)
+                    DCPHandle = 0
                     AdvanceCleaningButton.Enabled = True
                     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
                     Exit Sub
@@ -374,6 +384,8 @@ Partial Public Class Form1
         If SendCommand(DCPHandle, "CleanP", BufReceived, ReceivedCount, VarIndex, 10000) = False Then
             AdvanceCleaningButton.BackColor = Color.Red
             MsgBox("Flipover reset failed, restart the printer and retry", MsgBoxStyle.OkOnly, "User operation needed")
+            usb_close(DCPHandle)
+            DCPHandle = 0
             AdvanceCleaningButton.Enabled = True
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             Exit Sub

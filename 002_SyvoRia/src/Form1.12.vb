@@ -20,7 +20,8 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
         Dim resp As String = New String(" "c, 128)
         Dim paramstring As String = ""
-        Dim indexCmd As Byte
+        Dim indexCmd As Integer
+        Dim MagCycles As Byte
         Dim Vers As Byte = 1
 
 
@@ -187,8 +188,15 @@ Partial Public Class Form1
 
             End If
         End If
-        ' The count must convert to a Byte from 0 to 255, or CByte throws. "0" runs no cycles.
-        For indexCmd = 1 To CByte(TxtMagCycle.Text)
+        ' The count must be a whole number from 0 to 255, else the run ends with a message. "0"
+        ' runs no cycles.
+        If Not Byte.TryParse(TxtMagCycle.Text, MagCycles) Then
+            MsgBox("Please insert a valid number of cycles, from 0 to 255")
+            Button1.Enabled = True
+            Cursor.Current = Cursors.Default
+            Exit Sub
+        End If
+        For indexCmd = 1 To MagCycles
             ' Track colors are reset for each card, so they show only the current card's result.
             TxtTrack1.BackColor = Color.White
             TxtTrack2.BackColor = Color.White
@@ -369,6 +377,8 @@ Partial Public Class Form1
                     TxtMagCycle.Text -= 1
                     If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
                         WriteMagFailed = True
+                        ' The write's error code, kept before the card moves below overwrite resp.
+                        Dim WriteErrCode As String = resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)
                         ' With one operand a String, + adds numerically here, so "0" becomes "1".
                         ' The count was reset to "0" at the start of the click.
                         TxtMagWriteError.Text += 1
@@ -416,9 +426,9 @@ Partial Public Class Form1
                                 Exit Sub
                             End If
                         End If
-                        ' Without ByPassMagRead a failed write ends the run.
+                        ' Without ByPassMagRead a failed write ends the run, showing the write's error.
                         If Not ByPassMagRead Then
-                            MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
+                            MsgBox(DCPErrorCode(WriteErrCode))
                             Button1.BackColor = Color.Red
                             Button1.Enabled = True
                             Cursor.Current = Cursors.Default
@@ -548,6 +558,8 @@ Partial Public Class Form1
                     paramstring = "mCM 5 2"
                 Case 2
                     paramstring = "mCM 5 2"
+                Case Else
+                    paramstring = "mCM 5 2"
             End Select
             ' After a failed write the failure branch has already sent "mCM 5 2" and "mCM 2 7", so
             ' they are skipped here rather than sent twice. WriteMagFailed goes back to False only
@@ -576,7 +588,8 @@ Partial Public Class Form1
                         Exit Sub
                     End If
                 End If
-                ' Only output choices 0 and 1 also send "mCM 2 7". Choice 2 stops after "mCM 5 2".
+                ' Only output choices 0 and 1 also send "mCM 2 7". Choice 2, or no choice, stops after
+                ' "mCM 5 2".
                 If LstOutputSource.SelectedIndex = 0 Or LstOutputSource.SelectedIndex = 1 Then
                     If SendCommand(DCPHandle, "mCM 2 7", resp, rniBytesWritten, rniBytesRead, 30000) Then
                         If Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then

@@ -62,8 +62,12 @@ Partial Public Class Form1
         Dim selected_reader As String
 
         ' CheckBox4 sends "pSPSC 1 0" and CheckBox5 sends "pSPSC 1 1". Their handlers keep them
-        ' from both being checked, but both may be clear, and then selected_reader is never
-        ' assigned.
+        ' from both being checked, but both may be clear: then no reader is assigned, so nothing
+        ' is read.
+        If CheckBox4.Checked = False And CheckBox5.Checked = False Then
+            MsgBox("Select Contact or Contactless and retry", MsgBoxStyle.Information)
+            Exit Sub
+        End If
         If CheckBox4.Checked = True Then
             If DCProutine.SendCommand(DCPHandle, "pSPSC 1 0", CMD, len_send, len_read, 2000) = True Then
             End If
@@ -242,6 +246,10 @@ Partial Public Class Form1
                 ' "pSCIO 0 0" must be acknowledged before the feed command "mCM 1 2" is sent.
                 If DCProutine.SendCommand(DCPHandle, "pSCIO 0 0", CMD, len_send, len_read, 2000) = True Then
                     If CMD(len_read - 1) <> ACK Then
+                        MsgBox(DCPErrorCode(System.Convert.ToByte(Chr(CMD(len_read - 3)) & Chr(CMD(len_read - 2)))))
+                        Button21.BackColor = Color.Red
+                        Button21.Enabled = True
+                        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
                         Exit Sub
                     End If
 
@@ -260,6 +268,8 @@ Partial Public Class Form1
             Catch ex As Exception
                 MsgBox(" " & vbCrLf & ex.Message)
             End Try
+            Button21.Enabled = True
+            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         End If
     End Sub
 

@@ -118,6 +118,31 @@ Public Class SyvoRiaMagneticTests
     End Sub
 
     <Fact>
+    Public Sub EncodeTestWithNoOutputChosenTakesTheCardOutOfTheEncoder()
+        OnMagneticTab(Sub(f)
+                          f.LstOutputSource.Select()
+                          f.LstOutputSource.SelectedIndex = -1
+                          f.LstOutputSource.SelectedIndex = -1 ' the bound list keeps no selection at the second set
+                          Assert.Equal(-1, f.LstOutputSource.SelectedIndex)
+                          f.ChkRandomData.Checked = True
+                          Press(f.Button1)
+                          Assert.Equal("Prn:0 Flip:1 Smart:0", Ask("pGPCard")) ' as with the out bin: the card waits in the flip-over
+                          Assert.NotEqual(Color.Red, f.Button1.BackColor)
+                          Assert.Empty(Messages)
+                      End Sub, "FeederCards=1")
+    End Sub
+
+    <Fact>
+    Public Sub EncodeTestWithACountThatIsNoNumberIsSaid()
+        OnMagneticTab(Sub(f)
+                          f.TxtMagCycle.Text = "x"
+                          f.Button1.PerformClick()
+                          Assert.True(Said("valid number of cycles"))
+                          Assert.True(f.Button1.Enabled)
+                      End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TrackThatDoesNotReadBackTurnsRed()
         OnMagneticTab(Sub(f)
                           f.TxtTrack1.Text = "ABC123"
@@ -160,6 +185,17 @@ Public Class SyvoRiaMagneticTests
                           Assert.True(Said("Magnetic card detection error"))
                           Assert.Equal(Color.Red, f.TxtTrack1.BackColor)
                           Assert.Equal(Color.Red, f.Button6.BackColor)
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MotorTestSendsTheCardOnAfterAResentFeed()
+        OnMagneticTab(Sub(f)
+                          Ask("mCM 1 2") ' a card waits in the flip-over: the feed is refused with 23 once
+                          f.Button4.PerformClick()
+                          Assert.Equal("Prn:1 Flip:0 Smart:0", Ask("pGPCard"))
+                          Assert.NotEqual(Color.Red, f.Button4.BackColor)
+                          Assert.Empty(Messages)
                       End Sub)
     End Sub
 

@@ -199,7 +199,7 @@ Partial Public Class Form1
             ' The dialog is never shown. It only carries OffsetFile as the path. A missing file, or a
             ' read or send that throws, is said as a failed download, and the file is closed.
             Try
-                Using fs As New System.IO.FileStream(openFileDialogAtDesktop.FileName, FileMode.Open)
+                Using fs As New System.IO.FileStream(openFileDialogAtDesktop.FileName, FileMode.Open, FileAccess.Read)
                     Dim binr As New BinaryReader(fs)
                     Dim BytArr As Byte()
 

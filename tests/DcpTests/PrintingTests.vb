@@ -235,31 +235,20 @@ Public Class SyvoRiaPrintingTests
              End Sub)
     End Sub
 
-    <Fact>
-    Public Sub BrowseToFrontStopsRedWhenTheMoveBackIsRefused()
+    ' Browse to front and the double side test: a refused move of the card back out of the print station stops them red.
+    <Theory>
+    <InlineData("BtnBrowseToFront")>
+    <InlineData("Button13")>
+    Public Sub RefusedMoveBackStopsTheTestRed(button As String)
         UseProgram("002_SyvoRia")
         Scene("FeederCards=0")
         OnUi(Sub()
                  Using f = Started()
+                     Dim b As Button = CType(Field(f, "_" & button), Button)
                      Upon("INSERT", "FeederCards=10", "Refuse=54 mCM 5 2")
-                     Browse(f, f.BtnBrowseToFront)
+                     Browse(f, b)
                      Assert.Equal("Output card error in print station", Messages(1))
-                     Assert.Equal(Color.Red, f.BtnBrowseToFront.BackColor)
-                     f.Close()
-                 End Using
-             End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub DoubleSideTestStopsRedWhenTheMoveBackIsRefused()
-        UseProgram("002_SyvoRia")
-        Scene("FeederCards=0")
-        OnUi(Sub()
-                 Using f = Started()
-                     Upon("INSERT", "FeederCards=10", "Refuse=54 mCM 5 2")
-                     Browse(f, f.Button13)
-                     Assert.Equal("Output card error in print station", Messages(1))
-                     Assert.Equal(Color.Red, f.Button13.BackColor)
+                     Assert.Equal(Color.Red, b.BackColor)
                      f.Close()
                  End Using
              End Sub)

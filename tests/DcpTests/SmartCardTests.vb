@@ -242,32 +242,20 @@ Public Class SyvoRiaSmartCardTests
              End Sub)
     End Sub
 
-    <Fact>
-    Public Sub RefusedInputSourceIsSaidAndTheFeedButtonWorksAgain()
+    <Theory>
+    <InlineData("MC310", "TabPage2", "Button21")>
+    <InlineData("MC110", "TabPage9", "Button66_MC110")>
+    Public Sub RefusedInputSourceIsSaidAndTheFeedButtonWorksAgain(model As String, page As String, button As String)
         OnUi(Sub()
                  Using f = Started()
                      Scene("Refuse=02 pSCIO")
-                     f.TabControlDCP.SelectedTab = f.TabPage2
-                     f.Button21.PerformClick()
+                     f.printer_type.SelectedItem = model
+                     f.TabControlDCP.SelectedTab = CType(Field(f, "_" & page), TabPage)
+                     Dim b As Button = CType(Field(f, "_" & button), Button)
+                     b.PerformClick()
                      Assert.True(Said("Parameter Error"))
-                     Assert.Equal(Color.Red, f.Button21.BackColor)
-                     Assert.True(f.Button21.Enabled)
-                     f.Close()
-                 End Using
-             End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub RefusedInputSourceIsSaidAndTheMC110FeedButtonWorksAgain()
-        OnUi(Sub()
-                 Using f = Started()
-                     Scene("Refuse=02 pSCIO")
-                     f.printer_type.SelectedItem = "MC110"
-                     f.TabControlDCP.SelectedTab = f.TabPage9
-                     f.Button66_MC110.PerformClick()
-                     Assert.True(Said("Parameter Error"))
-                     Assert.Equal(Color.Red, f.Button66_MC110.BackColor)
-                     Assert.True(f.Button66_MC110.Enabled)
+                     Assert.Equal(Color.Red, b.BackColor)
+                     Assert.True(b.Enabled)
                      f.Close()
                  End Using
              End Sub)

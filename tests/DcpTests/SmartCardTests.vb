@@ -1,23 +1,9 @@
 ' Smart card: 001_TalroVo's smart module test tab and 002_SyvoRia's smart card tools and flip-over card
 ' detection, against the printer stand-in and the WinScard stand-in (readers and ATR from the scene).
-Friend Module SmartBench
-
-    ''' <summary>
-    ''' The test runner loads the programs from a shadow copy of the test folder, and Mono looks for a program's
-    ''' native libraries beside the program: lay the WinScard stand-in there too.
-    ''' </summary>
-    Friend Sub ReadersBeside(program As Type)
-        Dim there As String = IO.Path.Combine(IO.Path.GetDirectoryName(program.Assembly.Location), "libWinScard.so")
-        If Not IO.File.Exists(there) Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "libWinScard.so"), there)
-    End Sub
-
-End Module
-
 Public Class TalroVoSmartCardTests
 
     Public Sub New()
         UseProgram("001_TalroVo")
-        ReadersBeside(GetType(TalroVo.Form1))
     End Sub
 
     ' The tab lock lets the smart tab run only once the earlier tabs were passed (TabSelected 2).
@@ -100,7 +86,6 @@ Public Class SyvoRiaSmartCardTests
     ' The printer already has its serial number (else the window asks for one).
     Public Sub New()
         UseSyvoRiaWithSerial()
-        ReadersBeside(GetType(SyvoRia.Form1))
     End Sub
 
     Private Shared Function Started() As SyvoRia.Form1

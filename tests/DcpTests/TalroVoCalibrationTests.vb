@@ -4,7 +4,6 @@ Public Class TalroVoCalibrationTests
     <Fact>
     Public Sub SensorsAllGreenMoveOnToTheSmartTab()
         UseProgram("001_TalroVo")
-        ReadersBeside(GetType(TalroVo.Form1))
         InWindow(Of TalroVo.Form1)(Sub(f)
             f.GetType().GetField("TabSelected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, CByte(1)) ' as Next on tab 1 leaves it
             f.TabControlDCP.SelectedTab = f.TabPage2

@@ -47,29 +47,21 @@ Public Class TalroVoCalibrationTests
         End Sub)
     End Sub
 
+    ' Both forms of CalibrateSensor: synchro from the lowest PWM, outbin from a start value.
     <Fact>
     Public Sub ARefusedSensorStepIsSaidAndEndsTheCalibration()
         UseProgram("001_TalroVo")
         Scene("Refuse=10 pSST")
         InWindow(Of TalroVo.Form1)(Sub(f)
             f.TabControlDCP.SelectedTab = f.TabPage2
-            f.BtnCalibSenSynchro.PerformClick()
-            Assert.True(Said("Sensor Error"))
+            For Each b In {f.BtnCalibSenSynchro, f.BtnCalibSenOutbin}
+                Answer()
+                b.PerformClick()
+                Assert.True(Said("Sensor Error"))
+                Assert.True(b.Enabled)
+            Next
             Assert.NotEqual(Color.LightGreen, f.BtnSenSynchro.BackColor)
-            Assert.True(f.BtnCalibSenSynchro.Enabled)
-        End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub ARefusedOutbinStepIsSaidAndEndsTheCalibration()
-        UseProgram("001_TalroVo")
-        Scene("Refuse=10 pSST")
-        InWindow(Of TalroVo.Form1)(Sub(f)
-            f.TabControlDCP.SelectedTab = f.TabPage2
-            f.BtnCalibSenOutbin.PerformClick()
-            Assert.True(Said("Sensor Error"))
             Assert.NotEqual(Color.LightGreen, f.BtnSenOutbin.BackColor)
-            Assert.True(f.BtnCalibSenOutbin.Enabled)
         End Sub)
     End Sub
 

@@ -220,8 +220,6 @@ Partial Public Class Form1
                         PrintEnabled = True
                         StrTemp = "Download of file: " & openFileDialogAtDesktop.FileName & " passed"
                     End If
-                    binr.Close()
-                    fs.Close()
                 End Using
             Catch ex As Exception
                 MsgBox("File download failed, restart the printer and retry or check if the file exists in the file path" & vbLf & vbCr & ex.Message)

@@ -74,7 +74,7 @@ Partial Public Class Form1
             ' moved.
             If DCProutine.SendCommand(DCPHandle, "pSCIO 0 0", answerBuffer, ErrorCode, numOfBytesRead, 2000) Then
                 ' Command execution OK.
-                If answerBuffer(numOfBytesRead - 1) = &H6 Then
+                If answerBuffer(numOfBytesRead - 1) = ACK Then
 
                     ' The button colour doubles as the stop flag. Every failure branch paints it
                     ' Red, which ends the loop, and j drops only when a card's last move is
@@ -85,15 +85,15 @@ Partial Public Class Form1
                         ' after the last one, "mCM 5 6", is acknowledged.
                         If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                             ' Command execution OK.
-                            If answerBuffer(numOfBytesRead - 1) = &H6 Then
+                            If answerBuffer(numOfBytesRead - 1) = ACK Then
 
                                 If DCProutine.SendCommand(DCPHandle, "mCM 2 5", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                                     ' Command execution OK.
-                                    If answerBuffer(numOfBytesRead - 1) = &H6 Then
+                                    If answerBuffer(numOfBytesRead - 1) = ACK Then
 
                                         If DCProutine.SendCommand(DCPHandle, "mCM 5 6", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                                             ' Command execution OK.
-                                            If answerBuffer(numOfBytesRead - 1) = &H6 Then
+                                            If answerBuffer(numOfBytesRead - 1) = ACK Then
                                                 BtnBrowseToBack.BackColor = Color.LightGreen
                                                 myOutput = "Feeder to Rear outbin: passed"
                                                 j = j - 1
@@ -143,7 +143,7 @@ Partial Public Class Form1
                                     ' reply checked below is the retry's own.
                                     If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                                         ' Command execution OK.
-                                        If answerBuffer(numOfBytesRead - 1) <> &H6 Then
+                                        If answerBuffer(numOfBytesRead - 1) <> ACK Then
                                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(answerBuffer(numOfBytesRead - 3)) & Chr(answerBuffer(numOfBytesRead - 2)))))
                                             BtnBrowseToBack.BackColor = Color.Red
                                             myOutput = "Feeder to Rear outbin: failed :Error code 23: INPUT CARD ERROR IN FLIPOVER STATION"
@@ -253,26 +253,26 @@ Partial Public Class Form1
 
             If DCProutine.SendCommand(DCPHandle, "pSCIO 0 0", answerBuffer, ErrorCode, numOfBytesRead, 2000) Then
                 ' Command execution OK.
-                If answerBuffer(numOfBytesRead - 1) = &H6 Then
+                If answerBuffer(numOfBytesRead - 1) = ACK Then
 
                     ' As in the rear test, Red stops the loop, and j drops only when "mCM 2 7" is
                     ' acknowledged.
                     While ((j > 0) And (Not (BtnBrowseToFront.BackColor = Color.Red)))
                         If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                             ' Command execution OK.
-                            If answerBuffer(numOfBytesRead - 1) = &H6 Then
+                            If answerBuffer(numOfBytesRead - 1) = ACK Then
                                 If DCProutine.SendCommand(DCPHandle, "mCM 2 5", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                                     ' Command execution OK.
-                                    If answerBuffer(numOfBytesRead - 1) = &H6 Then
+                                    If answerBuffer(numOfBytesRead - 1) = ACK Then
                                         If DCProutine.SendCommand(DCPHandle, "mCM 5 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                                             ' Command execution OK.
-                                            If answerBuffer(numOfBytesRead - 1) = &H6 Then
+                                            If answerBuffer(numOfBytesRead - 1) = ACK Then
 
                                                 ' A card counts only after all four moves have been
                                                 ' acknowledged in order.
                                                 If DCProutine.SendCommand(DCPHandle, "mCM 2 7", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                                                     ' Command execution OK.
-                                                    If answerBuffer(numOfBytesRead - 1) = &H6 Then
+                                                    If answerBuffer(numOfBytesRead - 1) = ACK Then
                                                         BtnBrowseToFront.BackColor = Color.LightGreen
                                                         myOutput = "Feeder to Front outbin: passed"
                                                         j = j - 1
@@ -323,7 +323,7 @@ Partial Public Class Form1
                                 If ((Chr(answerBuffer(numOfBytesRead - 3)) & Chr(answerBuffer(numOfBytesRead - 2))) = "23") Then
                                     If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                                         ' Command execution OK.
-                                        If answerBuffer(numOfBytesRead - 1) <> &H6 Then
+                                        If answerBuffer(numOfBytesRead - 1) <> ACK Then
                                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(answerBuffer(numOfBytesRead - 3)) & Chr(answerBuffer(numOfBytesRead - 2)))))
                                             BtnBrowseToFront.BackColor = Color.Red
                                             myOutput = "Feeder to Front outbin: failed: Error code 23: INPUT CARD ERROR IN FLIPOVER STATION"
@@ -350,17 +350,17 @@ Partial Public Class Form1
                     While ((j > 0) And (Not (BtnBrowseToFront.BackColor = Color.Red)))
                         If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                             ' Command execution OK.
-                            If answerBuffer(numOfBytesRead - 1) = &H6 Then
+                            If answerBuffer(numOfBytesRead - 1) = ACK Then
                                 If DCProutine.SendCommand(DCPHandle, "mCM 2 5", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                                     ' Command execution OK.
-                                    If answerBuffer(numOfBytesRead - 1) = &H6 Then
+                                    If answerBuffer(numOfBytesRead - 1) = ACK Then
                                         If DCProutine.SendCommand(DCPHandle, "mCM 5 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                                             ' Command execution OK.
-                                            If answerBuffer(numOfBytesRead - 1) = &H6 Then
+                                            If answerBuffer(numOfBytesRead - 1) = ACK Then
 
                                                 If DCProutine.SendCommand(DCPHandle, "mCM 2 7", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                                                     ' Command execution OK.
-                                                    If answerBuffer(numOfBytesRead - 1) = &H6 Then
+                                                    If answerBuffer(numOfBytesRead - 1) = ACK Then
                                                         BtnBrowseToFront.BackColor = Color.LightGreen
                                                         myOutput = "Feeder to Front outbin: passed"
                                                         j = j - 1
@@ -396,7 +396,7 @@ Partial Public Class Form1
                                 If ((Chr(answerBuffer(numOfBytesRead - 3)) & Chr(answerBuffer(numOfBytesRead - 2))) = "23") Then
                                     If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
                                         ' Command execution OK.
-                                        If answerBuffer(numOfBytesRead - 1) <> &H6 Then
+                                        If answerBuffer(numOfBytesRead - 1) <> ACK Then
                                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(answerBuffer(numOfBytesRead - 3)) & Chr(answerBuffer(numOfBytesRead - 2)))))
                                             BtnBrowseToFront.BackColor = Color.Red
                                             myOutput = "Feeder to Front outbin: failed: Error code 23: INPUT CARD ERROR IN FLIPOVER STATION"

@@ -60,18 +60,18 @@ Partial Public Class Form1
                     ' NACK, the two bytes before it are ASCII digits of the error code. For
                     ' example, '2','3' gives "23", and Convert.ToByte gives 23, the index into
                     ' DCPErrorCode.
-                    If DCPbufferRX(DCPbufferRXTot - 1) = 6 Then 'is an ACK
+                    If DCPbufferRX(DCPbufferRXTot - 1) = ACK Then 'is an ACK
                         ' Red is the only stop signal apart from the count. Every failure branch
                         ' that sets Red ends the loop after the current pass. A pass that neither
                         ' counts a card nor sets Red repeats the cycle.
                         Do While grossness > 0 And Button13.BackColor <> Color.Red
 
                             If SendCommand(DCPHandle, "mCM 1 2", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 10000) Then 'Here if ACK or NACK is returned
-                                If DCPbufferRX(DCPbufferRXTot - 1) = 6 Then 'is an ACK
+                                If DCPbufferRX(DCPbufferRXTot - 1) = ACK Then 'is an ACK
                                     If SendCommand(DCPHandle, "mCM 2 5", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 10000) Then 'Here if ACK or NACK is returned
-                                        If DCPbufferRX(DCPbufferRXTot - 1) = 6 Then 'is an ACK
+                                        If DCPbufferRX(DCPbufferRXTot - 1) = ACK Then 'is an ACK
                                             If SendCommand(DCPHandle, "mCM 5 2", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 10000) Then 'Here if ACK or NACK is returned
-                                                If DCPbufferRX(DCPbufferRXTot - 1) = 6 Then 'is an ACK
+                                                If DCPbufferRX(DCPbufferRXTot - 1) = ACK Then 'is an ACK
                                                     ' The flip sequence runs only when double-sided
                                                     ' browse is enabled and Vers1.Type is nonzero.
                                                     ' Otherwise the card goes straight from the encoding
@@ -79,16 +79,16 @@ Partial Public Class Form1
                                                     If EnableDSbrowse = True And Vers1.Type <> 0 Then
                                                         'SEND COMMAND TO SET TO CONTRACT SIDE (EJECT SIDE) 
                                                         If SendCommand(DCPHandle, "pSFOO 99", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 10000) Then 'Here if ACK or NACK is returned
-                                                            If DCPbufferRX(DCPbufferRXTot - 1) = 6 Then 'is an ACK
+                                                            If DCPbufferRX(DCPbufferRXTot - 1) = ACK Then 'is an ACK
                                                                 'SEND COMMAND TO FLIP BACK
                                                                 If SendCommand(DCPHandle, "mRp 1", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 10000) Then 'Here if ACK or NACK is returned
-                                                                    If DCPbufferRX(DCPbufferRXTot - 1) = 6 Then 'is an ACK
+                                                                    If DCPbufferRX(DCPbufferRXTot - 1) = ACK Then 'is an ACK
                                                                         'SEND COMMAND TO MOVE FROM OPTIONAL ENCODING STATION TO CONTACT STATION
                                                                         If SendCommand(DCPHandle, "mCM 2 5", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 10000) Then 'Here if ACK or NACK is returned
-                                                                            If DCPbufferRX(DCPbufferRXTot - 1) = 6 Then 'is an ACK
+                                                                            If DCPbufferRX(DCPbufferRXTot - 1) = ACK Then 'is an ACK
                                                                                 'SEND COMMAND TO MOVE FROM CONTACT STATION TO ENCODING STATION
                                                                                 If SendCommand(DCPHandle, "mCM 5 2", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 10000) Then 'Here if ACK or NACK is returned
-                                                                                    If DCPbufferRX(DCPbufferRXTot - 1) = 6 Then 'is an ACK
+                                                                                    If DCPbufferRX(DCPbufferRXTot - 1) = ACK Then 'is an ACK
                                                                                     Else
                                                                                         ' If the code digits index past the end of
                                                                                         ' DCPErrorCode, or are not digits, this throws. The
@@ -123,7 +123,7 @@ Partial Public Class Form1
                                                                     End If
                                                                     'SEND COMMAND TO MOVE FROM ENCODING STATION TO OUTPUT
                                                                     If SendCommand(DCPHandle, "mCM 2 7", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 10000) Then 'Here if ACK or NACK is returned
-                                                                        If DCPbufferRX(DCPbufferRXTot - 1) = 6 Then 'is an ACK
+                                                                        If DCPbufferRX(DCPbufferRXTot - 1) = ACK Then 'is an ACK
                                                                             ' A failure of the flip steps above stays: the card goes out, but is not counted.
                                                                             If Button13.BackColor <> Color.Red Then
                                                                                 Button13.BackColor = Color.LightGreen
@@ -156,7 +156,7 @@ Partial Public Class Form1
                                                     Else
                                                         'SEND COMMAND TO MOVE FROM ENCODING STATION TO OUTPUT
                                                         If SendCommand(DCPHandle, "mCM 2 7", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 10000) Then 'Here if ACK or NACK is returned
-                                                            If DCPbufferRX(DCPbufferRXTot - 1) = 6 Then 'is an ACK
+                                                            If DCPbufferRX(DCPbufferRXTot - 1) = ACK Then 'is an ACK
                                                                 Button13.BackColor = Color.LightGreen
                                                                 retString = "Double side card movement: passed"
                                                                 grossness -= 1
@@ -194,7 +194,7 @@ Partial Public Class Form1
                                     'check for an NACK 23
                                 ElseIf Chr(DCPbufferRX(DCPbufferRXTot - 3)) & Chr(DCPbufferRX(DCPbufferRXTot - 2)) = "23" Then
                                     If SendCommand(DCPHandle, "mCM 1 2", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 10000) Then 'Here if ACK or NACK is returned
-                                        If DCPbufferRX(DCPbufferRXTot - 1) <> 6 Then
+                                        If DCPbufferRX(DCPbufferRXTot - 1) <> ACK Then
                                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(DCPbufferRX(DCPbufferRXTot - 3)) & Chr(DCPbufferRX(DCPbufferRXTot - 2)))))
                                             Button13.BackColor = Color.Red
                                             retString = "Double side card movement: failed: eRROR CODE 23: INPUT CARD ERROR IN FLIPOVER STATION"
@@ -276,9 +276,9 @@ Partial Public Class Form1
             ' CleanP is sent a second time only when the first reply is not an ACK. An ACK from
             ' either attempt unlocks BtnBrowseToBack.
             If SendCommand(DCPHandle, "CleanP", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 5000) Then 'Here if ACK or NACK is returned
-                If DCPbufferRX(DCPbufferRXTot - 1) <> 6 Then
+                If DCPbufferRX(DCPbufferRXTot - 1) <> ACK Then
                     If SendCommand(DCPHandle, "CleanP", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 5000) Then 'Here if ACK or NACK is returned
-                        If DCPbufferRX(DCPbufferRXTot - 1) <> 6 Then
+                        If DCPbufferRX(DCPbufferRXTot - 1) <> ACK Then
                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(DCPbufferRX(DCPbufferRXTot - 3)) & Chr(DCPbufferRX(DCPbufferRXTot - 2)))))
                         Else
                             BtnBrowseToBack.Enabled = True
@@ -421,9 +421,9 @@ Partial Public Class Form1
         retstring = "Configure TEST Tab: Clean Path clicked on: " & DateTime.Today & " " & TimeString
         If DCPHandle > 0 Then
             If SendCommand(DCPHandle, "CleanP", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 5000) Then 'Here if ACK or NACK is returned
-                If DCPbufferRX(DCPbufferRXTot - 1) <> 6 Then
+                If DCPbufferRX(DCPbufferRXTot - 1) <> ACK Then
                     If SendCommand(DCPHandle, "CleanP", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 5000) Then 'Here if ACK or NACK is returned
-                        If DCPbufferRX(DCPbufferRXTot - 1) <> 6 Then
+                        If DCPbufferRX(DCPbufferRXTot - 1) <> ACK Then
                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(DCPbufferRX(DCPbufferRXTot - 3)) & Chr(DCPbufferRX(DCPbufferRXTot - 2)))))
                         Else
 
@@ -470,9 +470,9 @@ Partial Public Class Form1
         retstring = "PRINT TEST Tab: Clean Path clicked on: " & DateTime.Today & " " & TimeString
         If DCPHandle > 0 Then
             If SendCommand(DCPHandle, "CleanP", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 5000) Then 'Here if ACK or NACK is returned
-                If DCPbufferRX(DCPbufferRXTot - 1) <> 6 Then
+                If DCPbufferRX(DCPbufferRXTot - 1) <> ACK Then
                     If SendCommand(DCPHandle, "CleanP", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 5000) Then 'Here if ACK or NACK is returned
-                        If DCPbufferRX(DCPbufferRXTot - 1) <> 6 Then
+                        If DCPbufferRX(DCPbufferRXTot - 1) <> ACK Then
                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(DCPbufferRX(DCPbufferRXTot - 3)) & Chr(DCPbufferRX(DCPbufferRXTot - 2)))))
                         Else
 
@@ -535,9 +535,9 @@ Partial Public Class Form1
         retstring = "COLOR PANEL LED TEST Tab: Clean Path clicked on: " & DateTime.Today & " " & TimeString
         If DCPHandle > 0 Then
             If SendCommand(DCPHandle, "CleanP", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 5000) Then 'Here if ACK or NACK is returned
-                If DCPbufferRX(DCPbufferRXTot - 1) <> 6 Then
+                If DCPbufferRX(DCPbufferRXTot - 1) <> ACK Then
                     If SendCommand(DCPHandle, "CleanP", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 5000) Then 'Here if ACK or NACK is returned
-                        If DCPbufferRX(DCPbufferRXTot - 1) <> 6 Then
+                        If DCPbufferRX(DCPbufferRXTot - 1) <> ACK Then
                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(DCPbufferRX(DCPbufferRXTot - 3)) & Chr(DCPbufferRX(DCPbufferRXTot - 2)))))
                         Else
 

@@ -54,7 +54,7 @@ Partial Public Class Form1
             ' two bytes before it form the error code given to DCPErrorCode. A failing reply must
             ' be at least three bytes long for Substring to reach the code. Every command below is
             ' checked the same way.
-            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                 MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
             Else
 
@@ -64,7 +64,7 @@ Partial Public Class Form1
 
         End If
         If SendCommand(DCPHandle, "pSMS 2800 2800", resp, rniBytesWritten, rniBytesRead, 30000) Then
-            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                 MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
             Else
 
@@ -81,7 +81,7 @@ Partial Public Class Form1
         If TxtTrack1.Enabled Then
 
             If SendCommand(DCPHandle, "pSMT 1 1", resp, rniBytesWritten, rniBytesRead, 30000) Then
-                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                     MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                 Else
 
@@ -93,7 +93,7 @@ Partial Public Class Form1
                 Exit Sub
             End If
             If SendCommand(DCPHandle, "eMb 1 " + TxtTrack1.Text, resp, rniBytesWritten, rniBytesRead, 30000) Then
-                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                     MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                 Else
 
@@ -110,7 +110,7 @@ Partial Public Class Form1
             ' Vers1.Magnetic is doubled into the track type, so 1 sends "pSMT 2 2" and 2 sends
             ' "pSMT 2 4".
             If SendCommand(DCPHandle, "pSMT 2 " + (Vers1.Magnetic * 2).ToString, resp, rniBytesWritten, rniBytesRead, 30000) Then
-                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                     MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                 Else
 
@@ -122,7 +122,7 @@ Partial Public Class Form1
                 Exit Sub
             End If
             If SendCommand(DCPHandle, "eMb 2 " + TxtTrack2.Text, resp, rniBytesWritten, rniBytesRead, 30000) Then
-                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                     MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                 Else
 
@@ -137,7 +137,7 @@ Partial Public Class Form1
         End If
         If TxtTrack3.Enabled Then
             If SendCommand(DCPHandle, "pSMT 3 3", resp, rniBytesWritten, rniBytesRead, 30000) Then
-                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                     MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                 Else
 
@@ -149,7 +149,7 @@ Partial Public Class Form1
                 Exit Sub
             End If
             If SendCommand(DCPHandle, "eMb 3 " + TxtTrack3.Text, resp, rniBytesWritten, rniBytesRead, 30000) Then
-                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                     MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                 Else
 
@@ -179,7 +179,7 @@ Partial Public Class Form1
         End Select
         ' A non-ACK reply ends the run before any card is fed.
         If SendCommand(DCPHandle, paramstring, resp, rniBytesWritten, rniBytesRead, 30000) Then
-            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                 MsgBox("Set of input/output source failed, restart the printer and retry")
                 Button1.Enabled = True
                 Cursor.Current = Cursors.Default
@@ -213,15 +213,15 @@ Partial Public Class Form1
 
             End If
             If SendCommand(DCPHandle, paramstring, resp, rniBytesWritten, rniBytesRead, 15000) Then
-                If Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                If Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                     ' Error 53 on this move gets one retry. Any other code, or a second error
                     ' reply, ends the run with the button red.
                     If SendCommand(DCPHandle, "mCM 2 5", resp, rniBytesWritten, rniBytesRead, 5000) Then
-                        If Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                        If Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
 
                         ElseIf resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1) = "53" Then
                             If SendCommand(DCPHandle, "mCM 2 5", resp, rniBytesWritten, rniBytesRead, 5000) Then
-                                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                                     MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                                     Button1.BackColor = Color.Red
                                     Button1.Enabled = True
@@ -245,7 +245,7 @@ Partial Public Class Form1
                     ' ends the run.
                     If resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1) = "23" Then
                         If SendCommand(DCPHandle, paramstring, resp, rniBytesWritten, rniBytesRead, 10000) Then
-                            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                                 MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                                 Button1.BackColor = Color.Red
                                 Button1.Enabled = True
@@ -253,11 +253,11 @@ Partial Public Class Form1
                                 Exit Sub
                             Else
                                 If SendCommand(DCPHandle, "mCM 2 5", resp, rniBytesWritten, rniBytesRead, 5000) Then
-                                    If Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                                    If Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
 
                                     ElseIf resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1) = "53" Then
                                         If SendCommand(DCPHandle, "mCM 2 5", resp, rniBytesWritten, rniBytesRead, 5000) Then
-                                            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                                            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                                                 MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                                                 Button1.BackColor = Color.Red
                                                 Button1.Enabled = True
@@ -330,7 +330,7 @@ Partial Public Class Form1
                     ' 1 = 67 characters from MagChar.
                     TxtTrack1.Text = pGSN.SerialNumber + "=" + GenerateRndString(MagChar, 76 - pGSN.SerialNumber.Length - 1)
                     If SendCommand(DCPHandle, "eMb 1 " + TxtTrack1.Text, resp, rniBytesWritten, rniBytesRead, 5000) Then
-                        If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                        If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                             MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                             Button1.BackColor = Color.Red
                             Button1.Enabled = True
@@ -344,7 +344,7 @@ Partial Public Class Form1
                     ' an 8-character serial that leaves 28 or 60 characters from MagNum.
                     TxtTrack2.Text = pGSN.SerialNumber + "=" + GenerateRndString(MagNum, If(Vers1.Magnetic = 1, 37 - pGSN.SerialNumber.Length - 1, 69 - pGSN.SerialNumber.Length - 1))
                     If SendCommand(DCPHandle, "eMb 2 " + TxtTrack2.Text, resp, rniBytesWritten, rniBytesRead, 5000) Then
-                        If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                        If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                             MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                             Button1.BackColor = Color.Red
                             Button1.Enabled = True
@@ -358,7 +358,7 @@ Partial Public Class Form1
                     ' MagNum.
                     TxtTrack3.Text = pGSN.SerialNumber + "=" + GenerateRndString(MagNum, 104 - pGSN.SerialNumber.Length - 1)
                     If SendCommand(DCPHandle, "eMb 3 " + TxtTrack3.Text, resp, rniBytesWritten, rniBytesRead, 5000) Then
-                        If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                        If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                             MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                             Button1.BackColor = Color.Red
                             Button1.Enabled = True
@@ -375,7 +375,7 @@ Partial Public Class Form1
                     ' write that got a reply, failed or not. The text is converted to a number
                     ' implicitly, so it must stay numeric.
                     TxtMagCycle.Text -= 1
-                    If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                    If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                         WriteMagFailed = True
                         ' The write's error code, kept before the card moves below overwrite resp.
                         Dim WriteErrCode As String = resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)
@@ -390,7 +390,7 @@ Partial Public Class Form1
 
                             If MsgBox("An Error happen during magnetic stripe writing, do you want to continue?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                                 If SendCommand(DCPHandle, "mCM 5 2", resp, rniBytesWritten, rniBytesRead, 10000) Then
-                                    If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                                    If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                                         MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                                         Button1.Enabled = True
                                         Cursor.Current = Cursors.Default
@@ -398,7 +398,7 @@ Partial Public Class Form1
                                     End If
                                 End If
                                 If SendCommand(DCPHandle, "mCM 2 7", resp, rniBytesWritten, rniBytesRead, 10000) Then
-                                    If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                                    If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                                         MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                                         Button1.Enabled = True
                                         Cursor.Current = Cursors.Default
@@ -411,7 +411,7 @@ Partial Public Class Form1
                             End If
                         End If
                         If SendCommand(DCPHandle, "mCM 5 2", resp, rniBytesWritten, rniBytesRead, 10000) Then
-                            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                                 MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                                 Button1.Enabled = True
                                 Cursor.Current = Cursors.Default
@@ -419,7 +419,7 @@ Partial Public Class Form1
                             End If
                         End If
                         If SendCommand(DCPHandle, "mCM 2 7", resp, rniBytesWritten, rniBytesRead, 10000) Then
-                            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                                 MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                                 Button1.Enabled = True
                                 Cursor.Current = Cursors.Default
@@ -473,7 +473,7 @@ Partial Public Class Form1
                             ' With Vers1.Magnetic 1 the tracks are read with "eMr 0" and fetched
                             ' one by one with "eMbr 1" to "eMbr 3". With 2 only track 2 is read.
                             If SendCommand(DCPHandle, "eMr 0", resp, rniBytesWritten, rniBytesRead, 5000) Then
-                                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                                     MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                                     Button1.BackColor = Color.Red
                                     Button1.Enabled = True
@@ -486,7 +486,7 @@ Partial Public Class Form1
 
                             For index2 As Integer = 1 To 3
                                 If SendCommand(DCPHandle, paramstring + index2.ToString, resp, rniBytesWritten, rniBytesRead, 5000) Then
-                                    If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                                    If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                                         MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                                         Button1.BackColor = Color.Red
                                         Select Case index2
@@ -531,7 +531,7 @@ Partial Public Class Form1
                         Case 2
                             paramstring = "eMr 2"
                             If SendCommand(DCPHandle, paramstring, resp, rniBytesWritten, rniBytesRead, 10000) Then
-                                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                                     MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                                     Button1.BackColor = Color.Red
                                     TxtTrack2.BackColor = Color.Red
@@ -566,11 +566,11 @@ Partial Public Class Form1
             ' on a write that returns ACK.
             If Not WriteMagFailed Then
                 If SendCommand(DCPHandle, paramstring, resp, rniBytesWritten, rniBytesRead, 30000) Then
-                    If Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                    If Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
 
                     ElseIf resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1) = "54" Or resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1) = "56" Then
                         If SendCommand(DCPHandle, paramstring, resp, rniBytesWritten, rniBytesRead, 5000) Then
-                            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                            If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                                 MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                                 Button1.BackColor = Color.Red
                                 Button1.Enabled = True
@@ -592,11 +592,11 @@ Partial Public Class Form1
                 ' "mCM 5 2".
                 If LstOutputSource.SelectedIndex = 0 Or LstOutputSource.SelectedIndex = 1 Then
                     If SendCommand(DCPHandle, "mCM 2 7", resp, rniBytesWritten, rniBytesRead, 30000) Then
-                        If Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                        If Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
 
                         ElseIf resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1) = "24" Then
                             If SendCommand(DCPHandle, "mCM 2 7", resp, rniBytesWritten, rniBytesRead, 5000) Then
-                                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = &H6 Then
+                                If Not Asc(resp.Substring(rniBytesRead - 1, 1)) = ACK Then
                                     MsgBox(DCPErrorCode(resp.Substring(rniBytesRead - 3, 1) + resp.Substring(rniBytesRead - 2, 1)))
                                     Button1.BackColor = Color.Red
                                     Button1.Enabled = True

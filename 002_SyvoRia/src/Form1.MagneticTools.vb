@@ -32,12 +32,12 @@ Partial Public Class Form1
                 ' The byte just before DataOffset is the status, and 6 means success. Any other
                 ' value means the two bytes before it hold the error code, so DataOffset must be
                 ' at least 3.
-                If ByteBuffer(DataOffset - 1) <> 6 Then
+                If ByteBuffer(DataOffset - 1) <> ACK Then
 
                     ' This retry resends the same command. If the USB send itself fails here, no
                     ' message is shown.
                     If DCProutine.SendCommand(DCPHandle, "CleanP", ByteBuffer, ByteLength, DataOffset, 5000) Then
-                        If ByteBuffer(DataOffset - 1) <> 6 Then
+                        If ByteBuffer(DataOffset - 1) <> ACK Then
                             ' The two digit characters are joined and parsed, so bytes "4" and "1"
                             ' become Convert.ToByte("41") = 41, the index into DCPErrorCode.
                             MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
@@ -72,7 +72,7 @@ Partial Public Class Form1
         End If
 
         If DCProutine.SendCommand(DCPHandle, "pGMSP", BufStr, ByteLength, DataOffset, 30000) Then
-            If Asc(BufStr.Substring(DataOffset - 1, 1)) = 6 Then
+            If Asc(BufStr.Substring(DataOffset - 1, 1)) = ACK Then
                 ' NextPosition is a Byte, so every position parsed from the reply has to stay
                 ' below 256.
                 Dim NextPosition As Byte = 0
@@ -108,7 +108,7 @@ Partial Public Class Form1
 
         ' The values go out in the same order pGMSP reported them: TextBox3, TextBox2, TextBox1.
         If DCProutine.SendCommand(DCPHandle, "pSMSP " + TextBox3.Text + " " + TextBox2.Text + " " + TextBox1.Text, BufStr, ByteLength, DataOffset, 30000) Then
-            If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+            If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                 MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
             End If
         Else
@@ -134,9 +134,9 @@ Partial Public Class Form1
 
         BufStr = New String(Chr(32), 128)
         If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, ByteLength, DataOffset, 10000) Then
-            If ByteBuffer(DataOffset - 1) = 6 Then
+            If ByteBuffer(DataOffset - 1) = ACK Then
                 If DCProutine.SendCommand(DCPHandle, "mCM 2 5", ByteBuffer, ByteLength, DataOffset, 10000) Then
-                    If ByteBuffer(DataOffset - 1) = 6 Then
+                    If ByteBuffer(DataOffset - 1) = ACK Then
                     Else
                         MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
                         Button4.BackColor = Color.Red
@@ -149,11 +149,11 @@ Partial Public Class Form1
                 ' and only an error on that retry is shown; after it mCM 2 5 follows as above.
                 If CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2))) = "23" Then
                     If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, ByteLength, DataOffset, 10000) Then
-                        If ByteBuffer(DataOffset - 1) <> 6 Then
+                        If ByteBuffer(DataOffset - 1) <> ACK Then
                             MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
                             Button4.BackColor = Color.Red
                         ElseIf DCProutine.SendCommand(DCPHandle, "mCM 2 5", ByteBuffer, ByteLength, DataOffset, 10000) Then
-                            If ByteBuffer(DataOffset - 1) <> 6 Then
+                            If ByteBuffer(DataOffset - 1) <> ACK Then
                                 MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
                                 Button4.BackColor = Color.Red
                             End If
@@ -201,7 +201,7 @@ Partial Public Class Form1
 
         If TxtTrack1.Enabled = True Then
             If DCProutine.SendCommand(DCPHandle, "pSMT 1 1", BufStr, ByteLength, DataOffset, 30000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                     MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                 End If
             Else
@@ -212,7 +212,7 @@ Partial Public Class Form1
             End If
 
             If DCProutine.SendCommand(DCPHandle, "eMb 1 " + TxtTrack1.Text, BufStr, ByteLength, DataOffset, 30000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                     MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                 End If
             Else
@@ -228,7 +228,7 @@ Partial Public Class Form1
             ' The track 2 setting is twice Vers1.Magnetic; for example, Magnetic = 1 sends "pSMT 2
             ' 2".
             If DCProutine.SendCommand(DCPHandle, "pSMT 2 " + (Vers1.Magnetic * 2).ToString, BufStr, ByteLength, DataOffset, 30000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                     MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                 End If
             Else
@@ -239,7 +239,7 @@ Partial Public Class Form1
             End If
 
             If DCProutine.SendCommand(DCPHandle, "eMb 2 " + TxtTrack2.Text, BufStr, ByteLength, DataOffset, 30000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                     MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                 End If
             Else
@@ -253,7 +253,7 @@ Partial Public Class Form1
         If TxtTrack3.Enabled = True Then
 
             If DCProutine.SendCommand(DCPHandle, "pSMT 3 3", BufStr, ByteLength, DataOffset, 30000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                     MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                 End If
             Else
@@ -264,7 +264,7 @@ Partial Public Class Form1
             End If
 
             If DCProutine.SendCommand(DCPHandle, "eMb 3 " + TxtTrack3.Text, BufStr, ByteLength, DataOffset, 30000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                     MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                 End If
             Else
@@ -284,7 +284,7 @@ Partial Public Class Form1
             TxtTrack1.Text = pGSN.SerialNumber & "=" & GenerateRndString(MagChar, 76 - pGSN.SerialNumber.Length - 1)
 
             If DCProutine.SendCommand(DCPHandle, "eMb 1 " + TxtTrack1.Text, BufStr, ByteLength, DataOffset, 5000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                     MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                     Button5.BackColor = Color.Red
                     Button5.Enabled = True
@@ -296,7 +296,7 @@ Partial Public Class Form1
             ' between them.
             Wait_ms(10)
             If DCProutine.SendCommand(DCPHandle, "eMw 1", BufStr, ByteLength, DataOffset, 5000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                     MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                     Button5.BackColor = Color.Red
                     Button5.Enabled = True
@@ -319,7 +319,7 @@ Partial Public Class Form1
                 TxtTrack2.Text = pGSN.SerialNumber & "=" & GenerateRndString(MagNum, 69 - pGSN.SerialNumber.Length - 1)
             End If
             If DCProutine.SendCommand(DCPHandle, "eMb 2 " + TxtTrack2.Text, BufStr, ByteLength, DataOffset, 5000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                     MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                     Button5.BackColor = Color.Red
                     Button5.Enabled = True
@@ -329,7 +329,7 @@ Partial Public Class Form1
             End If
             Wait_ms(10)
             If DCProutine.SendCommand(DCPHandle, "eMw 2", BufStr, ByteLength, DataOffset, 5000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                     MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                     Button5.BackColor = Color.Red
                     Button5.Enabled = True
@@ -345,7 +345,7 @@ Partial Public Class Form1
             ' Track 3 totals 104 digits, including the serial and the "=".
             TxtTrack3.Text = pGSN.SerialNumber & "=" & GenerateRndString(MagNum, 104 - pGSN.SerialNumber.Length - 1)
             If DCProutine.SendCommand(DCPHandle, "eMb 3 " + TxtTrack3.Text, BufStr, ByteLength, DataOffset, 5000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                     MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                     Button5.BackColor = Color.Red
                     Button5.Enabled = True
@@ -355,7 +355,7 @@ Partial Public Class Form1
             End If
             Wait_ms(10)
             If DCProutine.SendCommand(DCPHandle, "eMw 3", BufStr, ByteLength, DataOffset, 5000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                     MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                     Button5.BackColor = Color.Red
                     Button5.Enabled = True
@@ -402,7 +402,7 @@ Partial Public Class Form1
         If DCPHandle > 0 Then
             If CheckBox1.Checked = True Then
                 If DCProutine.SendCommand(DCPHandle, "eMr 1", BufStr, ByteLength, DataOffset, 10000) Then
-                    If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                    If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                         MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                         Button6.BackColor = Color.Red
                         TxtTrack1.BackColor = Color.Red
@@ -428,7 +428,7 @@ Partial Public Class Form1
         If DCPHandle > 0 Then
             If CheckBox2.Checked = True Then
                 If DCProutine.SendCommand(DCPHandle, "eMr 2", BufStr, ByteLength, DataOffset, 10000) Then
-                    If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                    If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                         MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                         Button6.BackColor = Color.Red
                         TxtTrack2.BackColor = Color.Red
@@ -446,7 +446,7 @@ Partial Public Class Form1
         If DCPHandle > 0 Then
             If CheckBox3.Checked = True Then
                 If DCProutine.SendCommand(DCPHandle, "eMr 3", BufStr, ByteLength, DataOffset, 10000) Then
-                    If Asc(BufStr.Substring(DataOffset - 1, 1)) <> 6 Then
+                    If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
                         MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
                         Button6.BackColor = Color.Red
                         TxtTrack3.BackColor = Color.Red
@@ -479,10 +479,10 @@ Partial Public Class Form1
         If DCPHandle > 0 Then
             If DCProutine.SendCommand(DCPHandle, "mCM 5 2", ByteBuffer, ByteLength, DataOffset, 10000) Then
 
-                If ByteBuffer(DataOffset - 1) = 6 Then
+                If ByteBuffer(DataOffset - 1) = ACK Then
                     If DCProutine.SendCommand(DCPHandle, "mCM 2 7", ByteBuffer, ByteLength, DataOffset, 10000) Then
 
-                        If ByteBuffer(DataOffset - 1) = 6 Then
+                        If ByteBuffer(DataOffset - 1) = ACK Then
                         Else
                             MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
                         End If
@@ -511,13 +511,13 @@ Partial Public Class Form1
         Dim DataOffset As Integer
         TextBox4.Text = ""
         If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, ByteLength, DataOffset, 10000) Then
-            If ByteBuffer(DataOffset - 1) <> 6 Then
+            If ByteBuffer(DataOffset - 1) <> ACK Then
 
                 ' Error 23 is retried once. Any other code on this step shows the error, turns the
                 ' button red and skips mCM 2 3.
                 If CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2))) = "23" Then
                     If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, ByteLength, DataOffset, 10000) Then
-                        If ByteBuffer(DataOffset - 1) <> 6 Then
+                        If ByteBuffer(DataOffset - 1) <> ACK Then
                             MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
                         End If
                     Else
@@ -542,11 +542,11 @@ Partial Public Class Form1
 
         ' This step also runs after a failed or recovered first step.
         If DCProutine.SendCommand(DCPHandle, "mCM 2 3", ByteBuffer, ByteLength, DataOffset, 5000) Then
-            If ByteBuffer(DataOffset - 1) <> 6 Then
+            If ByteBuffer(DataOffset - 1) <> ACK Then
                 ' Error 33 is retried once. Other codes are shown but do not turn the button red.
                 If CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2))) = "33" Then
                     If DCProutine.SendCommand(DCPHandle, "mCM 2 3", ByteBuffer, ByteLength, DataOffset, 5000) Then
-                        If ByteBuffer(DataOffset - 1) <> 6 Then
+                        If ByteBuffer(DataOffset - 1) <> ACK Then
                             MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
                         End If
 

@@ -649,10 +649,10 @@ Partial Public Class Form1
             If SendCommand(DCPHandle, "CleanP", by, iReply, iRxSize, 5000) Then
                 ' &H6 is the ACK byte. A non-ACK reply triggers exactly one retry with the same 5
                 ' s timeout. A send that fails outright is not retried and shows nothing.
-                If by(iRxSize - 1) = &H6 Then
+                If by(iRxSize - 1) = ACK Then
                 Else
                     If SendCommand(DCPHandle, "CleanP", by, iReply, iRxSize, 5000) Then
-                        If by(iRxSize - 1) = &H6 Then
+                        If by(iRxSize - 1) = ACK Then
                         Else
                             ' The error code is taken from the two bytes before the final byte, as
                             ' in the magnetic test; only the retry's reply is decoded.

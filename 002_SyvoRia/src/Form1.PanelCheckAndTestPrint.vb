@@ -32,7 +32,7 @@ Partial Public Class Form1
             ' A reply counts as accepted only when the byte just before StartOffset is ASCII ACK
             ' (&H6). The error path reads StartOffset - 3, so it relies on at least three reply
             ' bytes before StartOffset.
-            If RxData(StartOffset - 1) = &H6 Then
+            If RxData(StartOffset - 1) = ACK Then
                 Get_pGS1_value()
                 LblYY.Text = pGS1.YellowSens.ToString
 
@@ -73,7 +73,7 @@ Partial Public Class Form1
 
         '------------------
         If SendCommand(DCPHandle, "mFp 1", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = &H6 Then
+            If RxData(StartOffset - 1) = ACK Then
                 Get_pGS1_value()
                 LblYM.Text = pGS1.YellowSens.ToString
 
@@ -105,7 +105,7 @@ Partial Public Class Form1
         Application.DoEvents()
         '-------------------
         If SendCommand(DCPHandle, "mFp 2", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = &H6 Then
+            If RxData(StartOffset - 1) = ACK Then
                 Get_pGS1_value()
                 LblYC.Text = pGS1.YellowSens.ToString
 
@@ -136,7 +136,7 @@ Partial Public Class Form1
         Application.DoEvents()
         '----------
         If SendCommand(DCPHandle, "mFp 3", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = &H6 Then
+            If RxData(StartOffset - 1) = ACK Then
                 Get_pGS1_value()
                 LblYK.Text = pGS1.YellowSens.ToString
 
@@ -167,7 +167,7 @@ Partial Public Class Form1
         Application.DoEvents()
         '-------
         If SendCommand(DCPHandle, "mFp 4", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = &H6 Then
+            If RxData(StartOffset - 1) = ACK Then
                 Get_pGS1_value()
                 LblYO.Text = pGS1.YellowSens.ToString
                 If (pGS1.YellowSens > MinThSensValue) Then
@@ -246,7 +246,7 @@ Partial Public Class Form1
         MsgBox("INSERT the ribbon support with an YMCKO ribbon")
         '---------------
         If SendCommand(DCPHandle, "mFp 0", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = &H6 Then
+            If RxData(StartOffset - 1) = ACK Then
                 Get_pGS1_value()
                 LblYY.Text = pGS1.YellowSens.ToString
 
@@ -281,7 +281,7 @@ Partial Public Class Form1
 
         '------------------
         If SendCommand(DCPHandle, "mFp 1", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = &H6 Then
+            If RxData(StartOffset - 1) = ACK Then
                 Get_pGS1_value()
                 LblYM.Text = pGS1.YellowSens.ToString
 
@@ -312,7 +312,7 @@ Partial Public Class Form1
         Application.DoEvents()
         '-------------------
         If SendCommand(DCPHandle, "mFp 2", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = &H6 Then
+            If RxData(StartOffset - 1) = ACK Then
                 Get_pGS1_value()
                 LblYC.Text = pGS1.YellowSens.ToString
 
@@ -342,7 +342,7 @@ Partial Public Class Form1
         Application.DoEvents()
         '----------
         If SendCommand(DCPHandle, "mFp 3", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = &H6 Then
+            If RxData(StartOffset - 1) = ACK Then
                 Get_pGS1_value()
                 LblYK.Text = pGS1.YellowSens.ToString
 
@@ -372,7 +372,7 @@ Partial Public Class Form1
         Application.DoEvents()
         '-------
         If SendCommand(DCPHandle, "mFp 4", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = &H6 Then
+            If RxData(StartOffset - 1) = ACK Then
                 Get_pGS1_value()
                 LblYO.Text = pGS1.YellowSens.ToString
 
@@ -478,7 +478,7 @@ Partial Public Class Form1
 
         'SET xresXconfig AND yresXconfig
         If SendCommand(DCPHandle, "pSCc 0 15 15", RxData, RxDataLen, StartOffset, 2000) = True Then
-            If RxData(StartOffset - 1) = &H6 Then
+            If RxData(StartOffset - 1) = ACK Then
 
             Else
                 MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
@@ -490,7 +490,7 @@ Partial Public Class Form1
         ' Errors from this and the previous setup command are shown to the user but do not stop
         ' the print sequence.
         If SendCommand(DCPHandle, "pSBc 0 15", RxData, RxDataLen, StartOffset, 2000) = True Then
-            If RxData(StartOffset - 1) = &H6 Then
+            If RxData(StartOffset - 1) = ACK Then
 
             Else
                 MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
@@ -503,7 +503,7 @@ Partial Public Class Form1
         ' continues either way.
         If SendSTJOB = True Then
             If SendCommand(DCPHandle, "STJOB 0", RxData, RxDataLen, StartOffset, 5000) = True Then
-                If RxData(StartOffset - 1) = &H6 Then
+                If RxData(StartOffset - 1) = ACK Then
 
                 Else
                     If (Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2))) <> 2) Then ' printer busy but the cmd was accepted (trying to resend the job) so ignore the error
@@ -517,36 +517,36 @@ Partial Public Class Form1
 
         ' A non-ACK reply to mCM 1 2 is reported as a card feed failure.
         If SendCommand(DCPHandle, "mCM 1 2", RxData, RxDataLen, StartOffset, 5000) = True Then
-            If RxData(StartOffset - 1) = &H6 Then
+            If RxData(StartOffset - 1) = ACK Then
                 ' A non-ACK reply to mCM 2 5 is reported as a card stuck between flipover and card
                 ' path.
                 If SendCommand(DCPHandle, "mCM 2 5", RxData, RxDataLen, StartOffset, 2000) = True Then
-                    If RxData(StartOffset - 1) = &H6 Then
+                    If RxData(StartOffset - 1) = ACK Then
                         ' Printer types 4 and 5 print only the black panel (Prp 0 3). All other
                         ' types print Y, M, C, K and O in that order, and each panel is sent only
                         ' after the previous one was ACKed.
                         If (Not (Vers1.Type = 4) And Not (Vers1.Type = 5)) Then
                             If SendCommand(DCPHandle, "Prp 0 0", RxData, RxDataLen, StartOffset, 10000) = True Then 'yellow 
-                                If RxData(StartOffset - 1) = &H6 Then
+                                If RxData(StartOffset - 1) = ACK Then
                                     If SendCommand(DCPHandle, "Prp 0 1", RxData, RxDataLen, StartOffset, 10000) = True Then ' Magenta
-                                        If RxData(StartOffset - 1) = &H6 Then
+                                        If RxData(StartOffset - 1) = ACK Then
                                             If SendCommand(DCPHandle, "Prp 0 2", RxData, RxDataLen, StartOffset, 10000) = True Then ' Cyan
-                                                If RxData(StartOffset - 1) = &H6 Then
+                                                If RxData(StartOffset - 1) = ACK Then
                                                     If SendCommand(DCPHandle, "Prp 0 3", RxData, RxDataLen, StartOffset, 10000) = True Then  'Black
-                                                        If RxData(StartOffset - 1) = &H6 Then
+                                                        If RxData(StartOffset - 1) = ACK Then
                                                             If SendCommand(DCPHandle, "Prp 0 4", RxData, RxDataLen, StartOffset, 10000) = True Then ' Overlay
-                                                                If RxData(StartOffset - 1) = &H6 Then
+                                                                If RxData(StartOffset - 1) = ACK Then
                                                                     ' The reply to mCM 5 2 is not checked. The eject
                                                                     ' command below is sent whatever this returns.
                                                                     If SendCommand(DCPHandle, "mCM 5 2", RxData, RxDataLen, StartOffset, 10000) = True Then
-                                                                        If RxData(StartOffset - 1) = &H6 Then
+                                                                        If RxData(StartOffset - 1) = ACK Then
                                                                         End If
                                                                     End If
                                                                     ' The button turns green only when this eject
                                                                     ' command is ACKed. A failure at any earlier step
                                                                     ' leaves it red.
                                                                     If SendCommand(DCPHandle, "mCM 2 7", RxData, RxDataLen, StartOffset, 10000) = True Then
-                                                                        If RxData(StartOffset - 1) = &H6 Then
+                                                                        If RxData(StartOffset - 1) = ACK Then
                                                                             BtnPrint1.BackColor = System.Drawing.Color.LightGreen
                                                                         Else
                                                                             MsgBox("Card not correctly ejected, press CLEAN Path button and retry")
@@ -601,13 +601,13 @@ Partial Public Class Form1
                             ' This is the black-only path for printer types 4 and 5. It uses the
                             ' same eject sequence as the full path.
                             If SendCommand(DCPHandle, "Prp 0 3", RxData, RxDataLen, StartOffset, 10000) = True Then
-                                If RxData(StartOffset - 1) = &H6 Then
+                                If RxData(StartOffset - 1) = ACK Then
                                     If SendCommand(DCPHandle, "mCM 5 2", RxData, RxDataLen, StartOffset, 10000) = True Then
-                                        If RxData(StartOffset - 1) = &H6 Then
+                                        If RxData(StartOffset - 1) = ACK Then
                                         End If
                                     End If
                                     If SendCommand(DCPHandle, "mCM 2 7", RxData, RxDataLen, StartOffset, 10000) = True Then
-                                        If RxData(StartOffset - 1) = &H6 Then
+                                        If RxData(StartOffset - 1) = ACK Then
                                             BtnPrint1.BackColor = System.Drawing.Color.LightGreen
                                         Else
                                             MsgBox("Card not correctly ejected, press CLEAN Path button and retry")

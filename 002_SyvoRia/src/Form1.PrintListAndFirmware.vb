@@ -486,7 +486,7 @@ Partial Public Class Form1
 
                     'Check for fw correctly loaded
                     If DCProutine.SendCommand(DCPHandle, "Vers", RxBuff, DcpStatus, RxLen, 2000) Then
-                        If RxBuff(RxLen - 1) = 6 Then
+                        If RxBuff(RxLen - 1) = ACK Then
                             Dim buff As String
                             buff = System.Text.Encoding.ASCII.GetString(RxBuff, 0, RxLen - 1)
                             Dim loc As Integer
@@ -559,25 +559,25 @@ Partial Public Class Form1
         ' printer's reply is known.
         MyDcpDbStruct.SerialNumber = SnString
         SnString = "pSSNISO " & SnString
-        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = 6
+        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
 
 
         MyDcpDbStruct.PrintHeadSn = TxtHeadSn.Text ' Print head serial number
         SnString = "pSHKN " & TxtHeadSn.Text
-        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = 6
+        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
 
         SnString = "pSOC 17 10 39 " & PeelOffset.ToString
-        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = 6
+        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
 
         SnString = "pSSF 150 1048 1060 95 80 100"
-        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = 6
+        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
 
         SnString = "pSFOO 0"
         ' Only SendCommand's result counts for this command; the reply byte is not checked.
         WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000)
 
         SnString = "pSPUSB 1"
-        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = 6
+        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
 
         If Not WriteOk Then
             MsgBox("An error occurs during parameter writing." & vbLf & vbCr & "Please retry pressing another time Write Settings button")

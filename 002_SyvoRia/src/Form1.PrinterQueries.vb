@@ -24,7 +24,7 @@ Partial Public Class Form1
         Dim client As New TcpClient()
         Dim networkStream As NetworkStream
         ' Two commands in one write, each starting with ESC (27) and ending with CR.
-        Dim sendBytes As [Byte]() = Encoding.ASCII.GetBytes(Chr(27) + "Vers" + vbCr + Chr(27) + "GTcp" + vbCr)
+        Dim sendBytes As [Byte]() = Encoding.ASCII.GetBytes(Chr(ESC) + "Vers" + vbCr + Chr(ESC) + "GTcp" + vbCr)
         Dim readBytes As Byte() = New Byte(63) {}
         Dim Lo As New LingerOption(False, 0)
 
@@ -168,7 +168,7 @@ Partial Public Class Form1
         Try
             If (DCProutine.SendCommand(DCPHandle, "pGS 1", Rep_pGS, NbChar, NbTotalRep, 30000)) Then
                 'Check if return ACK
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
                     ' idx is a Byte, so a position above 255 throws OverflowException. IndexOf
                     ' returning -1 makes idx 0, so a missing colon restarts the scan at the start
                     ' of the reply instead of failing.
@@ -203,7 +203,7 @@ Partial Public Class Form1
         Try
             If (DCProutine.SendCommand(DCPHandle, "pGS 2", Rep_pGS, NbChar, NbTotalRep, 30000)) Then
                 'Check if return ACK
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
                     Dim idx As Byte
                     idx = 0
                     idx = Rep_pGS.IndexOf(":", idx) + 1
@@ -239,7 +239,7 @@ Partial Public Class Form1
         Try
             If (DCProutine.SendCommand(DCPHandle, "pGS 5", Rep_pGS, NbChar, NbTotalRep, 30000)) Then
                 'Check if return ACK
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
                     ' A colon only at position 0 counts as no colon; a reply without fields sets
                     ' all four counters to 0.
                     If (Rep_pGS.IndexOf(":") > 0) Then
@@ -288,7 +288,7 @@ Partial Public Class Form1
 
             'Check if return ACK
             Try
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
 
                     Dim idx As Byte
                     idx = 0
@@ -325,7 +325,7 @@ Partial Public Class Form1
         ' A reply without ACK still returns True.
         If (DCProutine.SendCommand(DCPHandle, "pGS 4", Rep_pGS, NbChar, NbTotalRep, 30000)) Then
             'Check if return ACK
-            If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+            If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
                 Dim idx As Byte
                 idx = 0
                 idx = Rep_pGS.IndexOf(":", idx) + 1
@@ -355,7 +355,7 @@ Partial Public Class Form1
         Try
             If (DCProutine.SendCommand(DCPHandle, "pGST 1", Rep_pGS, NbChar, NbTotalRep, 30000)) Then
                 'Check if return ACK
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
                     If (Rep_pGS.IndexOf(":") > 0) Then
                         Dim idx As Byte
                         idx = 0
@@ -399,7 +399,7 @@ Partial Public Class Form1
         Try
             If (DCProutine.SendCommand(DCPHandle, "pGST", Rep_pGS, NbChar, NbTotalRep, 30000)) Then
                 'Check if return ACK
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
                     Dim idx As Byte
                     idx = 0
                     idx = Rep_pGS.IndexOf(":", idx) + 1
@@ -439,7 +439,7 @@ Partial Public Class Form1
         Try
             If (DCProutine.SendCommand(DCPHandle, "pGOC", Rep_pGS, NbChar, NbTotalRep, 30000)) Then
                 'Check if return ACK
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
                     Dim idx As Byte
                     idx = 0
                     idx = Rep_pGS.IndexOf(":", idx) + 1
@@ -480,7 +480,7 @@ Partial Public Class Form1
 
             'Check if return ACK
             Try
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
 
                     Dim idx As Byte
                     idx = 0
@@ -518,7 +518,7 @@ Partial Public Class Form1
         Try
             If (DCProutine.SendCommand(DCPHandle, "pGSOMD", Rep_pGS, NbChar, NbTotalRep, 30000)) Then
                 'Check if return ACK
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
                     ' The word "not" anywhere in the reply, case-sensitive, marks the module
                     ' absent; a reply without ACK leaves SomPresent unchanged.
                     If (Rep_pGS.IndexOf("not", 0) = -1) Then
@@ -537,7 +537,7 @@ Partial Public Class Form1
         Try
             If (DCProutine.SendCommand(DCPHandle, "pGWFD", Rep_pGS, NbChar, NbTotalRep, 30000)) Then
                 'Check if return ACK
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
                     If (Rep_pGS.IndexOf("not", 0) = -1) Then
                         pWiFi.WiFiPresent = True
 
@@ -566,7 +566,7 @@ Partial Public Class Form1
 
             'Check if return ACK
             Try
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
 
                     Dim idx As Byte
                     idx = 0
@@ -600,7 +600,7 @@ Partial Public Class Form1
             Wait_ms(500)
             If (DCProutine.SendCommand(DCPHandle, "pGDhcp", Rep_pGS, NbChar, NbTotalRep, 30000)) Then
                 'Check if return ACK
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
                     ' "ON" anywhere in the reply, case-sensitive, marks DHCP on; a reply without
                     ' ACK leaves DhcpOn at its previous value.
                     If (Rep_pGS.IndexOf("ON", 0) = -1) Then
@@ -619,7 +619,7 @@ Partial Public Class Form1
 
             Wait_ms(500)
             If (DCProutine.SendCommand(DCPHandle, "pGMcadr", Rep_pGS, NbChar, NbTotalRep, 30000)) Then
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
                     Dim idx As Byte
                     ' Skips the colon and the one character after it; the length stops one short
                     ' of the string's end, dropping its last character.
@@ -639,7 +639,7 @@ Partial Public Class Form1
 
             Wait_ms(500)
             If (DCProutine.SendCommand(DCPHandle, "pGIpadr", Rep_pGS, NbChar, NbTotalRep, 30000)) Then
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
                     Dim idx As Byte
                     idx = ((Rep_pGS.IndexOf(":")) + 2)
 
@@ -692,7 +692,7 @@ Partial Public Class Form1
 
             'Check if return ACK
             Try
-                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = 6) Then
+                If (Asc(Rep_pGS.Substring(NbTotalRep - 1, 1)) = ACK) Then
 
                     Dim idx As Byte
                     idx = 0

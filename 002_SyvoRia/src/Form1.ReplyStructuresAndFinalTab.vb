@@ -285,7 +285,7 @@ Partial Public Class Form1
                 ' The reply ends at VarIndex - 1. A final byte of &H4 marks an error, and the two
                 ' ASCII digits just before it carry the error code, so the bytes "1", "4", &H4
                 ' give code 14. VarIndex must be at least 3 here, or the index drops below zero.
-                If BufReceived(VarIndex - 1) = &H4 Then                        'error
+                If BufReceived(VarIndex - 1) = EOT Then                        'error
                     If Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2)) = "14" Then   'the command was sent without the card
                         MsgBox("Remove the ribbon inside the printer and retry")
                     Else
@@ -356,7 +356,7 @@ Partial Public Class Form1
             ' Clean 1 is the advanced pass. A timeout turns the button red, but the sequence still
             ' goes on to CleanP.
             If SendCommand(DCPHandle, "Clean 1", BufReceived, ReceivedCount, VarIndex, 15000) Then
-                If BufReceived(VarIndex - 1) = &H4 Then                        'error
+                If BufReceived(VarIndex - 1) = EOT Then                        'error
                     If Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2)) = "14" Then   'the command was sent without the card
                         MsgBox("Remove the ribbon inside the printer and retry")
                     Else
@@ -408,7 +408,7 @@ Partial Public Class Form1
         If SendCommand(DCPHandle, "pSCc 0 " & 10 & " " & 10, BufReceived, ReceivedCount, VarIndex, 10000) Then
             ' &H6 (ASCII ACK) means success. Anything else shows the raw two-digit code as a
             ' number, without the DCPErrorCode lookup.
-            If BufReceived(VarIndex - 1) <> &H6 Then
+            If BufReceived(VarIndex - 1) <> ACK Then
                 MsgBox(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2))))
                 Button37.BackColor = Color.Red
             Else
@@ -419,7 +419,7 @@ Partial Public Class Form1
         End If
 
         If SendCommand(DCPHandle, "pSCc 1 " & 10 & " " & 10, BufReceived, ReceivedCount, VarIndex, 10000) Then
-            If BufReceived(VarIndex - 1) <> &H6 Then
+            If BufReceived(VarIndex - 1) <> ACK Then
                 MsgBox(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2))))
                 Button37.BackColor = Color.Red
             Else
@@ -431,7 +431,7 @@ Partial Public Class Form1
 
         'burns
         If SendCommand(DCPHandle, "pSBc 0 " & 5, BufReceived, ReceivedCount, VarIndex, 10000) Then
-            If BufReceived(VarIndex - 1) <> &H6 Then
+            If BufReceived(VarIndex - 1) <> ACK Then
                 MsgBox(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2))))
                 Button37.BackColor = Color.Red
             Else
@@ -444,7 +444,7 @@ Partial Public Class Form1
         ' Each of the four commands overwrites the button color, so the color left at the end
         ' reflects only this last command, the back-side burn.
         If SendCommand(DCPHandle, "pSBc 1 " & 5, BufReceived, ReceivedCount, VarIndex, 10000) Then
-            If BufReceived(VarIndex - 1) <> &H6 Then
+            If BufReceived(VarIndex - 1) <> ACK Then
                 MsgBox(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2))))
                 Button37.BackColor = Color.Red
             Else
@@ -470,9 +470,9 @@ Partial Public Class Form1
             ' non-ACK reply shows the error text. A timeout on the first send exits without any
             ' message.
             If SendCommand(DCPHandle, "pSCPISO", BufReceived, ReceivedCount, VarIndex, 5000) Then
-                If BufReceived(VarIndex - 1) <> &H6 Then
+                If BufReceived(VarIndex - 1) <> ACK Then
                     If SendCommand(DCPHandle, "pSCPISO", BufReceived, ReceivedCount, VarIndex, 5000) Then
-                        If BufReceived(VarIndex - 1) <> &H6 Then
+                        If BufReceived(VarIndex - 1) <> ACK Then
                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2)))))
                         End If
                     End If

@@ -8,7 +8,6 @@ Partial Public Class Form1
         Dim ribbonspeed(3) As Integer
         Dim ribbonpwm(3) As Integer
         Dim rx As String
-        Const Ack As Byte = 6
         Dim read As Integer
         Dim input As Integer
         Dim ris As Boolean

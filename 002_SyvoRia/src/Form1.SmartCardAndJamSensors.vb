@@ -300,7 +300,7 @@ Partial Public Class Form1
             ' The reply is read into a 128-character buffer and accepted only if its last
             ' character is ACK (6). Every offset stays below 128, so CByte cannot overflow.
             If DCProutine.SendCommand(DCPHandle, "pGPCard", retString, len_send, len_read, 30000) = True Then
-                If Asc(retString.Substring(len_read - 1, 1)) = 6 Then
+                If Asc(retString.Substring(len_read - 1, 1)) = ACK Then
 
                     Dim offset As Byte = 0
 

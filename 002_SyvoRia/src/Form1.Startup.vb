@@ -27,7 +27,7 @@ Partial Public Class Form1
             ' bytes, the N-16 bytes after the 16-byte file header, a checksum and CR. For example,
             ' a 116-byte file gives 1+6+4+100+2 = 113 bytes.
             Dim tempBuff(myBytes.Count - 4) As Byte
-            tempBuff(0) = &H1B
+            tempBuff(0) = ESC
             Array.Copy(System.Text.Encoding.Default.GetBytes("DCODE "), 0, tempBuff, 1, 6)
             ' GetBytes on an Integer yields four bytes. Reversing them on little-endian hosts puts
             ' the length on the wire big-endian on any CPU.
@@ -44,7 +44,7 @@ Partial Public Class Form1
 
             Next i
             tempBuff(tempBuff.Count - 2) = checksum
-            tempBuff(tempBuff.Count - 1) = &HD
+            tempBuff(tempBuff.Count - 1) = CR
             ans = SendFileToUsb(DCPHandle, tempBuff, tempBuff.Count, bytesWritten, 1000)
             binaryReader.Close()
             fileStream.Close()
@@ -69,7 +69,7 @@ Partial Public Class Form1
         binaryReader.Close()
         If System.Text.Encoding.ASCII.GetString(myBytes, 0, 6) = "DCLCD " Then
             Dim tempBuff(myBytes.Count - 4) As Byte
-            tempBuff(0) = &H1B
+            tempBuff(0) = ESC
             Array.Copy(System.Text.Encoding.Default.GetBytes("DCLCD "), 0, tempBuff, 1, 6)
             datalength = BitConverter.GetBytes(myBytes.Count - 16)
             If BitConverter.IsLittleEndian Then
@@ -82,7 +82,7 @@ Partial Public Class Form1
 
             Next i
             tempBuff(tempBuff.Count - 2) = checksum
-            tempBuff(tempBuff.Count - 1) = &HD
+            tempBuff(tempBuff.Count - 1) = CR
             ans = SendFileToUsb(DCPHandle, tempBuff, tempBuff.Count, bytesWritten, 1000)
             binaryReader.Close()
             fileStream.Close()
@@ -116,7 +116,7 @@ Partial Public Class Form1
             End If
             Array.Copy(datalength, 0, tempBuff, 9, 4)
             Array.Copy(myBytes, 16, tempBuff, 13, myBytes.Count - 16)
-            tempBuff(tempBuff.Count - 1) = &HD
+            tempBuff(tempBuff.Count - 1) = CR
             ans = SendFileToUsb(DCPHandle, tempBuff, tempBuff.Count, bytesWritten, 1000)
             binaryReader.Close()
             fileStream.Close()

@@ -80,7 +80,7 @@ Partial Public Class Form1
                             ' TxtSn holds the serial read back from the printer. If the write
                             ' failed it is still "0000000", giving 0 and DimaPwm. Leading zeros
                             ' don't matter: "0002650" is 2650 and also gives DimaPwm.
-                            If CDbl(TxtSn.Text) >= 2651 Then
+                            If CDbl(TxtSn.Text) >= FirstJohnsonMot Then
                                 Tmp = JohnsonPwm
                                 GrpSpeed.Enabled = False
                             Else
@@ -276,7 +276,7 @@ Partial Public Class Form1
             End If
             Dim Tmp As String = ""
 
-            If CDbl(TxtSn.Text) >= 2651 Then
+            If CDbl(TxtSn.Text) >= FirstJohnsonMot Then
                 Tmp = JohnsonPwm
                 GrpSpeed.Enabled = False
             Else
@@ -450,8 +450,8 @@ Partial Public Class Form1
         ' Turns the stored name into the text from its match to the end of its line in TxtReaders.
         ' For example, line "Foo XYZ 0" with name "XYZ" gives "XYZ 0". This relies on the vbCrLf
         ' added after each reader above.
-        ContactName = TxtReaders.Text.Substring(TxtReaders.Text.IndexOf(ContactName), TxtReaders.Text.IndexOf(ChrW(13), TxtReaders.Text.IndexOf(ContactName)) - TxtReaders.Text.IndexOf(ContactName))
-        ContactLessName(0) = TxtReaders.Text.Substring(TxtReaders.Text.IndexOf(ContactLessName(0)), TxtReaders.Text.IndexOf(ChrW(13), TxtReaders.Text.IndexOf(ContactLessName(0))) - TxtReaders.Text.IndexOf(ContactLessName(0)))
+        ContactName = TxtReaders.Text.Substring(TxtReaders.Text.IndexOf(ContactName), TxtReaders.Text.IndexOf(ChrW(CR), TxtReaders.Text.IndexOf(ContactName)) - TxtReaders.Text.IndexOf(ContactName))
+        ContactLessName(0) = TxtReaders.Text.Substring(TxtReaders.Text.IndexOf(ContactLessName(0)), TxtReaders.Text.IndexOf(ChrW(CR), TxtReaders.Text.IndexOf(ContactLessName(0))) - TxtReaders.Text.IndexOf(ContactLessName(0)))
 
     End Sub
 

@@ -34,7 +34,7 @@ Partial Public Class Form1
                 BtnSenRibbonFlag.BackColor = Color.Red
             ElseIf SendCommand(DCPHandle, "pGTF", RxBuffer, RxCnt, RxIndex, 2000) Then
                 ' The final received byte must be ACK (6); anything else marks the sensor failed.
-                If RxBuffer(RxIndex - 1) = 6 Then 'response is ack
+                If RxBuffer(RxIndex - 1) = ACK Then 'response is ack
                     ' The ACK byte is left out of the text. "Untagged" is tested before "Tagged"
                     ' below so that under a text comparison, where "Untagged" also contains
                     ' "Tagged", an untagged ribbon is never shown green.
@@ -75,7 +75,7 @@ Partial Public Class Form1
                 ' The operator confirms the effect of "DEBC 5". A No answer turns the button red,
                 ' and a reply without ACK leaves the current colour.
                 If SendCommand(DCPHandle, "DEBC 5", RxBuffer, RxCnt, RxIndex, 2000) Then
-                    If RxBuffer(RxIndex - 1) = 6 Then 'response is ack
+                    If RxBuffer(RxIndex - 1) = ACK Then 'response is ack
                         If MsgBox("Printhead cooling fan is on?", vbYesNo) = vbYes Then BtnSenRibbonFlag.BackColor = Color.LightGreen Else BtnSenRibbonFlag.BackColor = Color.Red
                     End If
                 End If
@@ -102,7 +102,7 @@ Partial Public Class Form1
                 MsgBox("Cover NOT closed, CLOSE Ribbon-Printhead Cover and RETRY")
                 BtnSenRibbonFlag.BackColor = Color.Red
             ElseIf SendCommand(DCPHandle, "pGTF", RxBuffer, RxCnt, RxIndex, 2000) Then
-                If RxBuffer(RxIndex - 1) = 6 Then 'response is ack
+                If RxBuffer(RxIndex - 1) = ACK Then 'response is ack
                     ResponseString = Encoding.ASCII.GetString(RxBuffer, 0, RxIndex - 1)
                     'use the Encoding.ASCii.GetString to cinvert bytes to string
                     If InStr(ResponseString, "Untagged") Then
@@ -294,7 +294,7 @@ Partial Public Class Form1
                 Dim cmd As String = ""
                 ' The text is compared as a number here, so after padding "0002651" counts as 2651
                 ' and takes the JohnsonPwm branch, while 2650 takes DimaPwm.
-                If TxtSn.Text >= 2651 Then
+                If TxtSn.Text >= FirstJohnsonMot Then
                     cmd = JohnsonPwm
                     GrpSpeed.Enabled = False
                 Else
@@ -303,7 +303,7 @@ Partial Public Class Form1
                 End If
 
                 If SendCommand(DCPHandle, cmd, RxBuffer, RxCnt, RxIndex, 2000) Then
-                    If Not RxBuffer(RxIndex - 1) = 6 Then
+                    If Not RxBuffer(RxIndex - 1) = ACK Then
                         MsgBox("Problem during parameter write. Press Open USB Communication after power OFF/ON and retry")
                         BtnNext1.Enabled = True
                         Exit Sub
@@ -354,7 +354,7 @@ Partial Public Class Form1
                         Case Else
                             pGFV.FwVer = 0
                     End Select
-                ElseIf Asc(RxString.Substring(RxIndex - 1, 1)) = 6 Then  'ack char
+                ElseIf Asc(RxString.Substring(RxIndex - 1, 1)) = ACK Then  'ack char
                     ' A colon at index 0 is treated the same as no colon. The two characters after
                     ' the first colon are the version, so "xx:12" gives 12.
                     If RxString.IndexOf(":") > 0 Then

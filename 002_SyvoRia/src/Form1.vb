@@ -98,7 +98,7 @@ Partial Public Class Form1
     ''' &amp;H20S is a Short literal with value 32, the ASCII space. A constant that fits in a Byte
     ''' converts to Byte without a cast, so the S suffix leaves the stored value unchanged.
     ''' </summary>
-    Private Const BLANK As Byte = &H20S
+    Private Const BLANK As Byte = &H20
     Private WriteMagFailed As Boolean
 
     ''' <summary>

@@ -40,7 +40,7 @@ Partial Public Class Form1
                         If ByteBuffer(DataOffset - 1) <> ACK Then
                             ' The two digit characters are joined and parsed, so bytes "4" and "1"
                             ' become Convert.ToByte("41") = 41, the index into DCPErrorCode.
-                            MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
+                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
                         End If
                     End If
                 End If
@@ -138,7 +138,7 @@ Partial Public Class Form1
                 If DCProutine.SendCommand(DCPHandle, "mCM 2 5", ByteBuffer, ByteLength, DataOffset, 10000) Then
                     If ByteBuffer(DataOffset - 1) = ACK Then
                     Else
-                        MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
+                        MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
                         Button4.BackColor = Color.Red
                     End If
                 Else
@@ -147,14 +147,14 @@ Partial Public Class Form1
             Else
                 ' Device error 23 on the first step is not reported. mCM 1 2 is sent once more,
                 ' and only an error on that retry is shown; after it mCM 2 5 follows as above.
-                If CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2))) = "23" Then
+                If Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2)) = "23" Then
                     If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, ByteLength, DataOffset, 10000) Then
                         If ByteBuffer(DataOffset - 1) <> ACK Then
-                            MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
+                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
                             Button4.BackColor = Color.Red
                         ElseIf DCProutine.SendCommand(DCPHandle, "mCM 2 5", ByteBuffer, ByteLength, DataOffset, 10000) Then
                             If ByteBuffer(DataOffset - 1) <> ACK Then
-                                MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
+                                MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
                                 Button4.BackColor = Color.Red
                             End If
                         Else
@@ -164,7 +164,7 @@ Partial Public Class Form1
                         Button4.BackColor = Color.Red
                     End If
                 Else
-                    MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
+                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
                     Button4.BackColor = Color.Red
                 End If
             End If
@@ -484,7 +484,7 @@ Partial Public Class Form1
 
                         If ByteBuffer(DataOffset - 1) = ACK Then
                         Else
-                            MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
+                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
                         End If
                     End If
                 End If
@@ -515,10 +515,10 @@ Partial Public Class Form1
 
                 ' Error 23 is retried once. Any other code on this step shows the error, turns the
                 ' button red and skips mCM 2 3.
-                If CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2))) = "23" Then
+                If Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2)) = "23" Then
                     If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, ByteLength, DataOffset, 10000) Then
                         If ByteBuffer(DataOffset - 1) <> ACK Then
-                            MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
+                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
                         End If
                     Else
                         If Not DCProutine.Recovery(DCPHandle) Then
@@ -526,7 +526,7 @@ Partial Public Class Form1
                         End If
                     End If
                 Else
-                    MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
+                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
                     Button8.Enabled = True
                     Button8.BackColor = Color.Red
                     Return
@@ -544,10 +544,10 @@ Partial Public Class Form1
         If DCProutine.SendCommand(DCPHandle, "mCM 2 3", ByteBuffer, ByteLength, DataOffset, 5000) Then
             If ByteBuffer(DataOffset - 1) <> ACK Then
                 ' Error 33 is retried once. Other codes are shown but do not turn the button red.
-                If CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2))) = "33" Then
+                If Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2)) = "33" Then
                     If DCProutine.SendCommand(DCPHandle, "mCM 2 3", ByteBuffer, ByteLength, DataOffset, 5000) Then
                         If ByteBuffer(DataOffset - 1) <> ACK Then
-                            MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
+                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
                         End If
 
                     Else
@@ -556,7 +556,7 @@ Partial Public Class Form1
                         End If
                     End If
                 Else
-                    MsgBox(DCPErrorCode(Convert.ToByte(CStr(Chr(ByteBuffer(DataOffset - 3))) & CStr(Chr(ByteBuffer(DataOffset - 2)))))) 'mandare codice errore
+                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
                 End If
             End If
         Else

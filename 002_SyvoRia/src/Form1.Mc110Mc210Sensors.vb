@@ -39,7 +39,7 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        If CBool(pGS2.Synchro <= MinThSensValue) Then
+        If pGS2.Synchro <= MinThSensValue Then
             BtnSenSynchro_MC110.BackColor = Color.LightGreen
             ' Values go into MyDcpDbStruct only on a pass. A failed test leaves the previously
             ' stored values in place.
@@ -82,12 +82,12 @@ Partial Public Class Form1
         ' The feeder test needs two readings: at or below MinThSensValue after calibration with
         ' the tray empty, then at or above MaxThSensValue once the technician has pushed a card
         ' in. A high first reading fails without the second prompt.
-        If CBool(pGS2.Insert <= MinThSensValue) Then 'Check whether card present on tray when calibration starts
+        If pGS2.Insert <= MinThSensValue Then 'Check whether card present on tray when calibration starts
             BtnSenInsert_MC110.BackColor = Color.LightGreen
             MsgBox("Please insert a card in autofeeder and push it towards flipover", MsgBoxStyle.OkOnly, "User operation needed")
             Get_pGS2_value() 'Read the sensor values again
 
-            If CBool(pGS2.Insert >= MaxThSensValue) Then
+            If pGS2.Insert >= MaxThSensValue Then
                 BtnSenInsert_MC110.BackColor = Color.LightGreen
                 MyDcpDbStruct.SensManualFeeder = pGS2.Insert
                 MyDcpDbStruct.PwmManualFeeder = pGST.PWMInsert
@@ -303,7 +303,7 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        If CBool(pGS2.CardOut <= MinThSensValue) Then
+        If pGS2.CardOut <= MinThSensValue Then
             BtnSenOutput_MC210.BackColor = Color.LightGreen
             MyDcpDbStruct.SensUscitaCarta = pGS2.CardOut
             MyDcpDbStruct.PwmUscitaCarta = pGST.PWMCardOut
@@ -341,7 +341,7 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        If CBool(pGS2.Outbin <= MinThSensValue) Then
+        If pGS2.Outbin <= MinThSensValue Then
             BtnSenOutbin_MC210.BackColor = Color.LightGreen
             MyDcpDbStruct.SensOutbin = pGS2.Outbin
             MyDcpDbStruct.PwmOutbin = pGST.PWMOutbin
@@ -382,7 +382,7 @@ Partial Public Class Form1
 
         ' The magnetic test needs two readings: at or below MinThSensValue after calibration, then
         ' at or above MaxThSensValue after the card move.
-        If CBool(pGS2.Magnetic <= MinThSensValue) Then 'Test if we are under the sensor min common value
+        If pGS2.Magnetic <= MinThSensValue Then 'Test if we are under the sensor min common value
 
             Dim by(63) As Byte
             Dim iReply As Integer
@@ -402,7 +402,7 @@ Partial Public Class Form1
                 If by(iRxSize - 1) = ACK Then
 
                     Get_pGS2_value()
-                    If CBool(pGS2.Magnetic >= MaxThSensValue) Then
+                    If pGS2.Magnetic >= MaxThSensValue Then
                         BtnSenMag_MC210.BackColor = Color.LightGreen
                         stringa = "Magnetic sensor passed"
                     Else    ' Fail if mag sensor is not over the CSD value

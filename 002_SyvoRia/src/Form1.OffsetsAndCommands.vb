@@ -105,9 +105,9 @@ Partial Public Class Form1
             ' Byte arithmetic keeps the offsets in 0 to 255. A result outside that range raises an
             ' exception, which the Catch reports. Print is disabled until the new offsets are
             ' saved.
-            TxtXoffset.Text = CType(Convert.ToByte(TxtXoffset.Text) - Convert.ToByte(TxtOffsetCorrection.Text), Byte).ToString
+            TxtXoffset.Text = (Convert.ToByte(TxtXoffset.Text) - Convert.ToByte(TxtOffsetCorrection.Text)).ToString
             ' The End offset moves with X so the printed length stays the same.
-            TxtEndOffset.Text = CType(Convert.ToByte(TxtEndOffset.Text) - Convert.ToByte(TxtOffsetCorrection.Text), Byte).ToString
+            TxtEndOffset.Text = (Convert.ToByte(TxtEndOffset.Text) - Convert.ToByte(TxtOffsetCorrection.Text)).ToString
             BtnPrint1.Enabled = False
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -116,8 +116,8 @@ Partial Public Class Form1
 
     Private Sub BtnOffsetRight_Click(sender As Object, e As EventArgs) Handles BtnOffsetRight.Click
         Try
-            TxtXoffset.Text = CType(Convert.ToByte(TxtXoffset.Text) + Convert.ToByte(TxtOffsetCorrection.Text), Byte).ToString
-            TxtEndOffset.Text = CType(Convert.ToByte(TxtEndOffset.Text) + Convert.ToByte(TxtOffsetCorrection.Text), Byte).ToString
+            TxtXoffset.Text = (Convert.ToByte(TxtXoffset.Text) + Convert.ToByte(TxtOffsetCorrection.Text)).ToString
+            TxtEndOffset.Text = (Convert.ToByte(TxtEndOffset.Text) + Convert.ToByte(TxtOffsetCorrection.Text)).ToString
             BtnPrint1.Enabled = False
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -127,7 +127,7 @@ Partial Public Class Form1
     Private Sub BtnOffsetUp_Click(sender As Object, e As EventArgs) Handles BtnOffsetUp.Click
         Try
             ' Up lowers Y and Down raises it, the opposite of screen direction.
-            TxtYoffset.Text = CType(Convert.ToByte(TxtYoffset.Text) - Convert.ToByte(TxtOffsetCorrection.Text), Byte).ToString
+            TxtYoffset.Text = (Convert.ToByte(TxtYoffset.Text) - Convert.ToByte(TxtOffsetCorrection.Text)).ToString
             BtnPrint1.Enabled = False
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -136,7 +136,7 @@ Partial Public Class Form1
 
     Private Sub BtnOffsetDown_Click(sender As Object, e As EventArgs) Handles BtnOffsetDown.Click
         Try
-            TxtYoffset.Text = CType(Convert.ToByte(TxtYoffset.Text) + Convert.ToByte(TxtOffsetCorrection.Text), Byte).ToString
+            TxtYoffset.Text = (Convert.ToByte(TxtYoffset.Text) + Convert.ToByte(TxtOffsetCorrection.Text)).ToString
             BtnPrint1.Enabled = False
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -488,8 +488,7 @@ Partial Public Class Form1
         If CmbCommand.Text <> "" Then
             myData = New Byte(127) {}
             'In case I want to enter parameters in the combo box, I have to take only the first word
-            Dim myStr() As String = CmbCommand.Text.Split("-"c)
-            CmbCommand.Text = myStr(0).TrimEnd
+            CmbCommand.Text = CmbCommand.Text.Split("-"c)(0).TrimEnd
 
             If DCProutine.SendCommand(DCPHandle, CmbCommand.Text, myData, ByteRead, ByteWait, 30000) Then
                 If myData(ByteWait - 1) <> ACK Then

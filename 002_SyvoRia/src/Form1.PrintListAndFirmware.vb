@@ -390,14 +390,12 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
 
         If DCPHandle > 0 Then
-            Dim filter As String
             Dim FileStaticDefaultFirmware As Boolean
             FileStaticDefaultFirmware = False
 
             Dim ofd As New OpenFileDialog()
             ofd.InitialDirectory = Application.StartupPath
-            filter = "Firmware file|*.bin"
-            ofd.Filter = filter
+            ofd.Filter = "Firmware file|*.bin"
             If ofd.ShowDialog(Me) = DialogResult.OK Then
                 ' FileStaticDefaultFirmware is True when a file was chosen in the dialog. On
                 ' Cancel the path falls back to FwFile, and that case is confirmed before sending.

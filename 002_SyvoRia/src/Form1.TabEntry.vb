@@ -90,7 +90,7 @@ Partial Public Class Form1
                             If SendCommand(DCPHandle, Tmp, rxdByteArray, rxdLen, rxdFrom, 2000) Then
                                 ' The last byte received, at rxdFrom - 1, must be ACK for the
                                 ' write to count as accepted.
-                                If rxdByteArray(rxdFrom - 1) <> CByte(ASCII_ACK) Then
+                                If rxdByteArray(rxdFrom - 1) <> ASCII_ACK Then
                                     MsgBox("Problem during parameter write. Press Open USB Communication after power OFF/ON and retry")
                                     Exit Sub
                                 End If
@@ -112,7 +112,7 @@ Partial Public Class Form1
             End If
 
             If SendCommand(DCPHandle, "Vers", rxdByteArray, rxdLen, rxdFrom, 2000) Then
-                If rxdByteArray(rxdFrom - 1) = CByte(ASCII_ACK) Then
+                If rxdByteArray(rxdFrom - 1) = ASCII_ACK Then
                     Dim Tmp As String
                     Tmp = System.Text.Encoding.ASCII.GetString(rxdByteArray, 0, rxdFrom - 1)
                     Dim VerOff As Integer = InStr(Tmp, " ")
@@ -129,7 +129,7 @@ Partial Public Class Form1
                         ' LblRequestedFW. For example "Required 1.02.03" gives "1.02.03". The
                         ' auto-update starts only when that text is not found inside
                         ' LblFwInstalled.
-                        If InStr(CStr(LblFwInstalled.Text), CStr(Microsoft.VisualBasic.Right(LblRequestedFW.Text, LblRequestedFW.Text.Length - InStr(LblRequestedFW.Text, "1") + 1))) = 0 Then
+                        If InStr(LblFwInstalled.Text, Microsoft.VisualBasic.Right(LblRequestedFW.Text, LblRequestedFW.Text.Length - InStr(LblRequestedFW.Text, "1") + 1)) = 0 Then
                             If ChkFwAutoUpdate.Checked Then
                                 If File.Exists(Application.StartupPath & "\" & FwFile) Then
                                     Dim FwAutoFileName As OpenFileDialog
@@ -194,7 +194,7 @@ Partial Public Class Form1
                                         Dim FwTmp As Boolean = False
 
                                         If SendCommand(DCPHandle, "Vers", rxdByteArray, rxdLen, rxdFrom, 5000) Then
-                                            If rxdByteArray(rxdFrom - 1) = CByte(ASCII_ACK) Then
+                                            If rxdByteArray(rxdFrom - 1) = ASCII_ACK Then
                                                 Tmp = System.Text.Encoding.ASCII.GetString(rxdByteArray, 0, rxdFrom - 1)
                                                 VerOff = InStr(Tmp, " ")
 
@@ -211,7 +211,7 @@ Partial Public Class Form1
                                             Wait_ms(2000)
                                             DCPHandle = usb_open()
                                             If SendCommand(DCPHandle, "Vers", rxdByteArray, rxdLen, rxdFrom, 5000) Then
-                                                If rxdByteArray(rxdFrom - 1) = CByte(ASCII_ACK) Then
+                                                If rxdByteArray(rxdFrom - 1) = ASCII_ACK Then
                                                     Tmp = System.Text.Encoding.ASCII.GetString(rxdByteArray, 0, rxdFrom - 1)
                                                     VerOff = InStr(Tmp, " ")
 
@@ -284,7 +284,7 @@ Partial Public Class Form1
                 GrpSpeed.Enabled = True
             End If
             If SendCommand(DCPHandle, Tmp, rxdByteArray, rxdLen, rxdFrom, 2000) Then
-                If rxdByteArray(rxdFrom - 1) <> CByte(ASCII_ACK) Then
+                If rxdByteArray(rxdFrom - 1) <> ASCII_ACK Then
                     MsgBox("Problem during parameter write. Press Open USB Communication after power OFF/ON and retry")
                     Exit Sub
                 End If

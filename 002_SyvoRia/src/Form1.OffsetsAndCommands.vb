@@ -7,10 +7,6 @@ Imports System.Runtime.InteropServices
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' ASCII ACK, compared against the last byte of every reply.
-    ''' </summary>
-
     Private Sub BtnCleanPath2_1_Click(sender As Object, e As EventArgs) Handles BtnCleanPath2_1.Click
         BtnCleanPath2_1.Enabled = False
         Cursor.Current = Cursors.WaitCursor

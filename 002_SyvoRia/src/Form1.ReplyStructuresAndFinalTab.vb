@@ -215,8 +215,7 @@ Partial Public Class Form1
                         StrTemp = "Download of file: " & openFileDialogAtDesktop.FileName & " failed. Restart the printer and retry or check if the file exists in the file path"
                     Else
                         BtnPrint1.Enabled = True
-                        ' PrintEnabled records that a file reached the printer. It is cleared only when no
-                        ' link is open.
+                        ' PrintEnabled records that a file reached the printer.
                         PrintEnabled = True
                         StrTemp = "Download of file: " & openFileDialogAtDesktop.FileName & " passed"
                     End If

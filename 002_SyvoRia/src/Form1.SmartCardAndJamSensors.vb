@@ -62,8 +62,7 @@ Partial Public Class Form1
         Dim selected_reader As String
 
         ' CheckBox4 sends "pSPSC 1 0" and CheckBox5 sends "pSPSC 1 1". Their handlers keep them
-        ' from both being checked, but both may be clear: then no reader is assigned, so nothing
-        ' is read.
+        ' from both being checked, but both may be clear: then the operator is asked to choose.
         If CheckBox4.Checked = False And CheckBox5.Checked = False Then
             MsgBox("Select Contact or Contactless and retry", MsgBoxStyle.Information)
             Exit Sub

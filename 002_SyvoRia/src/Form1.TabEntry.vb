@@ -174,8 +174,8 @@ Partial Public Class Form1
 
                                         If ChkFwResetCold.Checked Then
                                             SendCommand(DCPHandle, "RCold", rxdByteArray, rxdLen, rxdFrom, 2000)
-                                            ' No reply to RCold counts as a failed download. The
-                                            ' update stops here without reading the version.
+                                            ' An RCold that could not be sent counts as a failed
+                                            ' download. The update stops here without reading the version.
                                             If rxdLen = 0 Then
                                                 MsgBox("Download FW failed. Try to manually update fw after Power OFF/ON the printer")
                                                 If DCPHandle > 0 Then usb_close(DCPHandle)

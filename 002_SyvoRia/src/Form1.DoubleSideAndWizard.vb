@@ -3,7 +3,7 @@ Imports System.Drawing.Printing
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private Sub Button13_Click_1(sender As Object, e As EventArgs) Handles Button13.Click
+    Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
         Dim retString As String
         Button13.Enabled = False
         Cursor.Current = Cursors.WaitCursor
@@ -16,7 +16,7 @@ Partial Public Class Form1
         Dim DCPbufferRXTot As Integer
         ' The number of cards the loop must move. The loop counts it down by one per card that
         ' reaches the output, so at 10 the test passes only after ten full cycles.
-        Dim grossness As Byte = 10
+        Dim CardsLeft As Byte = 10
         If Not Get_pGS3_value() Then
             Button13.Enabled = True
             Cursor.Current = Cursors.Default
@@ -42,7 +42,7 @@ Partial Public Class Form1
                 End If
             End If
             Dim con As System.Windows.Forms.DialogResult
-            con = MessageBox.Show("INSERT " & grossness & " cards into FEEDER and Then Press OK", "", MessageBoxButtons.OKCancel)
+            con = MessageBox.Show("INSERT " & CardsLeft & " cards into FEEDER and Then Press OK", "", MessageBoxButtons.OKCancel)
             If con = System.Windows.Forms.DialogResult.Cancel Then
                 Button13.Enabled = True
                 Exit Sub
@@ -64,7 +64,7 @@ Partial Public Class Form1
                         ' Red is the only stop signal apart from the count. Every failure branch
                         ' that sets Red ends the loop after the current pass. A pass that neither
                         ' counts a card nor sets Red repeats the cycle.
-                        Do While grossness > 0 And Button13.BackColor <> Color.Red
+                        Do While CardsLeft > 0 And Button13.BackColor <> Color.Red
 
                             If SendCommand(DCPHandle, "mCM 1 2", DCPbufferRX, DCPbufferRXLen, DCPbufferRXTot, 10000) Then 'Here if ACK or NACK is returned
                                 If DCPbufferRX(DCPbufferRXTot - 1) = ACK Then 'is an ACK
@@ -128,7 +128,7 @@ Partial Public Class Form1
                                                                             If Button13.BackColor <> Color.Red Then
                                                                                 Button13.BackColor = Color.LightGreen
                                                                                 retString = "Double side card movement: passed"
-                                                                                grossness -= 1
+                                                                                CardsLeft -= 1
                                                                             End If
                                                                         Else
                                                                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(DCPbufferRX(DCPbufferRXTot - 3)) & Chr(DCPbufferRX(DCPbufferRXTot - 2)))))
@@ -159,7 +159,7 @@ Partial Public Class Form1
                                                             If DCPbufferRX(DCPbufferRXTot - 1) = ACK Then 'is an ACK
                                                                 Button13.BackColor = Color.LightGreen
                                                                 retString = "Double side card movement: passed"
-                                                                grossness -= 1
+                                                                CardsLeft -= 1
                                                             Else
                                                                 MsgBox(DCPErrorCode(Convert.ToByte(Chr(DCPbufferRX(DCPbufferRXTot - 3)) & Chr(DCPbufferRX(DCPbufferRXTot - 2)))))
                                                                 Button13.BackColor = Color.Red
@@ -260,7 +260,7 @@ Partial Public Class Form1
             BtnBrowseToBack_Click(sender, e)
         End If
         BtnBrowseToFront_Click(sender, e)
-        Button13_Click_1(sender, e)
+        Button13_Click(sender, e)
     End Sub
 
     Private Sub BtnCleanPath2_Click(sender As Object, e As EventArgs) Handles BtnCleanPath2.Click
@@ -308,7 +308,7 @@ Partial Public Class Form1
     Private Sub ButtonNxtFinalTest_Click(sender As Object, e As EventArgs) Handles ButtonNxtFinalTest.Click
         ButtonNxtFinalTest.Enabled = False
         Dim controlk As Control
-        Dim bl_PrScs As Boolean
+        Dim PrintSuccess As Boolean
         If TabLocked = True Then
             ' Every control on TabPage7 whose Text is "PRINT" must be a Button, or the cast
             ' throws. The last such button in control order that is green or red decides the
@@ -317,18 +317,18 @@ Partial Public Class Form1
                 If controlk.Text = "PRINT" Then
                     With CType(controlk, Button)
                         If .BackColor = Color.LightGreen Then
-                            bl_PrScs = True
+                            PrintSuccess = True
                         ElseIf CType(controlk, Button).BackColor = Color.Red Then
-                            bl_PrScs = False
+                            PrintSuccess = False
                         End If
 
                     End With
 
                 End If
             Next
-            ' If no PRINT button is green or red, bl_PrScs stays False and the page does not
+            ' If no PRINT button is green or red, PrintSuccess stays False and the page does not
             ' advance.
-            If bl_PrScs = True Then
+            If PrintSuccess = True Then
                 If ChkEspressoChip.Checked = True And ChkEspressoMagnetic.Checked = True Then
                     TabControlDCP.SelectedIndex = TabControlDCP.SelectedIndex + 1
                     TabSelected += 1
@@ -343,7 +343,7 @@ Partial Public Class Form1
                     TabControlDCP.SelectedIndex = TabControlDCP.SelectedIndex + 3
                     TabSelected += 3
                 End If
-            ElseIf bl_PrScs = False Then
+            ElseIf PrintSuccess = False Then
                 MsgBox("Some Prints have failed or undone. Try to PRINT again the red one and retry", , "User operation needed")
                 ButtonNxtFinalTest.BackColor = Color.Red
             End If
@@ -365,7 +365,7 @@ Partial Public Class Form1
         End If
 
 
-        If bl_PrScs = True Then
+        If PrintSuccess = True Then
 
         End If
         ButtonNxtFinalTest.Enabled = True

@@ -22,7 +22,7 @@ Partial Public Class Form1
         Dim paramstring As String = ""
         Dim indexCmd As Integer
         Dim MagCycles As Byte
-        Dim Vers As Byte = 1
+        Dim CmdPart As Byte = 1
 
 
         ' Clears the red left by an earlier failed run.
@@ -317,11 +317,11 @@ Partial Public Class Form1
             End Select
 
 
-            ' Each command set above holds no ";", so this loop runs once with Vers = 0. Vers, set
+            ' Each command set above holds no ";", so this loop runs once with CmdPart = 0. CmdPart, set
             ' to 1 where it is declared, is only a pass index here. A ";"-separated list would
             ' send each part as its own write, and the success branch would then color only the
             ' track of that pass.
-            For Vers = 0 To Split(paramstring, ";").Count - 1
+            For CmdPart = 0 To Split(paramstring, ";").Count - 1
 
                 If ChkRandomData.Checked Then
                     ' Random mode loads all three track buffers, even for a disabled track box.
@@ -369,7 +369,7 @@ Partial Public Class Form1
                     End If
                 End If
                 Me.Refresh()
-                If SendCommand(DCPHandle, Split(paramstring, ";")(Vers), resp, rniBytesWritten, rniBytesRead, 10000) Then
+                If SendCommand(DCPHandle, Split(paramstring, ";")(CmdPart), resp, rniBytesWritten, rniBytesRead, 10000) Then
                     ' The loop bound was read once when the loop began, so this decrement only
                     ' shows the cards left and does not shorten the run. It counts down on every
                     ' write that got a reply, failed or not. The text is converted to a number
@@ -446,7 +446,7 @@ Partial Public Class Form1
                                 TxtTrack2.BackColor = Color.LightGreen
                                 TxtTrack3.BackColor = Color.LightGreen
                             Else
-                                Select Case Vers
+                                Select Case CmdPart
                                     Case 0
                                         TxtTrack1.BackColor = Color.LightGreen
                                     Case 1

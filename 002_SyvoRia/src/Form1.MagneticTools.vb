@@ -18,7 +18,7 @@ Partial Public Class Form1
     ''' Runs the CleanP cycle. A device error gets one silent retry, and only a second error is
     ''' shown to the user.
     ''' </summary>
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles BtnCleanPath8.Click
+    Private Sub BtnCleanPath8_Click(sender As Object, e As EventArgs) Handles BtnCleanPath8.Click
         BtnCleanPath8.Enabled = False
         Cursor.Current = Cursors.WaitCursor
 
@@ -60,7 +60,7 @@ Partial Public Class Form1
     ''' Reads the three magnetic stripe settings. They are shown in the order TextBox3, TextBox2,
     ''' TextBox1, and Button3 sends them back in the same order.
     ''' </summary>
-    Private Sub Button2_Click_1(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Dim ByteLength As Integer
         Dim DataOffset As Integer
         Dim BufStr As String

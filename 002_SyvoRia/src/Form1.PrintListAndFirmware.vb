@@ -153,8 +153,8 @@ Partial Public Class Form1
         sr.Close()
         sr.Dispose()
 
-        Dim HorizontalSpacing As Integer
-        HorizontalSpacing = 40
+        Dim RowSpacing As Integer
+        RowSpacing = 40
         Dim labelArrayFiles() As Label
         ReDim labelArrayFiles(0 To myCount - 1)
         Dim labelArrayContrastFront() As Label
@@ -193,7 +193,7 @@ Partial Public Class Form1
             labelArrayFiles(i).AutoSize = True
             ' Each row sits 40 px below the previous one, starting one row under its column header
             ' label.
-            labelArrayFiles(i).Top = Label31.Top + (i + 1) * HorizontalSpacing + 0
+            labelArrayFiles(i).Top = Label31.Top + (i + 1) * RowSpacing + 0
             labelArrayFiles(i).Left = Label31.Left - 25
             labelArrayFiles(i).Visible = True
             TabPage7.Controls.Add(labelArrayFiles(i))
@@ -201,7 +201,7 @@ Partial Public Class Form1
             labelArrayContrastFront(i) = New Label
             labelArrayContrastFront(i).Text = Ftp(i).ContrastFront
             labelArrayContrastFront(i).AutoSize = True
-            labelArrayContrastFront(i).Top = Label32.Top + (i + 1) * HorizontalSpacing + 0
+            labelArrayContrastFront(i).Top = Label32.Top + (i + 1) * RowSpacing + 0
             labelArrayContrastFront(i).Left = Label32.Left + 40
             labelArrayContrastFront(i).Visible = True
             TabPage7.Controls.Add(labelArrayContrastFront(i))
@@ -209,7 +209,7 @@ Partial Public Class Form1
             labelArrayBrightnessFront(i) = New Label
             labelArrayBrightnessFront(i).Text = Ftp(i).BrightnessFront
             labelArrayBrightnessFront(i).AutoSize = True
-            labelArrayBrightnessFront(i).Top = Label33.Top + (i + 1) * HorizontalSpacing + 0
+            labelArrayBrightnessFront(i).Top = Label33.Top + (i + 1) * RowSpacing + 0
             labelArrayBrightnessFront(i).Left = Label33.Left + 40
             labelArrayBrightnessFront(i).Visible = True
             TabPage7.Controls.Add(labelArrayBrightnessFront(i))
@@ -221,7 +221,7 @@ Partial Public Class Form1
                 labelArrayContrastBack(i).Text = "-"
             End If
             labelArrayContrastBack(i).AutoSize = True
-            labelArrayContrastBack(i).Top = Label40.Top + (i + 1) * HorizontalSpacing + 0
+            labelArrayContrastBack(i).Top = Label40.Top + (i + 1) * RowSpacing + 0
             labelArrayContrastBack(i).Left = Label40.Left + 40
             labelArrayContrastBack(i).Visible = True
             TabPage7.Controls.Add(labelArrayContrastBack(i))
@@ -233,7 +233,7 @@ Partial Public Class Form1
                 labelArrayBrightnessBack(i).Text = "-"
             End If
             labelArrayBrightnessBack(i).AutoSize = True
-            labelArrayBrightnessBack(i).Top = Label41.Top + (i + 1) * HorizontalSpacing + 0
+            labelArrayBrightnessBack(i).Top = Label41.Top + (i + 1) * RowSpacing + 0
             labelArrayBrightnessBack(i).Left = Label41.Left + 40
             labelArrayBrightnessBack(i).Visible = True
             TabPage7.Controls.Add(labelArrayBrightnessBack(i))
@@ -390,16 +390,16 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
 
         If DCPHandle > 0 Then
-            Dim FileStaticDefaultFirmware As Boolean
-            FileStaticDefaultFirmware = False
+            Dim FileChosen As Boolean
+            FileChosen = False
 
             Dim ofd As New OpenFileDialog()
             ofd.InitialDirectory = Application.StartupPath
             ofd.Filter = "Firmware file|*.bin"
             If ofd.ShowDialog(Me) = DialogResult.OK Then
-                ' FileStaticDefaultFirmware is True when a file was chosen in the dialog. On
+                ' FileChosen is True when a file was chosen in the dialog. On
                 ' Cancel the path falls back to FwFile, and that case is confirmed before sending.
-                FileStaticDefaultFirmware = True
+                FileChosen = True
             Else
                 ofd.FileName = FwFile
             End If
@@ -408,7 +408,7 @@ Partial Public Class Form1
             ' fails only for the FwFile fallback, which the message below names.
             If IO.File.Exists(ofd.FileName) Then
 
-                If FileStaticDefaultFirmware = False Then
+                If FileChosen = False Then
                     If MsgBox("Do you want to download the fw version " & FwFile & " released with this software " & "or Cancel the fw download?", MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
                         Cursor.Current = Cursors.Default
                         BtnFwUpdate.Enabled = True

@@ -397,20 +397,20 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonLCDFwUpdate.Click
+    Private Sub ButtonLCDFwUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonLCDFwUpdate.Click
         ButtonLCDFwUpdate.Enabled = False
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
         If DCPHandle > 0 Then
 
-            Dim CHK_Firm As Boolean = False
+            Dim FileChosen As Boolean = False
             Dim MyFwFileSelection As OpenFileDialog = New OpenFileDialog
             MyFwFileSelection.InitialDirectory = Application.StartupPath
             MyFwFileSelection.Filter = "Firmware file|*.bin"
             ' A cancelled dialog falls back to LCDFwFile, and the user must then confirm that file
             ' before anything is sent.
             If MyFwFileSelection.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
-                CHK_Firm = True
+                FileChosen = True
             Else
                 MyFwFileSelection.FileName = LCDFwFile
 
@@ -418,7 +418,7 @@ Partial Public Class Form1
 
             ' The existence check covers both the chosen file and the fallback file.
             If IO.File.Exists(MyFwFileSelection.FileName) = True Then
-                If CHK_Firm = False Then
+                If FileChosen = False Then
                     If MsgBox("Do you want to download the fw version " & LCDFwFile & " released with this software or Cancel the fw download?", vbOKCancel) = MsgBoxResult.Cancel Then
                         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
                         ButtonLCDFwUpdate.Enabled = True

@@ -469,7 +469,7 @@ Partial Public Class Form1
     ''' Runs when TabPage3 is selected. It reads the current settings and module versions before
     ''' setting up the track controls.
     ''' </summary>
-    Private Sub TabPage8_Enter(sender As Object, e As EventArgs) Handles TabControlDCP.SelectedIndexChanged
+    Private Sub TabPage3_Enter(sender As Object, e As EventArgs) Handles TabControlDCP.SelectedIndexChanged
         If TabControlDCP.SelectedTab IsNot TabPage3 Then Exit Sub
         If DCPHandle < 1 Then
             DCPHandle = usb_open()

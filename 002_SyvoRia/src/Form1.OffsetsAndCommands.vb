@@ -264,7 +264,7 @@ Partial Public Class Form1
 
     Private Sub BtnStartSmart_Click(sender As Object, e As EventArgs) Handles BtnStartSmart.Click
         Dim IsOk As Boolean
-        Dim str As String
+        Dim Atr As String
 
         BtnStartSmart.Enabled = False
         Cursor.Current = Cursors.WaitCursor
@@ -283,18 +283,18 @@ Partial Public Class Form1
         End If
 
         ' 32 null characters give the routine room to return the ATR.
-        str = New String(ControlChars.NullChar, 32)
+        Atr = New String(ControlChars.NullChar, 32)
 
         IsOk = True
         ' Contact is tested first, in mode 0. Contactless, in mode 1, runs only if contact passed.
-        ' Both write their ATR to str, so TxtATR ends with the contactless one.
-        IsOk = IsOk And DCProutine.TestSmartModule(DCPHandle, ContactName, ContactWait_ms, CType(TxtSmartInsertion.Text, Byte), str, 0, ByPassATR)
+        ' Both write their ATR to Atr, so TxtATR ends with the contactless one.
+        IsOk = IsOk And DCProutine.TestSmartModule(DCPHandle, ContactName, ContactWait_ms, CType(TxtSmartInsertion.Text, Byte), Atr, 0, ByPassATR)
         If IsOk Then
-            TxtATR.Text = str
+            TxtATR.Text = Atr
 
-            IsOk = IsOk And DCProutine.TestSmartModule(DCPHandle, ContactLessName(0), ContactLessWait_ms, CType(TxtSmartInsertion.Text, Byte), str, 1, ByPassATR)
+            IsOk = IsOk And DCProutine.TestSmartModule(DCPHandle, ContactLessName(0), ContactLessWait_ms, CType(TxtSmartInsertion.Text, Byte), Atr, 1, ByPassATR)
             If IsOk Then
-                TxtATR.Text = str
+                TxtATR.Text = Atr
             Else
                 BtnStartSmart.BackColor = Color.Red
                 Cursor.Current = Cursors.Default

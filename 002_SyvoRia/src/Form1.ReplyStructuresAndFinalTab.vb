@@ -192,14 +192,14 @@ Partial Public Class Form1
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         Dim StrTemp As String
         If DCPHandle > 0 Then
-            Dim openFileDialogAtDesktop As OpenFileDialog = New OpenFileDialog()
-            openFileDialogAtDesktop.InitialDirectory = System.Windows.Forms.Application.StartupPath
-            openFileDialogAtDesktop.FileName = OffsetFile 'assign file
+            Dim OffsetFileDialog As OpenFileDialog = New OpenFileDialog()
+            OffsetFileDialog.InitialDirectory = System.Windows.Forms.Application.StartupPath
+            OffsetFileDialog.FileName = OffsetFile 'assign file
 
             ' The dialog is never shown. It only carries OffsetFile as the path. A missing file, or a
             ' read or send that throws, is said as a failed download, and the file is closed.
             Try
-                Using fs As New System.IO.FileStream(openFileDialogAtDesktop.FileName, FileMode.Open, FileAccess.Read)
+                Using fs As New System.IO.FileStream(OffsetFileDialog.FileName, FileMode.Open, FileAccess.Read)
                     Dim binr As New BinaryReader(fs)
                     Dim BytArr As Byte()
 
@@ -212,12 +212,12 @@ Partial Public Class Form1
                     ' success.
                     If SendFileToUsb(DCPHandle, BytArr, BytArr.Count, BytesSent, 5000) = 0 Then
                         MsgBox("File download failed, restart the printer and retry")
-                        StrTemp = "Download of file: " & openFileDialogAtDesktop.FileName & " failed. Restart the printer and retry or check if the file exists in the file path"
+                        StrTemp = "Download of file: " & OffsetFileDialog.FileName & " failed. Restart the printer and retry or check if the file exists in the file path"
                     Else
                         BtnPrint1.Enabled = True
                         ' PrintEnabled records that a file reached the printer.
                         PrintEnabled = True
-                        StrTemp = "Download of file: " & openFileDialogAtDesktop.FileName & " passed"
+                        StrTemp = "Download of file: " & OffsetFileDialog.FileName & " passed"
                     End If
                 End Using
             Catch ex As Exception

@@ -19,16 +19,16 @@ Partial Public Class Form1
     Private Function CalibrateSensor(ByVal Sensor As Byte) As Boolean
         Dim CommandReply As String = New String(" "c, 128)
         Dim ReplyLenght, Lunghezza_Reply As Integer
-        ' digit is a Short so that it can pass 255 after a step of up to 15 without overflowing.
+        ' Pwm is a Short so that it can pass 255 after a step of up to 15 without overflowing.
         ' The While test then ends the loop before an out-of-range value is sent.
-        Dim digit As Short = MinPWMValue
+        Dim Pwm As Short = MinPWMValue
         Dim NewThSensValue As Byte = 255
 
         ' Loop until the reading drops to 65% of MinThSensValue or the PWM passes MaxPWMValue.
         ' CInt rounds half to even, so with MinThSensValue = 50 the limit is CInt(32.5) = 32, and
         ' the loop runs while the reading is above 32.
-        While (NewThSensValue > CInt(MinThSensValue * 0.65) And digit <= MaxPWMValue)
-            If SendCommand(DCPHandle, "pSST " & Sensor.ToString & " " & digit.ToString, CommandReply, Lunghezza_Reply, ReplyLenght, 30000) Then
+        While (NewThSensValue > CInt(MinThSensValue * 0.65) And Pwm <= MaxPWMValue)
+            If SendCommand(DCPHandle, "pSST " & Sensor.ToString & " " & Pwm.ToString, CommandReply, Lunghezza_Reply, ReplyLenght, 30000) Then
                 If (Asc(CommandReply.Substring(ReplyLenght - 1, 1)) = ASCIIparameter.ACK) Then
 
                     Get_pGS2_value()
@@ -52,13 +52,13 @@ Partial Public Class Form1
                     ' The step shrinks as the reading nears the target. With MinThSensValue = 50:
                     ' above 60 adds 15, 51 to 60 adds 5, 41 to 50 adds 2, and 40 or below adds 1.
                     If NewThSensValue > CInt(MinThSensValue * 1.2) Then
-                        digit += 15
+                        Pwm += 15
                     ElseIf NewThSensValue > MinThSensValue Then
-                        digit += 5
+                        Pwm += 5
                     ElseIf NewThSensValue > CInt(MinThSensValue * 0.8) Then
-                        digit += 2
+                        Pwm += 2
                     Else
-                        digit += 1
+                        Pwm += 1
                     End If
                 Else
                     MsgBox(DCPErrorCode(CommandReply.Substring(ReplyLenght - 3, 1) + CommandReply.Substring(ReplyLenght - 2, 1)))
@@ -84,13 +84,13 @@ Partial Public Class Form1
     Private Function CalibrateSensor(ByVal Sensor As Byte, ByVal StartPWMValue As Byte, Optional ByVal MinValue As Byte = 30, Optional ByVal MaxValue As Byte = 178) As Boolean
         Dim CommandReply As String = New String(" "c, 128)
         Dim ReplyLenght, Lunghezza_Reply As Integer
-        Dim digit As Short = StartPWMValue
+        Dim Pwm As Short = StartPWMValue
         Dim NewThSensValue As Byte = 255
 
 
         ' Only MaxPWMValue caps the PWM here. The reading target is MinValue, not MinThSensValue.
-        While (NewThSensValue > MinValue And digit <= MaxPWMValue)
-            If SendCommand(DCPHandle, "pSST " & Sensor.ToString & " " & digit.ToString, CommandReply, Lunghezza_Reply, ReplyLenght, 30000) Then
+        While (NewThSensValue > MinValue And Pwm <= MaxPWMValue)
+            If SendCommand(DCPHandle, "pSST " & Sensor.ToString & " " & Pwm.ToString, CommandReply, Lunghezza_Reply, ReplyLenght, 30000) Then
                 If (Asc(CommandReply.Substring(ReplyLenght - 1, 1)) = ASCIIparameter.ACK) Then
                     'we need to read the sensor 
                     Select Case Sensor
@@ -132,11 +132,11 @@ Partial Public Class Form1
                     ' adds 5, and 79 to 94 adds 1. At 78 or below nothing is added and the While
                     ' test exits.
                     If NewThSensValue > CInt(MinValue * 1.5) Then
-                        digit += 10
+                        Pwm += 10
                     ElseIf NewThSensValue > CInt(MinValue * 1.2) Then
-                        digit += 5
+                        Pwm += 5
                     ElseIf NewThSensValue > MinValue Then
-                        digit += 1
+                        Pwm += 1
                     End If
                 Else
                     MsgBox(DCPErrorCode(CommandReply.Substring(ReplyLenght - 3, 1) + CommandReply.Substring(ReplyLenght - 2, 1)))

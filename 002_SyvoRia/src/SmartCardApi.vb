@@ -71,34 +71,34 @@ Public Class SmartCardApi
         SCListReaders = SCardListReaders(iCardContext, mzGroup, sReaderList, returnbufferlen)
     End Function
 
-    Friend Shared Function SCconnect(ByRef iCardContext As IntPtr, ByVal RrdName As String) As Integer
+    Friend Shared Function SCconnect(ByRef iCardContext As IntPtr, ByVal ReaderName As String) As Integer
         ' Establish a connection to a card in a given reader in the list of readers
         Dim ActProtocol As Integer
         ' SCARD_PROTOCOL_T0orT1 = 3
         ' next SCARD_SHARE_SHARED = 2
         ' also available SCARD_SHARE_EXCLUSIVE = 1
-        SCconnect = SCardConnect(iCardContext, RrdName, SCARD_SHARE_SHARED, SCARD_PROTOCOL_T0orT1, hCard, ActProtocol)
+        SCconnect = SCardConnect(iCardContext, ReaderName, SCARD_SHARE_SHARED, SCARD_PROTOCOL_T0orT1, hCard, ActProtocol)
     End Function
 
-    Friend Shared Function SCStatus(ByVal RrdName As String, ByRef ATR() As Byte) As Integer
+    Friend Shared Function SCStatus(ByVal ReaderName As String, ByRef ATR() As Byte) As Integer
         ' Get Smart Card ATR and other info
         Dim dwState As Integer
         Dim dwProtocol As Integer
-        Dim ATRLen As Integer
-        ' The reader name's buffer holds RrdName's characters.
-        ATRLen = RrdName.Length
+        Dim ReaderLen As Integer
+        ' The reader name's buffer holds ReaderName's characters.
+        ReaderLen = ReaderName.Length
         ' The caller must allocate ATR, since its length is passed as the buffer size.
-        SCStatus = SCardStatus(hCard, RrdName, ATRLen, dwState, dwProtocol, ATR, ATR.Count())
+        SCStatus = SCardStatus(hCard, ReaderName, ReaderLen, dwState, dwProtocol, ATR, ATR.Count())
     End Function
 
-    Friend Shared Function SCATRCount(ByVal RrdName As String, ByVal ATR() As Byte, ByRef ATRlen As Integer) As Integer
+    Friend Shared Function SCATRCount(ByVal ReaderName As String, ByVal ATR() As Byte, ByRef ATRlen As Integer) As Integer
         ' Get Smart Card ATR in accordance with ATR bytes
         Dim dwState As Integer
         Dim dwProtocol As Integer
         Dim ATRBytesLen As Integer
         Dim ReaderLen As Integer
-        ReaderLen = RrdName.Length
-        SCardStatus(hCard, RrdName, ReaderLen, dwState, dwProtocol, ATR, ATRBytesLen)
+        ReaderLen = ReaderName.Length
+        SCardStatus(hCard, ReaderName, ReaderLen, dwState, dwProtocol, ATR, ATRBytesLen)
         ' Returns the ATR length reported by SCardStatus, not its result code.
         SCATRCount = ATRBytesLen
     End Function

@@ -32,7 +32,7 @@ Partial Public Class Form1
         myOutput = vbCrLf & "Feeder to Rear outbin Test result for 0.25mm card: " & vbCrLf & "Tested on:  " & DateTime.Today & " " & TimeString
         Dim answerBuffer(63) As Byte
         Dim numOfBytesRead As Integer
-        Dim ErrorCode As Integer
+        Dim SentLen As Integer
         Dim j As Byte = cardnumber
         Dim result_dialog As DialogResult
         ' If this returns False, the test stops before cards are requested and no command is sent.
@@ -72,7 +72,7 @@ Partial Public Class Form1
             ' (ASCII ACK). A True return with any other final byte counts as a printer refusal.
             ' "pSCIO 0 0" is sent once before the card loop, and if it is refused no card is
             ' moved.
-            If DCProutine.SendCommand(DCPHandle, "pSCIO 0 0", answerBuffer, ErrorCode, numOfBytesRead, 2000) Then
+            If DCProutine.SendCommand(DCPHandle, "pSCIO 0 0", answerBuffer, SentLen, numOfBytesRead, 2000) Then
                 ' Command execution OK.
                 If answerBuffer(numOfBytesRead - 1) = ACK Then
 
@@ -83,15 +83,15 @@ Partial Public Class Form1
                     While ((j > 0) And (BtnBrowseToBack.BackColor <> Color.Red))
                         ' Each card must pass these three moves in this order. It is counted only
                         ' after the last one, "mCM 5 6", is acknowledged.
-                        If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                        If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                             ' Command execution OK.
                             If answerBuffer(numOfBytesRead - 1) = ACK Then
 
-                                If DCProutine.SendCommand(DCPHandle, "mCM 2 5", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                                If DCProutine.SendCommand(DCPHandle, "mCM 2 5", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                                     ' Command execution OK.
                                     If answerBuffer(numOfBytesRead - 1) = ACK Then
 
-                                        If DCProutine.SendCommand(DCPHandle, "mCM 5 6", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                                        If DCProutine.SendCommand(DCPHandle, "mCM 5 6", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                                             ' Command execution OK.
                                             If answerBuffer(numOfBytesRead - 1) = ACK Then
                                                 BtnBrowseToBack.BackColor = Color.LightGreen
@@ -141,7 +141,7 @@ Partial Public Class Form1
 
                                     ' The retry overwrites answerBuffer and numOfBytesRead, so the
                                     ' reply checked below is the retry's own.
-                                    If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                                    If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                                         ' Command execution OK.
                                         If answerBuffer(numOfBytesRead - 1) <> ACK Then
                                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(answerBuffer(numOfBytesRead - 3)) & Chr(answerBuffer(numOfBytesRead - 2)))))
@@ -219,7 +219,7 @@ Partial Public Class Form1
         myOutput = vbCrLf & "Feeder to Front Outbin Test result for 0.25mm card: " & " " & vbCrLf & "Tested on:  " & DateTime.Today & " " & TimeString
         Dim answerBuffer(63) As Byte
         Dim numOfBytesRead As Integer
-        Dim ErrorCode As Integer
+        Dim SentLen As Integer
         Dim cardnumber As Byte = 10
         Dim j As Byte = cardnumber
         Dim result As DialogResult
@@ -251,26 +251,26 @@ Partial Public Class Form1
         Try
             Wait_ms(500)
 
-            If DCProutine.SendCommand(DCPHandle, "pSCIO 0 0", answerBuffer, ErrorCode, numOfBytesRead, 2000) Then
+            If DCProutine.SendCommand(DCPHandle, "pSCIO 0 0", answerBuffer, SentLen, numOfBytesRead, 2000) Then
                 ' Command execution OK.
                 If answerBuffer(numOfBytesRead - 1) = ACK Then
 
                     ' As in the rear test, Red stops the loop, and j drops only when "mCM 2 7" is
                     ' acknowledged.
                     While ((j > 0) And (Not (BtnBrowseToFront.BackColor = Color.Red)))
-                        If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                        If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                             ' Command execution OK.
                             If answerBuffer(numOfBytesRead - 1) = ACK Then
-                                If DCProutine.SendCommand(DCPHandle, "mCM 2 5", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                                If DCProutine.SendCommand(DCPHandle, "mCM 2 5", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                                     ' Command execution OK.
                                     If answerBuffer(numOfBytesRead - 1) = ACK Then
-                                        If DCProutine.SendCommand(DCPHandle, "mCM 5 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                                        If DCProutine.SendCommand(DCPHandle, "mCM 5 2", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                                             ' Command execution OK.
                                             If answerBuffer(numOfBytesRead - 1) = ACK Then
 
                                                 ' A card counts only after all four moves have been
                                                 ' acknowledged in order.
-                                                If DCProutine.SendCommand(DCPHandle, "mCM 2 7", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                                                If DCProutine.SendCommand(DCPHandle, "mCM 2 7", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                                                     ' Command execution OK.
                                                     If answerBuffer(numOfBytesRead - 1) = ACK Then
                                                         BtnBrowseToFront.BackColor = Color.LightGreen
@@ -321,7 +321,7 @@ Partial Public Class Form1
                                 ' rear test. An acknowledged retry counts no card and restarts the
                                 ' sequence.
                                 If ((Chr(answerBuffer(numOfBytesRead - 3)) & Chr(answerBuffer(numOfBytesRead - 2))) = "23") Then
-                                    If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                                    If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                                         ' Command execution OK.
                                         If answerBuffer(numOfBytesRead - 1) <> ACK Then
                                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(answerBuffer(numOfBytesRead - 3)) & Chr(answerBuffer(numOfBytesRead - 2)))))
@@ -348,17 +348,17 @@ Partial Public Class Form1
                     End While
 
                     While ((j > 0) And (Not (BtnBrowseToFront.BackColor = Color.Red)))
-                        If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                        If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                             ' Command execution OK.
                             If answerBuffer(numOfBytesRead - 1) = ACK Then
-                                If DCProutine.SendCommand(DCPHandle, "mCM 2 5", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                                If DCProutine.SendCommand(DCPHandle, "mCM 2 5", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                                     ' Command execution OK.
                                     If answerBuffer(numOfBytesRead - 1) = ACK Then
-                                        If DCProutine.SendCommand(DCPHandle, "mCM 5 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                                        If DCProutine.SendCommand(DCPHandle, "mCM 5 2", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                                             ' Command execution OK.
                                             If answerBuffer(numOfBytesRead - 1) = ACK Then
 
-                                                If DCProutine.SendCommand(DCPHandle, "mCM 2 7", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                                                If DCProutine.SendCommand(DCPHandle, "mCM 2 7", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                                                     ' Command execution OK.
                                                     If answerBuffer(numOfBytesRead - 1) = ACK Then
                                                         BtnBrowseToFront.BackColor = Color.LightGreen
@@ -394,7 +394,7 @@ Partial Public Class Form1
                                 End If
                             Else
                                 If ((Chr(answerBuffer(numOfBytesRead - 3)) & Chr(answerBuffer(numOfBytesRead - 2))) = "23") Then
-                                    If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, ErrorCode, numOfBytesRead, 10000) Then
+                                    If DCProutine.SendCommand(DCPHandle, "mCM 1 2", answerBuffer, SentLen, numOfBytesRead, 10000) Then
                                         ' Command execution OK.
                                         If answerBuffer(numOfBytesRead - 1) <> ACK Then
                                             MsgBox(DCPErrorCode(Convert.ToByte(Chr(answerBuffer(numOfBytesRead - 3)) & Chr(answerBuffer(numOfBytesRead - 2)))))

@@ -23,24 +23,24 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
 
         Dim ByteBuffer(63) As Byte
-        Dim ByteLength As Integer
-        Dim DataOffset As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
 
         If DCPHandle > 0 Then
-            If DCProutine.SendCommand(DCPHandle, "CleanP", ByteBuffer, ByteLength, DataOffset, 5000) Then
+            If DCProutine.SendCommand(DCPHandle, "CleanP", ByteBuffer, SentLen, ReplyLen, 5000) Then
 
-                ' The byte just before DataOffset is the status, and 6 means success. Any other
-                ' value means the two bytes before it hold the error code, so DataOffset must be
+                ' The byte just before ReplyLen is the status, and 6 means success. Any other
+                ' value means the two bytes before it hold the error code, so ReplyLen must be
                 ' at least 3.
-                If ByteBuffer(DataOffset - 1) <> ACK Then
+                If ByteBuffer(ReplyLen - 1) <> ACK Then
 
                     ' This retry resends the same command. If the USB send itself fails here, no
                     ' message is shown.
-                    If DCProutine.SendCommand(DCPHandle, "CleanP", ByteBuffer, ByteLength, DataOffset, 5000) Then
-                        If ByteBuffer(DataOffset - 1) <> ACK Then
+                    If DCProutine.SendCommand(DCPHandle, "CleanP", ByteBuffer, SentLen, ReplyLen, 5000) Then
+                        If ByteBuffer(ReplyLen - 1) <> ACK Then
                             ' The two digit characters are joined and parsed, so bytes "4" and "1"
                             ' become Convert.ToByte("41") = 41, the index into DCPErrorCode.
-                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
+                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(ReplyLen - 3)) & Chr(ByteBuffer(ReplyLen - 2))))) 'mandare codice errore
                         End If
                     End If
                 End If
@@ -61,8 +61,8 @@ Partial Public Class Form1
     ''' TextBox1, and Button3 sends them back in the same order.
     ''' </summary>
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        Dim ByteLength As Integer
-        Dim DataOffset As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim BufStr As String
 
         ' The reply buffer is pre-filled with 128 spaces before the call.
@@ -71,8 +71,8 @@ Partial Public Class Form1
             DCPHandle = DCProutine.usb_open()
         End If
 
-        If DCProutine.SendCommand(DCPHandle, "pGMSP", BufStr, ByteLength, DataOffset, 30000) Then
-            If Asc(BufStr.Substring(DataOffset - 1, 1)) = ACK Then
+        If DCProutine.SendCommand(DCPHandle, "pGMSP", BufStr, SentLen, ReplyLen, 30000) Then
+            If Asc(BufStr.Substring(ReplyLen - 1, 1)) = ACK Then
                 ' NextPosition is a Byte, so every position parsed from the reply has to stay
                 ' below 256.
                 Dim NextPosition As Byte = 0
@@ -89,7 +89,7 @@ Partial Public Class Form1
                 ' Substring length goes negative.
                 TextBox1.Text = Convert.ToByte(BufStr.Substring(NextPosition, BufStr.IndexOf(" ", NextPosition) - NextPosition))
             Else
-                MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+                MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
             End If
         Else
             MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -97,8 +97,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        Dim ByteLength As Integer
-        Dim DataOffset As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim BufStr As String
 
         BufStr = New String(Chr(32), 128)
@@ -107,9 +107,9 @@ Partial Public Class Form1
         End If
 
         ' The values go out in the same order pGMSP reported them: TextBox3, TextBox2, TextBox1.
-        If DCProutine.SendCommand(DCPHandle, "pSMSP " + TextBox3.Text + " " + TextBox2.Text + " " + TextBox1.Text, BufStr, ByteLength, DataOffset, 30000) Then
-            If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+        If DCProutine.SendCommand(DCPHandle, "pSMSP " + TextBox3.Text + " " + TextBox2.Text + " " + TextBox1.Text, BufStr, SentLen, ReplyLen, 30000) Then
+            If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
             End If
         Else
             MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -128,17 +128,17 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
 
         Dim ByteBuffer(127) As Byte
-        Dim ByteLength As Integer
-        Dim DataOffset As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim BufStr As String
 
         BufStr = New String(Chr(32), 128)
-        If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, ByteLength, DataOffset, 10000) Then
-            If ByteBuffer(DataOffset - 1) = ACK Then
-                If DCProutine.SendCommand(DCPHandle, "mCM 2 5", ByteBuffer, ByteLength, DataOffset, 10000) Then
-                    If ByteBuffer(DataOffset - 1) = ACK Then
+        If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, SentLen, ReplyLen, 10000) Then
+            If ByteBuffer(ReplyLen - 1) = ACK Then
+                If DCProutine.SendCommand(DCPHandle, "mCM 2 5", ByteBuffer, SentLen, ReplyLen, 10000) Then
+                    If ByteBuffer(ReplyLen - 1) = ACK Then
                     Else
-                        MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
+                        MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(ReplyLen - 3)) & Chr(ByteBuffer(ReplyLen - 2))))) 'mandare codice errore
                         Button4.BackColor = Color.Red
                     End If
                 Else
@@ -147,14 +147,14 @@ Partial Public Class Form1
             Else
                 ' Device error 23 on the first step is not reported. mCM 1 2 is sent once more,
                 ' and only an error on that retry is shown; after it mCM 2 5 follows as above.
-                If Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2)) = "23" Then
-                    If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, ByteLength, DataOffset, 10000) Then
-                        If ByteBuffer(DataOffset - 1) <> ACK Then
-                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
+                If Chr(ByteBuffer(ReplyLen - 3)) & Chr(ByteBuffer(ReplyLen - 2)) = "23" Then
+                    If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, SentLen, ReplyLen, 10000) Then
+                        If ByteBuffer(ReplyLen - 1) <> ACK Then
+                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(ReplyLen - 3)) & Chr(ByteBuffer(ReplyLen - 2))))) 'mandare codice errore
                             Button4.BackColor = Color.Red
-                        ElseIf DCProutine.SendCommand(DCPHandle, "mCM 2 5", ByteBuffer, ByteLength, DataOffset, 10000) Then
-                            If ByteBuffer(DataOffset - 1) <> ACK Then
-                                MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
+                        ElseIf DCProutine.SendCommand(DCPHandle, "mCM 2 5", ByteBuffer, SentLen, ReplyLen, 10000) Then
+                            If ByteBuffer(ReplyLen - 1) <> ACK Then
+                                MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(ReplyLen - 3)) & Chr(ByteBuffer(ReplyLen - 2))))) 'mandare codice errore
                                 Button4.BackColor = Color.Red
                             End If
                         Else
@@ -164,7 +164,7 @@ Partial Public Class Form1
                         Button4.BackColor = Color.Red
                     End If
                 Else
-                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
+                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(ReplyLen - 3)) & Chr(ByteBuffer(ReplyLen - 2))))) 'mandare codice errore
                     Button4.BackColor = Color.Red
                 End If
             End If
@@ -188,8 +188,8 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
 
         Dim ByteBuffer(127) As Byte
-        Dim ByteLength As Integer
-        Dim DataOffset As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim BufStr As String
 
         BufStr = New String(Chr(32), 128)
@@ -200,9 +200,9 @@ Partial Public Class Form1
         TxtTrack3.BackColor = Color.White
 
         If TxtTrack1.Enabled = True Then
-            If DCProutine.SendCommand(DCPHandle, "pSMT 1 1", BufStr, ByteLength, DataOffset, 30000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                    MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+            If DCProutine.SendCommand(DCPHandle, "pSMT 1 1", BufStr, SentLen, ReplyLen, 30000) Then
+                If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                    MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                 End If
             Else
                 MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -211,9 +211,9 @@ Partial Public Class Form1
                 Return
             End If
 
-            If DCProutine.SendCommand(DCPHandle, "eMb 1 " + TxtTrack1.Text, BufStr, ByteLength, DataOffset, 30000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                    MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+            If DCProutine.SendCommand(DCPHandle, "eMb 1 " + TxtTrack1.Text, BufStr, SentLen, ReplyLen, 30000) Then
+                If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                    MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                 End If
             Else
                 MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -227,9 +227,9 @@ Partial Public Class Form1
         If TxtTrack2.Enabled = True Then
             ' The track 2 setting is twice Vers1.Magnetic; for example, Magnetic = 1 sends "pSMT 2
             ' 2".
-            If DCProutine.SendCommand(DCPHandle, "pSMT 2 " + (Vers1.Magnetic * 2).ToString, BufStr, ByteLength, DataOffset, 30000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                    MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+            If DCProutine.SendCommand(DCPHandle, "pSMT 2 " + (Vers1.Magnetic * 2).ToString, BufStr, SentLen, ReplyLen, 30000) Then
+                If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                    MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                 End If
             Else
                 MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -238,9 +238,9 @@ Partial Public Class Form1
                 Return
             End If
 
-            If DCProutine.SendCommand(DCPHandle, "eMb 2 " + TxtTrack2.Text, BufStr, ByteLength, DataOffset, 30000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                    MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+            If DCProutine.SendCommand(DCPHandle, "eMb 2 " + TxtTrack2.Text, BufStr, SentLen, ReplyLen, 30000) Then
+                If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                    MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                 End If
             Else
                 MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -252,9 +252,9 @@ Partial Public Class Form1
 
         If TxtTrack3.Enabled = True Then
 
-            If DCProutine.SendCommand(DCPHandle, "pSMT 3 3", BufStr, ByteLength, DataOffset, 30000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                    MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+            If DCProutine.SendCommand(DCPHandle, "pSMT 3 3", BufStr, SentLen, ReplyLen, 30000) Then
+                If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                    MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                 End If
             Else
                 MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -263,9 +263,9 @@ Partial Public Class Form1
                 Return
             End If
 
-            If DCProutine.SendCommand(DCPHandle, "eMb 3 " + TxtTrack3.Text, BufStr, ByteLength, DataOffset, 30000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                    MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+            If DCProutine.SendCommand(DCPHandle, "eMb 3 " + TxtTrack3.Text, BufStr, SentLen, ReplyLen, 30000) Then
+                If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                    MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                 End If
             Else
                 MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -283,9 +283,9 @@ Partial Public Class Form1
             ' characters follow the "=". The serial must be shorter than 76 characters.
             TxtTrack1.Text = pGSN.SerialNumber & "=" & GenerateRndString(MagChar, 76 - pGSN.SerialNumber.Length - 1)
 
-            If DCProutine.SendCommand(DCPHandle, "eMb 1 " + TxtTrack1.Text, BufStr, ByteLength, DataOffset, 5000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                    MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+            If DCProutine.SendCommand(DCPHandle, "eMb 1 " + TxtTrack1.Text, BufStr, SentLen, ReplyLen, 5000) Then
+                If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                    MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                     Button5.BackColor = Color.Red
                     Button5.Enabled = True
                     Cursor.Current = Cursors.Default
@@ -295,9 +295,9 @@ Partial Public Class Form1
             ' eMw carries no data and always follows eMb for the same track, with a 10 ms pause
             ' between them.
             Wait_ms(10)
-            If DCProutine.SendCommand(DCPHandle, "eMw 1", BufStr, ByteLength, DataOffset, 5000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                    MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+            If DCProutine.SendCommand(DCPHandle, "eMw 1", BufStr, SentLen, ReplyLen, 5000) Then
+                If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                    MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                     Button5.BackColor = Color.Red
                     Button5.Enabled = True
                     Cursor.Current = Cursors.Default
@@ -318,9 +318,9 @@ Partial Public Class Form1
             Else
                 TxtTrack2.Text = pGSN.SerialNumber & "=" & GenerateRndString(MagNum, 69 - pGSN.SerialNumber.Length - 1)
             End If
-            If DCProutine.SendCommand(DCPHandle, "eMb 2 " + TxtTrack2.Text, BufStr, ByteLength, DataOffset, 5000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                    MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+            If DCProutine.SendCommand(DCPHandle, "eMb 2 " + TxtTrack2.Text, BufStr, SentLen, ReplyLen, 5000) Then
+                If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                    MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                     Button5.BackColor = Color.Red
                     Button5.Enabled = True
                     Cursor.Current = Cursors.Default
@@ -328,9 +328,9 @@ Partial Public Class Form1
                 End If
             End If
             Wait_ms(10)
-            If DCProutine.SendCommand(DCPHandle, "eMw 2", BufStr, ByteLength, DataOffset, 5000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                    MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+            If DCProutine.SendCommand(DCPHandle, "eMw 2", BufStr, SentLen, ReplyLen, 5000) Then
+                If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                    MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                     Button5.BackColor = Color.Red
                     Button5.Enabled = True
                     Cursor.Current = Cursors.Default
@@ -344,9 +344,9 @@ Partial Public Class Form1
         If CheckBox3.Checked = True Then
             ' Track 3 totals 104 digits, including the serial and the "=".
             TxtTrack3.Text = pGSN.SerialNumber & "=" & GenerateRndString(MagNum, 104 - pGSN.SerialNumber.Length - 1)
-            If DCProutine.SendCommand(DCPHandle, "eMb 3 " + TxtTrack3.Text, BufStr, ByteLength, DataOffset, 5000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                    MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+            If DCProutine.SendCommand(DCPHandle, "eMb 3 " + TxtTrack3.Text, BufStr, SentLen, ReplyLen, 5000) Then
+                If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                    MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                     Button5.BackColor = Color.Red
                     Button5.Enabled = True
                     Cursor.Current = Cursors.Default
@@ -354,9 +354,9 @@ Partial Public Class Form1
                 End If
             End If
             Wait_ms(10)
-            If DCProutine.SendCommand(DCPHandle, "eMw 3", BufStr, ByteLength, DataOffset, 5000) Then
-                If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                    MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+            If DCProutine.SendCommand(DCPHandle, "eMw 3", BufStr, SentLen, ReplyLen, 5000) Then
+                If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                    MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                     Button5.BackColor = Color.Red
                     Button5.Enabled = True
                     Cursor.Current = Cursors.Default
@@ -381,8 +381,8 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
 
         Dim ByteBuffer(63) As Byte
-        Dim ByteLength As Integer
-        Dim DataOffset As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim BufStr As String
 
         BufStr = New String(Chr(32), 128)
@@ -401,9 +401,9 @@ Partial Public Class Form1
         ' and 3 skip silently.
         If DCPHandle > 0 Then
             If CheckBox1.Checked = True Then
-                If DCProutine.SendCommand(DCPHandle, "eMr 1", BufStr, ByteLength, DataOffset, 10000) Then
-                    If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                        MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+                If DCProutine.SendCommand(DCPHandle, "eMr 1", BufStr, SentLen, ReplyLen, 10000) Then
+                    If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                        MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                         Button6.BackColor = Color.Red
                         TxtTrack1.BackColor = Color.Red
                         Button6.Enabled = True
@@ -427,9 +427,9 @@ Partial Public Class Form1
         End If
         If DCPHandle > 0 Then
             If CheckBox2.Checked = True Then
-                If DCProutine.SendCommand(DCPHandle, "eMr 2", BufStr, ByteLength, DataOffset, 10000) Then
-                    If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                        MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+                If DCProutine.SendCommand(DCPHandle, "eMr 2", BufStr, SentLen, ReplyLen, 10000) Then
+                    If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                        MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                         Button6.BackColor = Color.Red
                         TxtTrack2.BackColor = Color.Red
                         Button6.Enabled = True
@@ -445,9 +445,9 @@ Partial Public Class Form1
         End If
         If DCPHandle > 0 Then
             If CheckBox3.Checked = True Then
-                If DCProutine.SendCommand(DCPHandle, "eMr 3", BufStr, ByteLength, DataOffset, 10000) Then
-                    If Asc(BufStr.Substring(DataOffset - 1, 1)) <> ACK Then
-                        MsgBox(DCPErrorCode(BufStr.Substring(DataOffset - 3, 1) + BufStr.Substring(DataOffset - 2, 1))) 'mandare codice errore
+                If DCProutine.SendCommand(DCPHandle, "eMr 3", BufStr, SentLen, ReplyLen, 10000) Then
+                    If Asc(BufStr.Substring(ReplyLen - 1, 1)) <> ACK Then
+                        MsgBox(DCPErrorCode(BufStr.Substring(ReplyLen - 3, 1) + BufStr.Substring(ReplyLen - 2, 1))) 'mandare codice errore
                         Button6.BackColor = Color.Red
                         TxtTrack3.BackColor = Color.Red
                         Button6.Enabled = True
@@ -473,18 +473,18 @@ Partial Public Class Form1
         Button7.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         Dim ByteBuffer(63) As Byte
-        Dim ByteLength As Integer
-        Dim DataOffset As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
 
         If DCPHandle > 0 Then
-            If DCProutine.SendCommand(DCPHandle, "mCM 5 2", ByteBuffer, ByteLength, DataOffset, 10000) Then
+            If DCProutine.SendCommand(DCPHandle, "mCM 5 2", ByteBuffer, SentLen, ReplyLen, 10000) Then
 
-                If ByteBuffer(DataOffset - 1) = ACK Then
-                    If DCProutine.SendCommand(DCPHandle, "mCM 2 7", ByteBuffer, ByteLength, DataOffset, 10000) Then
+                If ByteBuffer(ReplyLen - 1) = ACK Then
+                    If DCProutine.SendCommand(DCPHandle, "mCM 2 7", ByteBuffer, SentLen, ReplyLen, 10000) Then
 
-                        If ByteBuffer(DataOffset - 1) = ACK Then
+                        If ByteBuffer(ReplyLen - 1) = ACK Then
                         Else
-                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
+                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(ReplyLen - 3)) & Chr(ByteBuffer(ReplyLen - 2))))) 'mandare codice errore
                         End If
                     End If
                 End If
@@ -507,18 +507,18 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
 
         Dim ByteBuffer(63) As Byte
-        Dim ByteLength As Integer
-        Dim DataOffset As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         TextBox4.Text = ""
-        If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, ByteLength, DataOffset, 10000) Then
-            If ByteBuffer(DataOffset - 1) <> ACK Then
+        If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, SentLen, ReplyLen, 10000) Then
+            If ByteBuffer(ReplyLen - 1) <> ACK Then
 
                 ' Error 23 is retried once. Any other code on this step shows the error, turns the
                 ' button red and skips mCM 2 3.
-                If Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2)) = "23" Then
-                    If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, ByteLength, DataOffset, 10000) Then
-                        If ByteBuffer(DataOffset - 1) <> ACK Then
-                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
+                If Chr(ByteBuffer(ReplyLen - 3)) & Chr(ByteBuffer(ReplyLen - 2)) = "23" Then
+                    If DCProutine.SendCommand(DCPHandle, "mCM 1 2", ByteBuffer, SentLen, ReplyLen, 10000) Then
+                        If ByteBuffer(ReplyLen - 1) <> ACK Then
+                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(ReplyLen - 3)) & Chr(ByteBuffer(ReplyLen - 2))))) 'mandare codice errore
                         End If
                     Else
                         If Not DCProutine.Recovery(DCPHandle) Then
@@ -526,7 +526,7 @@ Partial Public Class Form1
                         End If
                     End If
                 Else
-                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
+                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(ReplyLen - 3)) & Chr(ByteBuffer(ReplyLen - 2))))) 'mandare codice errore
                     Button8.Enabled = True
                     Button8.BackColor = Color.Red
                     Return
@@ -541,13 +541,13 @@ Partial Public Class Form1
         End If
 
         ' This step also runs after a failed or recovered first step.
-        If DCProutine.SendCommand(DCPHandle, "mCM 2 3", ByteBuffer, ByteLength, DataOffset, 5000) Then
-            If ByteBuffer(DataOffset - 1) <> ACK Then
+        If DCProutine.SendCommand(DCPHandle, "mCM 2 3", ByteBuffer, SentLen, ReplyLen, 5000) Then
+            If ByteBuffer(ReplyLen - 1) <> ACK Then
                 ' Error 33 is retried once. Other codes are shown but do not turn the button red.
-                If Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2)) = "33" Then
-                    If DCProutine.SendCommand(DCPHandle, "mCM 2 3", ByteBuffer, ByteLength, DataOffset, 5000) Then
-                        If ByteBuffer(DataOffset - 1) <> ACK Then
-                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
+                If Chr(ByteBuffer(ReplyLen - 3)) & Chr(ByteBuffer(ReplyLen - 2)) = "33" Then
+                    If DCProutine.SendCommand(DCPHandle, "mCM 2 3", ByteBuffer, SentLen, ReplyLen, 5000) Then
+                        If ByteBuffer(ReplyLen - 1) <> ACK Then
+                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(ReplyLen - 3)) & Chr(ByteBuffer(ReplyLen - 2))))) 'mandare codice errore
                         End If
 
                     Else
@@ -556,7 +556,7 @@ Partial Public Class Form1
                         End If
                     End If
                 Else
-                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(DataOffset - 3)) & Chr(ByteBuffer(DataOffset - 2))))) 'mandare codice errore
+                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(ByteBuffer(ReplyLen - 3)) & Chr(ByteBuffer(ReplyLen - 2))))) 'mandare codice errore
                 End If
             End If
         Else

@@ -11,21 +11,21 @@ Partial Public Class Form1
         BtnCleanPath2_1.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         Dim mydata(63) As Byte
-        Dim ByteRead As Integer
-        Dim ByteWait As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
 
         If DCPHandle > 0 Then
-            If DCProutine.SendCommand(DCPHandle, "CleanP", mydata, ByteRead, ByteWait, 5000) = True Then
-                ' The last reply byte, at ByteWait - 1, is the status. Anything other than ACK
+            If DCProutine.SendCommand(DCPHandle, "CleanP", mydata, SentLen, ReplyLen, 5000) = True Then
+                ' The last reply byte, at ReplyLen - 1, is the status. Anything other than ACK
                 ' gets one retry before the error is shown.
-                If mydata(ByteWait - 1) <> ACK Then
+                If mydata(ReplyLen - 1) <> ACK Then
                     ' I try again if NACK is received
-                    If DCProutine.SendCommand(DCPHandle, "CleanP", mydata, ByteRead, ByteWait, 5000) = True Then
-                        If mydata(ByteWait - 1) <> ACK Then
+                    If DCProutine.SendCommand(DCPHandle, "CleanP", mydata, SentLen, ReplyLen, 5000) = True Then
+                        If mydata(ReplyLen - 1) <> ACK Then
                             ' On NACK, the two bytes before the status byte are the error number
                             ' in ASCII digits and index DCPErrorCode. Example: "1", "2", status
                             ' gives 12. The two characters must form a number from 0 to 255.
-                            MsgBox(DCPErrorCode.GetValue(Convert.ToByte(Chr(mydata(ByteWait - 3)) & Chr(mydata(ByteWait - 2)))))
+                            MsgBox(DCPErrorCode.GetValue(Convert.ToByte(Chr(mydata(ReplyLen - 3)) & Chr(mydata(ReplyLen - 2)))))
                         Else
                             BtnStartSmart.BackColor = Control.DefaultBackColor
                             BtnStartSmart.UseVisualStyleBackColor = True
@@ -47,16 +47,16 @@ Partial Public Class Form1
         BtnCleanPath1.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         Dim mydata(63) As Byte
-        Dim ByteRead As Integer
-        Dim ByteWait As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
 
         If DCPHandle > 0 Then
-            If DCProutine.SendCommand(DCPHandle, "CleanP", mydata, ByteRead, ByteWait, 5000) = True Then
-                If mydata(ByteWait - 1) <> ACK Then
+            If DCProutine.SendCommand(DCPHandle, "CleanP", mydata, SentLen, ReplyLen, 5000) = True Then
+                If mydata(ReplyLen - 1) <> ACK Then
                     ' I try again if NACK is received
-                    If DCProutine.SendCommand(DCPHandle, "CleanP", mydata, ByteRead, ByteWait, 5000) = True Then
-                        If mydata(ByteWait - 1) <> ACK Then
-                            MsgBox(DCPErrorCode.GetValue(Convert.ToByte(Chr(mydata(ByteWait - 3)) & Chr(mydata(ByteWait - 2)))))
+                    If DCProutine.SendCommand(DCPHandle, "CleanP", mydata, SentLen, ReplyLen, 5000) = True Then
+                        If mydata(ReplyLen - 1) <> ACK Then
+                            MsgBox(DCPErrorCode.GetValue(Convert.ToByte(Chr(mydata(ReplyLen - 3)) & Chr(mydata(ReplyLen - 2)))))
                         Else
                             BtnPrint1.BackColor = Control.DefaultBackColor
                             BtnPrint1.UseVisualStyleBackColor = True
@@ -144,14 +144,14 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
 
         Dim mydata(63) As Byte
-        Dim ByteRead As Integer
-        Dim ByteWait As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
 
         If DCPHandle > 0 Then
             ' Sends X, Y, End and Peel as space-separated values. PeelOffset is not edited on this
             ' form and is sent as it stands.
-            If DCProutine.SendCommand(DCPHandle, "pSOC " & TxtXoffset.Text & " " & TxtYoffset.Text & " " & TxtEndOffset.Text & " " & PeelOffset.ToString, mydata, ByteRead, ByteWait, 2000) = True Then
-                If mydata(ByteWait - 1) <> ACK Then
+            If DCProutine.SendCommand(DCPHandle, "pSOC " & TxtXoffset.Text & " " & TxtYoffset.Text & " " & TxtEndOffset.Text & " " & PeelOffset.ToString, mydata, SentLen, ReplyLen, 2000) = True Then
+                If mydata(ReplyLen - 1) <> ACK Then
                     BtnSaveOffset.BackColor = Color.Red
                 Else
                     ' The Actual boxes change only after the printer acknowledged pSOC, so they
@@ -182,7 +182,7 @@ Partial Public Class Form1
                     Dim Filebuff As Byte() = br.ReadBytes(fs.Length)
 
                     ' A return of 0 means the download failed.
-                    If DCProutine.SendFileToUsb(DCPHandle, Filebuff, Filebuff.Count, ByteRead, 5000) = 0 Then MsgBox("File download failed, power OFF/ON the printer and retry")
+                    If DCProutine.SendFileToUsb(DCPHandle, Filebuff, Filebuff.Count, SentLen, 5000) = 0 Then MsgBox("File download failed, power OFF/ON the printer and retry")
 
                     br.Close()
                     fs.Close()
@@ -326,8 +326,8 @@ Partial Public Class Form1
         BtnWritePhSn.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         Dim myData As Byte()
-        Dim ByteRead As Integer
-        Dim ByteWait As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
 
         ' The head serial number must fill MaxLength exactly and be numeric.
         If TxtHeadSn.TextLength = TxtHeadSn.MaxLength And
@@ -345,7 +345,7 @@ Partial Public Class Form1
 
             ' Only a failed exchange is reported. The status byte of the reply is not checked
             ' here.
-            If DCProutine.SendCommand(DCPHandle, "pSHKN " & TxtHeadSn.Text, myData, ByteRead, ByteWait, 2000) = False Then
+            If DCProutine.SendCommand(DCPHandle, "pSHKN " & TxtHeadSn.Text, myData, SentLen, ReplyLen, 2000) = False Then
                 MsgBox("Printhead Sn is not correctly writed. Please restart the printer and retry")
             End If
 
@@ -369,15 +369,15 @@ Partial Public Class Form1
         Else
             DCPHandle = DCProutine.usb_open()
         End If
-        Dim ByteRead As Integer
-        Dim ByteWait As Integer
-        If DCProutine.SendCommand(DCPHandle, "pGMCode", myData, ByteRead, ByteWait, 30000) = False Then
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
+        If DCProutine.SendCommand(DCPHandle, "pGMCode", myData, SentLen, ReplyLen, 30000) = False Then
             MsgBox("Project code reading problem. Please restart the printer and retry")
         Else
             ' The reply holds the code between the colon and the status byte. Example:
-            ' "GMC:12345678" plus ACK gives ByteWait = 13 and colon index 3, so the substring
+            ' "GMC:12345678" plus ACK gives ReplyLen = 13 and colon index 3, so the substring
             ' starts at 4 with length 13 - 2 - 3 = 8.
-            TxtProjectCode.Text = myData.Substring(myData.IndexOf(":") + 1, ByteWait - 2 - myData.IndexOf(":"))
+            TxtProjectCode.Text = myData.Substring(myData.IndexOf(":") + 1, ReplyLen - 2 - myData.IndexOf(":"))
         End If
         BtnGetProjectCode.Enabled = True
         Cursor.Current = Cursors.Default
@@ -388,8 +388,8 @@ Partial Public Class Form1
         BtnSetProjectCode.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         Dim myData As String = New String(" "c, 64)
-        Dim ByteRead As Integer
-        Dim ByteWait As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim myAnswer As MsgBoxResult
 
         ' A code of exactly MaxLength digits is sent unchanged. A shorter one is left-padded with
@@ -422,7 +422,7 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
-            If DCProutine.SendCommand(DCPHandle, "pSMCode " & TxtProjectCode.Text, myData, ByteRead, ByteWait, 30000) = False Then
+            If DCProutine.SendCommand(DCPHandle, "pSMCode " & TxtProjectCode.Text, myData, SentLen, ReplyLen, 30000) = False Then
                 MsgBox("Project code is not correctly writed. Please restart the printer and retry")
             End If
 
@@ -454,7 +454,7 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
-            If DCProutine.SendCommand(DCPHandle, "pSMCode " & newNumber, myData, ByteRead, ByteWait, 30000) = False Then
+            If DCProutine.SendCommand(DCPHandle, "pSMCode " & newNumber, myData, SentLen, ReplyLen, 30000) = False Then
                 MsgBox("Project code is not correctly writed. Please restart the printer and retry")
             End If
         Else
@@ -478,23 +478,23 @@ Partial Public Class Form1
         BtnSendCommand.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         Dim myData As Byte()
-        Dim ByteRead As Integer
-        Dim ByteWait As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
 
         If CmbCommand.Text <> "" Then
             myData = New Byte(127) {}
             'In case I want to enter parameters in the combo box, I have to take only the first word
             CmbCommand.Text = CmbCommand.Text.Split("-"c)(0).TrimEnd
 
-            If DCProutine.SendCommand(DCPHandle, CmbCommand.Text, myData, ByteRead, ByteWait, 30000) Then
-                If myData(ByteWait - 1) <> ACK Then
+            If DCProutine.SendCommand(DCPHandle, CmbCommand.Text, myData, SentLen, ReplyLen, 30000) Then
+                If myData(ReplyLen - 1) <> ACK Then
                     ' The NACK line shows the decoded error text in place of the command.
-                    TxtCmdWindow.Text &= DCPErrorCode.GetValue(Convert.ToByte(Chr(myData(ByteWait - 3)) & Chr(myData(ByteWait - 2)))) & "-> <NACK>" & Environment.NewLine
+                    TxtCmdWindow.Text &= DCPErrorCode.GetValue(Convert.ToByte(Chr(myData(ReplyLen - 3)) & Chr(myData(ReplyLen - 2)))) & "-> <NACK>" & Environment.NewLine
                     TxtCmdWindow.SelectionStart = TxtCmdWindow.Text.Length
                     TxtCmdWindow.ScrollToCaret()
                 Else
                     ' The reply is shown without its status byte.
-                    TxtCmdWindow.Text &= CmbCommand.Text & "->" & System.Text.Encoding.ASCII.GetString(myData, 0, ByteWait - 1) & "<ACK>" & Environment.NewLine
+                    TxtCmdWindow.Text &= CmbCommand.Text & "->" & System.Text.Encoding.ASCII.GetString(myData, 0, ReplyLen - 1) & "<ACK>" & Environment.NewLine
                     TxtCmdWindow.SelectionStart = TxtCmdWindow.Text.Length
                     TxtCmdWindow.ScrollToCaret()
                 End If
@@ -560,7 +560,7 @@ Partial Public Class Form1
 
     Private Sub BtnGetSS_Click(sender As Object, e As EventArgs) Handles BtnGetSS.Click
         Dim myData As String = New String(" "c, 128)
-        Dim ByteRead, ByteWait As Integer
+        Dim SentLen, ReplyLen As Integer
         Dim StartChar As Byte
 
         ' Opens the connection only when none is held, without the close and reopen used
@@ -568,11 +568,11 @@ Partial Public Class Form1
         If DCPHandle < 1 Then
             DCPHandle = DCProutine.usb_open()
         End If
-        If DCProutine.SendCommand(DCPHandle, "pGMSP", myData, ByteRead, ByteWait, 30000) Then
+        If DCProutine.SendCommand(DCPHandle, "pGMSP", myData, SentLen, ReplyLen, 30000) Then
             ' The reply carries three values after the colon, each followed by a space. Each is
             ' read up to the next space. StartChar is a Byte, so every position must stay below
             ' 256.
-            If Asc(myData.Substring(ByteWait - 1, 1)) = ACK Then
+            If Asc(myData.Substring(ReplyLen - 1, 1)) = ACK Then
                 StartChar = 0
                 ' The positions advance from the colon to each following space.
                 StartChar = CType(myData.IndexOf(":", 0) + 1, Byte)
@@ -589,14 +589,14 @@ Partial Public Class Form1
 
     Private Sub BtnSetSS_Click(sender As Object, e As EventArgs) Handles BtnSetSS.Click
         Dim myData As String = New String(" "c, 128)
-        Dim ByteRead, ByteWait As Integer
+        Dim SentLen, ReplyLen As Integer
 
         If DCPHandle < 1 Then
             DCPHandle = DCProutine.usb_open()
         End If
         ' The key handlers keep each track at or below 255, but an empty box is still sent as is.
-        If DCProutine.SendCommand(DCPHandle, "pSMSP " & TxtSSTrack1.Text & " " & TxtSSTrack2.Text & " " & TxtSSTrack3.Text, myData, ByteRead, ByteWait, 30000) Then
-            If Asc(myData.Substring(ByteWait - 1, 1)) <> ACK Then
+        If DCProutine.SendCommand(DCPHandle, "pSMSP " & TxtSSTrack1.Text & " " & TxtSSTrack2.Text & " " & TxtSSTrack3.Text, myData, SentLen, ReplyLen, 30000) Then
+            If Asc(myData.Substring(ReplyLen - 1, 1)) <> ACK Then
                 MsgBox("Start Sentinel not correctly written. Check that value is in range 0 to 255")
             End If
         Else

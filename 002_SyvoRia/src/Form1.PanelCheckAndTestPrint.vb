@@ -23,16 +23,16 @@ Partial Public Class Form1
         MsgBox("Checking yellow and blue sensors as the yellow sensor value is 0")
 
         Dim RxData(63) As Byte
-        Dim RxDataLen As Integer
-        Dim StartOffset As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim eot As Byte
         eot = &H5
 
-        If SendCommand(DCPHandle, "mFp 0", RxData, RxDataLen, StartOffset, 15000) = True Then
-            ' A reply counts as accepted only when the byte just before StartOffset is ASCII ACK
-            ' (&H6). The error path reads StartOffset - 3, so it relies on at least three reply
-            ' bytes before StartOffset.
-            If RxData(StartOffset - 1) = ACK Then
+        If SendCommand(DCPHandle, "mFp 0", RxData, SentLen, ReplyLen, 15000) = True Then
+            ' A reply counts as accepted only when the byte just before ReplyLen is ASCII ACK
+            ' (&H6). The error path reads ReplyLen - 3, so it relies on at least three reply
+            ' bytes before ReplyLen.
+            If RxData(ReplyLen - 1) = ACK Then
                 Get_pGS1_value()
                 LblYY.Text = pGS1.YellowSens.ToString
 
@@ -51,12 +51,12 @@ Partial Public Class Form1
                 End If
 
             Else
-                ' The printer's error code is the two ASCII characters just before StartOffset.
+                ' The printer's error code is the two ASCII characters just before ReplyLen.
                 ' They are joined into a string and parsed as a decimal number to index
                 ' DCPErrorCode. For example, bytes "1" and "2" give "12", which shows
                 ' DCPErrorCode(12). Characters that are not digits make Convert.ToByte throw a
                 ' FormatException.
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -72,8 +72,8 @@ Partial Public Class Form1
         Application.DoEvents()
 
         '------------------
-        If SendCommand(DCPHandle, "mFp 1", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = ACK Then
+        If SendCommand(DCPHandle, "mFp 1", RxData, SentLen, ReplyLen, 15000) = True Then
+            If RxData(ReplyLen - 1) = ACK Then
                 Get_pGS1_value()
                 LblYM.Text = pGS1.YellowSens.ToString
 
@@ -93,7 +93,7 @@ Partial Public Class Form1
                 End If
 
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -104,8 +104,8 @@ Partial Public Class Form1
         End If
         Application.DoEvents()
         '-------------------
-        If SendCommand(DCPHandle, "mFp 2", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = ACK Then
+        If SendCommand(DCPHandle, "mFp 2", RxData, SentLen, ReplyLen, 15000) = True Then
+            If RxData(ReplyLen - 1) = ACK Then
                 Get_pGS1_value()
                 LblYC.Text = pGS1.YellowSens.ToString
 
@@ -124,7 +124,7 @@ Partial Public Class Form1
                 End If
 
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -135,8 +135,8 @@ Partial Public Class Form1
         End If
         Application.DoEvents()
         '----------
-        If SendCommand(DCPHandle, "mFp 3", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = ACK Then
+        If SendCommand(DCPHandle, "mFp 3", RxData, SentLen, ReplyLen, 15000) = True Then
+            If RxData(ReplyLen - 1) = ACK Then
                 Get_pGS1_value()
                 LblYK.Text = pGS1.YellowSens.ToString
 
@@ -155,7 +155,7 @@ Partial Public Class Form1
                 End If
 
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -166,8 +166,8 @@ Partial Public Class Form1
         End If
         Application.DoEvents()
         '-------
-        If SendCommand(DCPHandle, "mFp 4", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = ACK Then
+        If SendCommand(DCPHandle, "mFp 4", RxData, SentLen, ReplyLen, 15000) = True Then
+            If RxData(ReplyLen - 1) = ACK Then
                 Get_pGS1_value()
                 LblYO.Text = pGS1.YellowSens.ToString
                 If (pGS1.YellowSens > MinThSensValue) Then
@@ -184,7 +184,7 @@ Partial Public Class Form1
                 End If
 
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
             End If
@@ -206,8 +206,8 @@ Partial Public Class Form1
         BtnCheckLed.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         Dim RxData(63) As Byte
-        Dim RxDataLen As Integer
-        Dim StartOffset As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim eot As Byte
         Dim Res As MsgBoxResult
         Dim Ctrl As Control
@@ -245,8 +245,8 @@ Partial Public Class Form1
         ' first mFp command is sent.
         MsgBox("INSERT the ribbon support with an YMCKO ribbon")
         '---------------
-        If SendCommand(DCPHandle, "mFp 0", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = ACK Then
+        If SendCommand(DCPHandle, "mFp 0", RxData, SentLen, ReplyLen, 15000) = True Then
+            If RxData(ReplyLen - 1) = ACK Then
                 Get_pGS1_value()
                 LblYY.Text = pGS1.YellowSens.ToString
 
@@ -266,7 +266,7 @@ Partial Public Class Form1
             Else
                 ' A non-ACK reply stops the check here, and the panels not yet read keep the reset
                 ' "000" grey state.
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -280,8 +280,8 @@ Partial Public Class Form1
 
 
         '------------------
-        If SendCommand(DCPHandle, "mFp 1", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = ACK Then
+        If SendCommand(DCPHandle, "mFp 1", RxData, SentLen, ReplyLen, 15000) = True Then
+            If RxData(ReplyLen - 1) = ACK Then
                 Get_pGS1_value()
                 LblYM.Text = pGS1.YellowSens.ToString
 
@@ -300,7 +300,7 @@ Partial Public Class Form1
                     LblBM.BackColor = Color.LightGreen
                 End If
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -311,8 +311,8 @@ Partial Public Class Form1
         End If
         Application.DoEvents()
         '-------------------
-        If SendCommand(DCPHandle, "mFp 2", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = ACK Then
+        If SendCommand(DCPHandle, "mFp 2", RxData, SentLen, ReplyLen, 15000) = True Then
+            If RxData(ReplyLen - 1) = ACK Then
                 Get_pGS1_value()
                 LblYC.Text = pGS1.YellowSens.ToString
 
@@ -330,7 +330,7 @@ Partial Public Class Form1
                     LblBC.BackColor = Color.LightGreen
                 End If
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -341,8 +341,8 @@ Partial Public Class Form1
         End If
         Application.DoEvents()
         '----------
-        If SendCommand(DCPHandle, "mFp 3", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = ACK Then
+        If SendCommand(DCPHandle, "mFp 3", RxData, SentLen, ReplyLen, 15000) = True Then
+            If RxData(ReplyLen - 1) = ACK Then
                 Get_pGS1_value()
                 LblYK.Text = pGS1.YellowSens.ToString
 
@@ -360,7 +360,7 @@ Partial Public Class Form1
                     LblBK.BackColor = Color.LightGreen
                 End If
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -371,8 +371,8 @@ Partial Public Class Form1
         End If
         Application.DoEvents()
         '-------
-        If SendCommand(DCPHandle, "mFp 4", RxData, RxDataLen, StartOffset, 15000) = True Then
-            If RxData(StartOffset - 1) = ACK Then
+        If SendCommand(DCPHandle, "mFp 4", RxData, SentLen, ReplyLen, 15000) = True Then
+            If RxData(ReplyLen - 1) = ACK Then
                 Get_pGS1_value()
                 LblYO.Text = pGS1.YellowSens.ToString
 
@@ -389,7 +389,7 @@ Partial Public Class Form1
                     LblBO.BackColor = Color.LightGreen
                 End If
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -429,7 +429,7 @@ Partial Public Class Form1
             Dim fs As FileStream
             Dim binaryread As BinaryReader
             Dim FileBuf() As Byte
-            Dim RxDataLen As Integer
+            Dim SentLen As Integer
             ofde.InitialDirectory = Application.StartupPath
 
             ofde.FileName = MarginsPrnFile
@@ -444,7 +444,7 @@ Partial Public Class Form1
 
             ' SendFileToUsb returning 0 is treated as a failed download. In that case BtnPrint1
             ' stays disabled.
-            If SendFileToUsb(DCPHandle, FileBuf, FileBuf.Count, RxDataLen, 60000) = 0 Then
+            If SendFileToUsb(DCPHandle, FileBuf, FileBuf.Count, SentLen, 60000) = 0 Then
                 MsgBox("File download failed, power OFF/ON the printer and retry")
             Else
                 BtnPrint1.Enabled = True
@@ -473,15 +473,15 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
 
         Dim RxData(63) As Byte
-        Dim RxDataLen As Integer
-        Dim StartOffset As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
 
         'SET xresXconfig AND yresXconfig
-        If SendCommand(DCPHandle, "pSCc 0 15 15", RxData, RxDataLen, StartOffset, 2000) = True Then
-            If RxData(StartOffset - 1) = ACK Then
+        If SendCommand(DCPHandle, "pSCc 0 15 15", RxData, SentLen, ReplyLen, 2000) = True Then
+            If RxData(ReplyLen - 1) = ACK Then
 
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2)))))
             End If
         Else
             MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -489,11 +489,11 @@ Partial Public Class Form1
 
         ' Errors from this and the previous setup command are shown to the user but do not stop
         ' the print sequence.
-        If SendCommand(DCPHandle, "pSBc 0 15", RxData, RxDataLen, StartOffset, 2000) = True Then
-            If RxData(StartOffset - 1) = ACK Then
+        If SendCommand(DCPHandle, "pSBc 0 15", RxData, SentLen, ReplyLen, 2000) = True Then
+            If RxData(ReplyLen - 1) = ACK Then
 
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2)))))
             End If
         Else
             MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -502,12 +502,12 @@ Partial Public Class Form1
         ' Error code 2 from STJOB is passed over silently. Any other error is shown, and printing
         ' continues either way.
         If SendSTJOB = True Then
-            If SendCommand(DCPHandle, "STJOB 0", RxData, RxDataLen, StartOffset, 5000) = True Then
-                If RxData(StartOffset - 1) = ACK Then
+            If SendCommand(DCPHandle, "STJOB 0", RxData, SentLen, ReplyLen, 5000) = True Then
+                If RxData(ReplyLen - 1) = ACK Then
 
                 Else
-                    If (Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2))) <> 2) Then ' printer busy but the cmd was accepted (trying to resend the job) so ignore the error
-                        MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(StartOffset - 3)) + Chr(RxData(StartOffset - 2)))))
+                    If (Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2))) <> 2) Then ' printer busy but the cmd was accepted (trying to resend the job) so ignore the error
+                        MsgBox(DCPErrorCode(Convert.ToByte(Chr(RxData(ReplyLen - 3)) + Chr(RxData(ReplyLen - 2)))))
                     End If
                 End If
             Else
@@ -516,37 +516,37 @@ Partial Public Class Form1
         End If
 
         ' A non-ACK reply to mCM 1 2 is reported as a card feed failure.
-        If SendCommand(DCPHandle, "mCM 1 2", RxData, RxDataLen, StartOffset, 5000) = True Then
-            If RxData(StartOffset - 1) = ACK Then
+        If SendCommand(DCPHandle, "mCM 1 2", RxData, SentLen, ReplyLen, 5000) = True Then
+            If RxData(ReplyLen - 1) = ACK Then
                 ' A non-ACK reply to mCM 2 5 is reported as a card stuck between flipover and card
                 ' path.
-                If SendCommand(DCPHandle, "mCM 2 5", RxData, RxDataLen, StartOffset, 2000) = True Then
-                    If RxData(StartOffset - 1) = ACK Then
+                If SendCommand(DCPHandle, "mCM 2 5", RxData, SentLen, ReplyLen, 2000) = True Then
+                    If RxData(ReplyLen - 1) = ACK Then
                         ' Printer types 4 and 5 print only the black panel (Prp 0 3). All other
                         ' types print Y, M, C, K and O in that order, and each panel is sent only
                         ' after the previous one was ACKed.
                         If (Not (Vers1.Type = 4) And Not (Vers1.Type = 5)) Then
-                            If SendCommand(DCPHandle, "Prp 0 0", RxData, RxDataLen, StartOffset, 10000) = True Then 'yellow 
-                                If RxData(StartOffset - 1) = ACK Then
-                                    If SendCommand(DCPHandle, "Prp 0 1", RxData, RxDataLen, StartOffset, 10000) = True Then ' Magenta
-                                        If RxData(StartOffset - 1) = ACK Then
-                                            If SendCommand(DCPHandle, "Prp 0 2", RxData, RxDataLen, StartOffset, 10000) = True Then ' Cyan
-                                                If RxData(StartOffset - 1) = ACK Then
-                                                    If SendCommand(DCPHandle, "Prp 0 3", RxData, RxDataLen, StartOffset, 10000) = True Then  'Black
-                                                        If RxData(StartOffset - 1) = ACK Then
-                                                            If SendCommand(DCPHandle, "Prp 0 4", RxData, RxDataLen, StartOffset, 10000) = True Then ' Overlay
-                                                                If RxData(StartOffset - 1) = ACK Then
+                            If SendCommand(DCPHandle, "Prp 0 0", RxData, SentLen, ReplyLen, 10000) = True Then 'yellow 
+                                If RxData(ReplyLen - 1) = ACK Then
+                                    If SendCommand(DCPHandle, "Prp 0 1", RxData, SentLen, ReplyLen, 10000) = True Then ' Magenta
+                                        If RxData(ReplyLen - 1) = ACK Then
+                                            If SendCommand(DCPHandle, "Prp 0 2", RxData, SentLen, ReplyLen, 10000) = True Then ' Cyan
+                                                If RxData(ReplyLen - 1) = ACK Then
+                                                    If SendCommand(DCPHandle, "Prp 0 3", RxData, SentLen, ReplyLen, 10000) = True Then  'Black
+                                                        If RxData(ReplyLen - 1) = ACK Then
+                                                            If SendCommand(DCPHandle, "Prp 0 4", RxData, SentLen, ReplyLen, 10000) = True Then ' Overlay
+                                                                If RxData(ReplyLen - 1) = ACK Then
                                                                     ' The reply to mCM 5 2 is not checked. The eject
                                                                     ' command below is sent whatever this returns.
-                                                                    If SendCommand(DCPHandle, "mCM 5 2", RxData, RxDataLen, StartOffset, 10000) = True Then
-                                                                        If RxData(StartOffset - 1) = ACK Then
+                                                                    If SendCommand(DCPHandle, "mCM 5 2", RxData, SentLen, ReplyLen, 10000) = True Then
+                                                                        If RxData(ReplyLen - 1) = ACK Then
                                                                         End If
                                                                     End If
                                                                     ' The button turns green only when this eject
                                                                     ' command is ACKed. A failure at any earlier step
                                                                     ' leaves it red.
-                                                                    If SendCommand(DCPHandle, "mCM 2 7", RxData, RxDataLen, StartOffset, 10000) = True Then
-                                                                        If RxData(StartOffset - 1) = ACK Then
+                                                                    If SendCommand(DCPHandle, "mCM 2 7", RxData, SentLen, ReplyLen, 10000) = True Then
+                                                                        If RxData(ReplyLen - 1) = ACK Then
                                                                             BtnPrint1.BackColor = System.Drawing.Color.LightGreen
                                                                         Else
                                                                             MsgBox("Card not correctly ejected, press CLEAN Path button and retry")
@@ -600,14 +600,14 @@ Partial Public Class Form1
 
                             ' This is the black-only path for printer types 4 and 5. It uses the
                             ' same eject sequence as the full path.
-                            If SendCommand(DCPHandle, "Prp 0 3", RxData, RxDataLen, StartOffset, 10000) = True Then
-                                If RxData(StartOffset - 1) = ACK Then
-                                    If SendCommand(DCPHandle, "mCM 5 2", RxData, RxDataLen, StartOffset, 10000) = True Then
-                                        If RxData(StartOffset - 1) = ACK Then
+                            If SendCommand(DCPHandle, "Prp 0 3", RxData, SentLen, ReplyLen, 10000) = True Then
+                                If RxData(ReplyLen - 1) = ACK Then
+                                    If SendCommand(DCPHandle, "mCM 5 2", RxData, SentLen, ReplyLen, 10000) = True Then
+                                        If RxData(ReplyLen - 1) = ACK Then
                                         End If
                                     End If
-                                    If SendCommand(DCPHandle, "mCM 2 7", RxData, RxDataLen, StartOffset, 10000) = True Then
-                                        If RxData(StartOffset - 1) = ACK Then
+                                    If SendCommand(DCPHandle, "mCM 2 7", RxData, SentLen, ReplyLen, 10000) = True Then
+                                        If RxData(ReplyLen - 1) = ACK Then
                                             BtnPrint1.BackColor = System.Drawing.Color.LightGreen
                                         Else
                                             MsgBox("Card not correctly ejected, press CLEAN Path button and retry")

@@ -459,13 +459,13 @@ Partial Public Class Form1
                     ReDim RxBuff(0 To 63)
 
                     Dim RxLen As Integer
-                    Dim DcpStatus As Integer
+                    Dim SentLen As Integer
 
                     If ChkFwResetCold.Checked Then
 
-                        DCProutine.SendCommand(DCPHandle, "RCold", RxBuff, DcpStatus, RxLen, 2000)
-                        ' A DcpStatus of 0 after RCold is treated as a failed download.
-                        If DcpStatus = 0 Then
+                        DCProutine.SendCommand(DCPHandle, "RCold", RxBuff, SentLen, RxLen, 2000)
+                        ' A SentLen of 0 after RCold is treated as a failed download.
+                        If SentLen = 0 Then
                             MsgBox("Download FW failed. Try to manually update fw after Power OFF/ON the printer")
                             If DCPHandle > 0 Then DCProutine.usb_close(DCPHandle)
                             DCPHandle = 0
@@ -483,7 +483,7 @@ Partial Public Class Form1
                     End If
 
                     'Check for fw correctly loaded
-                    If DCProutine.SendCommand(DCPHandle, "Vers", RxBuff, DcpStatus, RxLen, 2000) Then
+                    If DCProutine.SendCommand(DCPHandle, "Vers", RxBuff, SentLen, RxLen, 2000) Then
                         If RxBuff(RxLen - 1) = ACK Then
                             Dim buff As String
                             buff = System.Text.Encoding.ASCII.GetString(RxBuff, 0, RxLen - 1)
@@ -545,7 +545,7 @@ Partial Public Class Form1
         Dim RxBuff() As Byte
         ReDim RxBuff(0 To 63)
         Dim RxLen As Integer
-        Dim DcpStatus As Integer
+        Dim SentLen As Integer
         ' And does not short-circuit, so every command below is sent even after an earlier one
         ' fails, and the results are combined. Operands are evaluated left to right, so
         ' RxBuff(RxLen - 1) reads the reply to the command just sent. A last byte of 6 (ASCII ACK)
@@ -557,25 +557,25 @@ Partial Public Class Form1
         ' printer's reply is known.
         MyDcpDbStruct.SerialNumber = SnString
         SnString = "pSSNISO " & SnString
-        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
+        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, SentLen, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
 
 
         MyDcpDbStruct.PrintHeadSn = TxtHeadSn.Text ' Print head serial number
         SnString = "pSHKN " & TxtHeadSn.Text
-        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
+        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, SentLen, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
 
         SnString = "pSOC 17 10 39 " & PeelOffset.ToString
-        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
+        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, SentLen, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
 
         SnString = "pSSF 150 1048 1060 95 80 100"
-        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
+        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, SentLen, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
 
         SnString = "pSFOO 0"
         ' Only SendCommand's result counts for this command; the reply byte is not checked.
-        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000)
+        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, SentLen, RxLen, 2000)
 
         SnString = "pSPUSB 1"
-        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, DcpStatus, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
+        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, SnString, RxBuff, SentLen, RxLen, 2000) And RxBuff(RxLen - 1) = ACK
 
         If Not WriteOk Then
             MsgBox("An error occurs during parameter writing." & vbLf & vbCr & "Please retry pressing another time Write Settings button")

@@ -114,8 +114,8 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
 
         Dim RecByte(63) As [Byte]
-        Dim NbByteRec As Integer
-        Dim LineInPrinterDriver As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim HostFound As Boolean = False
 
         ' A handle below 1 is taken as not open; if usb_open also returns below 1, the next call
@@ -127,7 +127,7 @@ Partial Public Class Form1
         ' The message box blocks until confirmed, so the drive should already be in place when
         ' pSPUSB 1 is sent.
         MsgBox("Please insert a pen drive named " + Chr(34) + "USB DISK" + Chr(34) + " with file " + Chr(34) + "HostUsbCheck.txt" + Chr(34) + " into the root path")
-        SendCommand(DCPHandle, "pSPUSB 1", RecByte, NbByteRec, LineInPrinterDriver, 2000)
+        SendCommand(DCPHandle, "pSPUSB 1", RecByte, SentLen, ReplyLen, 2000)
         ' After this pause the drives of this PC are scanned only once; a drive that appears later
         ' is missed.
         Wait_ms(4000)
@@ -143,7 +143,7 @@ Partial Public Class Form1
         Next
         ' Sent whether or not the drive was found, so pSPUSB 0 follows pSPUSB 1 unless an
         ' exception is raised in between.
-        SendCommand(DCPHandle, "pSPUSB 0", RecByte, NbByteRec, LineInPrinterDriver, 2000)
+        SendCommand(DCPHandle, "pSPUSB 0", RecByte, SentLen, ReplyLen, 2000)
         If Not HostFound Then
             MsgBox("The USB host port doesn't work or pendrive is unplugged." + vbLf + vbCr + "Please insert the pendrive and press Check Usb Host Port button again.")
         Else

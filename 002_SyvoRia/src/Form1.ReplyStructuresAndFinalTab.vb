@@ -252,8 +252,8 @@ Partial Public Class Form1
         ' This 64-byte buffer is reused by every command in the handler, so each reply overwrites
         ' the one before it.
         Dim BufReceived(63) As Byte
-        Dim ReceivedCount As Integer
-        Dim VarIndex As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim DestValue As Byte
 
         Dim StrTemp As String
@@ -269,7 +269,7 @@ Partial Public Class Form1
         End If
         ' The counter reset goes out before the cleaning card is requested, so a failure here
         ' stops the run before the printer moves anything.
-        If SendCommand(DCPHandle, "pSCPISO", BufReceived, ReceivedCount, VarIndex, 10000) = False Then
+        If SendCommand(DCPHandle, "pSCPISO", BufReceived, SentLen, ReplyLen, 10000) = False Then
             BtnFinalClean.BackColor = Color.Red
             MsgBox("Reset of COUNTERS failed, restart the printer and retry", MsgBoxStyle.OkOnly, "User operation needed")
             usb_close(DCPHandle)
@@ -280,18 +280,18 @@ Partial Public Class Form1
         End If
         If MsgBox("Please insert a cleaning card from the back, remove the ribbon, close the printhead cover and press OK", MsgBoxStyle.OkCancel, "User operation needed") = MsgBoxResult.Ok Then
             ' Cleaning gets a longer limit, 15000 against the 10000 used for the other commands.
-            If SendCommand(DCPHandle, "Clean 0", BufReceived, ReceivedCount, VarIndex, 15000) Then
-                ' The reply ends at VarIndex - 1. A final byte of &H4 marks an error, and the two
+            If SendCommand(DCPHandle, "Clean 0", BufReceived, SentLen, ReplyLen, 15000) Then
+                ' The reply ends at ReplyLen - 1. A final byte of &H4 marks an error, and the two
                 ' ASCII digits just before it carry the error code, so the bytes "1", "4", &H4
-                ' give code 14. VarIndex must be at least 3 here, or the index drops below zero.
-                If BufReceived(VarIndex - 1) = EOT Then                        'error
-                    If Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2)) = "14" Then   'the command was sent without the card
+                ' give code 14. ReplyLen must be at least 3 here, or the index drops below zero.
+                If BufReceived(ReplyLen - 1) = EOT Then                        'error
+                    If Chr(BufReceived(ReplyLen - 3)) & Chr(BufReceived(ReplyLen - 2)) = "14" Then   'the command was sent without the card
                         MsgBox("Remove the ribbon inside the printer and retry")
                     Else
                         ' The two digits are converted to a number that indexes DCPErrorCode, so
                         ' "07" looks up entry 7. The table needs an entry for every code the
                         ' printer can return.
-                        MsgBox(DCPErrorCode(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2)))))
+                        MsgBox(DCPErrorCode(Convert.ToByte(Chr(BufReceived(ReplyLen - 3)) & Chr(BufReceived(ReplyLen - 2)))))
                     End If
                     BtnFinalClean.BackColor = Color.Red
                     usb_close(DCPHandle)
@@ -308,7 +308,7 @@ Partial Public Class Form1
 
         ' CleanP is sent whether the user pressed OK or Cancel above, and whether or not the
         ' cleaning command timed out.
-        If SendCommand(DCPHandle, "CleanP", BufReceived, ReceivedCount, VarIndex, 10000) = False Then
+        If SendCommand(DCPHandle, "CleanP", BufReceived, SentLen, ReplyLen, 10000) = False Then
             BtnFinalClean.BackColor = Color.Red
             MsgBox("Flipover reset failed, restart the printer and retry", MsgBoxStyle.OkOnly, "User operation needed")
             usb_close(DCPHandle)
@@ -329,8 +329,8 @@ Partial Public Class Form1
         AdvanceCleaningButton.Enabled = False
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         Dim BufReceived(63) As Byte
-        Dim ReceivedCount As Integer
-        Dim VarIndex As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim DestValue As Byte
 
         Dim StrTemp As String
@@ -342,7 +342,7 @@ Partial Public Class Form1
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             Exit Sub
         End If
-        If SendCommand(DCPHandle, "pSCPISO", BufReceived, ReceivedCount, VarIndex, 10000) = False Then
+        If SendCommand(DCPHandle, "pSCPISO", BufReceived, SentLen, ReplyLen, 10000) = False Then
             AdvanceCleaningButton.BackColor = Color.Red
             MsgBox("Reset of COUNTERS failed, restart the printer and retry", MsgBoxStyle.OkOnly, "User operation needed")
             usb_close(DCPHandle)
@@ -354,12 +354,12 @@ Partial Public Class Form1
         If MsgBox("Please insert a Advance cleaning T shaped card from the back, remove the ribbon, close the printhead cover and press OK", MsgBoxStyle.OkCancel, "User operation needed") = MsgBoxResult.Ok Then
             ' Clean 1 is the advanced pass. A timeout turns the button red, but the sequence still
             ' goes on to CleanP.
-            If SendCommand(DCPHandle, "Clean 1", BufReceived, ReceivedCount, VarIndex, 15000) Then
-                If BufReceived(VarIndex - 1) = EOT Then                        'error
-                    If Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2)) = "14" Then   'the command was sent without the card
+            If SendCommand(DCPHandle, "Clean 1", BufReceived, SentLen, ReplyLen, 15000) Then
+                If BufReceived(ReplyLen - 1) = EOT Then                        'error
+                    If Chr(BufReceived(ReplyLen - 3)) & Chr(BufReceived(ReplyLen - 2)) = "14" Then   'the command was sent without the card
                         MsgBox("Remove the ribbon inside the printer and retry")
                     Else
-                        MsgBox(DCPErrorCode(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2)))))
+                        MsgBox(DCPErrorCode(Convert.ToByte(Chr(BufReceived(ReplyLen - 3)) & Chr(BufReceived(ReplyLen - 2)))))
                     End If
                     AdvanceCleaningButton.BackColor = Color.Red
                     usb_close(DCPHandle)
@@ -378,7 +378,7 @@ Partial Public Class Form1
             MsgBox("Open the printhead cover to do the rollers cleaning. Please use a dedicated swab", MsgBoxStyle.OkOnly, "User operation needed")
         End If
 
-        If SendCommand(DCPHandle, "CleanP", BufReceived, ReceivedCount, VarIndex, 10000) = False Then
+        If SendCommand(DCPHandle, "CleanP", BufReceived, SentLen, ReplyLen, 10000) = False Then
             AdvanceCleaningButton.BackColor = Color.Red
             MsgBox("Flipover reset failed, restart the printer and retry", MsgBoxStyle.OkOnly, "User operation needed")
             usb_close(DCPHandle)
@@ -399,16 +399,16 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub Button37_Click_1(sender As Object, e As EventArgs) Handles Button37.Click
         Dim BufReceived(63) As Byte
-        Dim ReceivedCount As Integer
-        Dim VarIndex As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim StrTemp As String
         StrTemp = "FINAL TEST Tab: Set brightness and contrast to default button clicked: " & Today & " " & TimeString
         'set brightness and contrast to default
-        If SendCommand(DCPHandle, "pSCc 0 " & 10 & " " & 10, BufReceived, ReceivedCount, VarIndex, 10000) Then
+        If SendCommand(DCPHandle, "pSCc 0 " & 10 & " " & 10, BufReceived, SentLen, ReplyLen, 10000) Then
             ' &H6 (ASCII ACK) means success. Anything else shows the raw two-digit code as a
             ' number, without the DCPErrorCode lookup.
-            If BufReceived(VarIndex - 1) <> ACK Then
-                MsgBox(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2))))
+            If BufReceived(ReplyLen - 1) <> ACK Then
+                MsgBox(Convert.ToByte(Chr(BufReceived(ReplyLen - 3)) & Chr(BufReceived(ReplyLen - 2))))
                 Button37.BackColor = Color.Red
             Else
                 Button37.BackColor = Color.LightGreen
@@ -417,9 +417,9 @@ Partial Public Class Form1
             MsgBox("command did not execute(for front side of card)")
         End If
 
-        If SendCommand(DCPHandle, "pSCc 1 " & 10 & " " & 10, BufReceived, ReceivedCount, VarIndex, 10000) Then
-            If BufReceived(VarIndex - 1) <> ACK Then
-                MsgBox(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2))))
+        If SendCommand(DCPHandle, "pSCc 1 " & 10 & " " & 10, BufReceived, SentLen, ReplyLen, 10000) Then
+            If BufReceived(ReplyLen - 1) <> ACK Then
+                MsgBox(Convert.ToByte(Chr(BufReceived(ReplyLen - 3)) & Chr(BufReceived(ReplyLen - 2))))
                 Button37.BackColor = Color.Red
             Else
                 Button37.BackColor = Color.LightGreen
@@ -429,9 +429,9 @@ Partial Public Class Form1
         End If
 
         'burns
-        If SendCommand(DCPHandle, "pSBc 0 " & 5, BufReceived, ReceivedCount, VarIndex, 10000) Then
-            If BufReceived(VarIndex - 1) <> ACK Then
-                MsgBox(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2))))
+        If SendCommand(DCPHandle, "pSBc 0 " & 5, BufReceived, SentLen, ReplyLen, 10000) Then
+            If BufReceived(ReplyLen - 1) <> ACK Then
+                MsgBox(Convert.ToByte(Chr(BufReceived(ReplyLen - 3)) & Chr(BufReceived(ReplyLen - 2))))
                 Button37.BackColor = Color.Red
             Else
                 Button37.BackColor = Color.LightGreen
@@ -442,9 +442,9 @@ Partial Public Class Form1
 
         ' Each of the four commands overwrites the button color, so the color left at the end
         ' reflects only this last command, the back-side burn.
-        If SendCommand(DCPHandle, "pSBc 1 " & 5, BufReceived, ReceivedCount, VarIndex, 10000) Then
-            If BufReceived(VarIndex - 1) <> ACK Then
-                MsgBox(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2))))
+        If SendCommand(DCPHandle, "pSBc 1 " & 5, BufReceived, SentLen, ReplyLen, 10000) Then
+            If BufReceived(ReplyLen - 1) <> ACK Then
+                MsgBox(Convert.ToByte(Chr(BufReceived(ReplyLen - 3)) & Chr(BufReceived(ReplyLen - 2))))
                 Button37.BackColor = Color.Red
             Else
                 Button37.BackColor = Color.LightGreen
@@ -460,19 +460,19 @@ Partial Public Class Form1
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
         Dim BufReceived(63) As Byte
-        Dim ReceivedCount As Integer
-        Dim VarIndex As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim StrTemp As String
         StrTemp = "FINAL TEST Tab: Clean Card count clicked: " & Today & " " & TimeString
         If DCPHandle > 0 Then
             ' If the first reset is not acknowledged it is sent once more, and only a second
             ' non-ACK reply shows the error text. A timeout on the first send exits without any
             ' message.
-            If SendCommand(DCPHandle, "pSCPISO", BufReceived, ReceivedCount, VarIndex, 5000) Then
-                If BufReceived(VarIndex - 1) <> ACK Then
-                    If SendCommand(DCPHandle, "pSCPISO", BufReceived, ReceivedCount, VarIndex, 5000) Then
-                        If BufReceived(VarIndex - 1) <> ACK Then
-                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(BufReceived(VarIndex - 3)) & Chr(BufReceived(VarIndex - 2)))))
+            If SendCommand(DCPHandle, "pSCPISO", BufReceived, SentLen, ReplyLen, 5000) Then
+                If BufReceived(ReplyLen - 1) <> ACK Then
+                    If SendCommand(DCPHandle, "pSCPISO", BufReceived, SentLen, ReplyLen, 5000) Then
+                        If BufReceived(ReplyLen - 1) <> ACK Then
+                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(BufReceived(ReplyLen - 3)) & Chr(BufReceived(ReplyLen - 2)))))
                         End If
                     End If
                 End If

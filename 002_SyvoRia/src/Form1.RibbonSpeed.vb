@@ -8,8 +8,8 @@ Partial Public Class Form1
         Dim ribbonspeed(3) As Integer
         Dim ribbonpwm(3) As Integer
         Dim rx As String
-        Dim read As Integer
-        Dim input As Integer
+        Dim SentLen As Integer
+        Dim ReplyLen As Integer
         Dim ris As Boolean
         Const TIMEOUT_MOTOR_SPEED As Integer = 10000
 
@@ -31,12 +31,12 @@ Partial Public Class Form1
         ' All five sends always run, even after a success. A failed send reopens USB, and only a
         ' positive handle is closed first.
         For i As Integer = 1 To 5
-            If DCProutine.SendCommand(DCPHandle, "mFp 30 255", rx, read, input, 10000) = True Then
-                ' A good reply ends in ACK (6) at position input - 1. Otherwise the two characters
+            If DCProutine.SendCommand(DCPHandle, "mFp 30 255", rx, SentLen, ReplyLen, 10000) = True Then
+                ' A good reply ends in ACK (6) at position ReplyLen - 1. Otherwise the two characters
                 ' before it form a decimal index into DCPErrorCode, so "...12" gives entry 12.
                 ' Both characters must be digits for CInt.
-                If Asc(rx.Substring(input - 1, 1)) <> Ack Then
-                    MsgBox(DCPErrorCode(CInt(rx.Substring(input - 3, 1) & rx.Substring(input - 2, 1))))
+                If Asc(rx.Substring(ReplyLen - 1, 1)) <> Ack Then
+                    MsgBox(DCPErrorCode(CInt(rx.Substring(ReplyLen - 3, 1) & rx.Substring(ReplyLen - 2, 1))))
 
                     Me.BtnRibbonSpeed.BackColor = Drawing.Color.Red
                     Me.BtnRibbonSpeed.Enabled = True
@@ -63,9 +63,9 @@ Partial Public Class Form1
                   "Otherwise use a new YMCKO 250 prints ribbon or rewind an used one", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
             Me.Refresh()
             Cursor.Current = Cursors.WaitCursor
-            If DCProutine.SendCommand(DCPHandle, "mFp 30 " & LblRibbonPwm1.Text, rx, read, input, TIMEOUT_MOTOR_SPEED) Then
-                If Asc(rx.Substring(input - 1, 1)) <> Ack Then
-                    MsgBox(DCPErrorCode(CInt(rx.Substring(input - 3, 1) & rx.Substring(input - 2, 1))))
+            If DCProutine.SendCommand(DCPHandle, "mFp 30 " & LblRibbonPwm1.Text, rx, SentLen, ReplyLen, TIMEOUT_MOTOR_SPEED) Then
+                If Asc(rx.Substring(ReplyLen - 1, 1)) <> Ack Then
+                    MsgBox(DCPErrorCode(CInt(rx.Substring(ReplyLen - 3, 1) & rx.Substring(ReplyLen - 2, 1))))
 
                     Me.BtnRibbonSpeed.BackColor = Drawing.Color.Red
                     Me.BtnRibbonSpeed.Enabled = True
@@ -76,9 +76,9 @@ Partial Public Class Form1
                 ' = "S:245X" the start is 2 and the length is 6 - 1 - 2 = 3, giving "245".
                 Speed = Convert.ToInt32(rx.Substring(rx.IndexOf(":") + 1, rx.Length - rx.IndexOf(":") - 2))
             End If
-            If DCProutine.SendCommand(DCPHandle, "mFp 30 " & LblRibbonPwm1.Text, rx, read, input, TIMEOUT_MOTOR_SPEED) Then
-                If Asc(rx.Substring(input - 1, 1)) <> Ack Then
-                    MsgBox(DCPErrorCode(CInt(rx.Substring(input - 3, 1) & rx.Substring(input - 2, 1))))
+            If DCProutine.SendCommand(DCPHandle, "mFp 30 " & LblRibbonPwm1.Text, rx, SentLen, ReplyLen, TIMEOUT_MOTOR_SPEED) Then
+                If Asc(rx.Substring(ReplyLen - 1, 1)) <> Ack Then
+                    MsgBox(DCPErrorCode(CInt(rx.Substring(ReplyLen - 3, 1) & rx.Substring(ReplyLen - 2, 1))))
 
                     Me.BtnRibbonSpeed.BackColor = Drawing.Color.Red
                     Me.BtnRibbonSpeed.Enabled = True
@@ -101,9 +101,9 @@ Partial Public Class Form1
 
             Me.Refresh()
             Cursor.Current = Cursors.WaitCursor
-            If DCProutine.SendCommand(DCPHandle, "mFp 30 " & LblRibbonPwm2.Text, rx, read, input, TIMEOUT_MOTOR_SPEED) Then
-                If Asc(rx.Substring(input - 1, 1)) <> Ack Then
-                    MsgBox(DCPErrorCode(CInt(rx.Substring(input - 3, 1) & rx.Substring(input - 2, 1))))
+            If DCProutine.SendCommand(DCPHandle, "mFp 30 " & LblRibbonPwm2.Text, rx, SentLen, ReplyLen, TIMEOUT_MOTOR_SPEED) Then
+                If Asc(rx.Substring(ReplyLen - 1, 1)) <> Ack Then
+                    MsgBox(DCPErrorCode(CInt(rx.Substring(ReplyLen - 3, 1) & rx.Substring(ReplyLen - 2, 1))))
 
                     Me.BtnRibbonSpeed.BackColor = Drawing.Color.Red
                     Me.BtnRibbonSpeed.Enabled = True
@@ -122,9 +122,9 @@ Partial Public Class Form1
 
             Me.Refresh()
             Cursor.Current = Cursors.WaitCursor
-            If DCProutine.SendCommand(DCPHandle, "mFp 30 " & LblRibbonPwm3.Text, rx, read, input, TIMEOUT_MOTOR_SPEED) Then
-                If Asc(rx.Substring(input - 1, 1)) <> Ack Then
-                    MsgBox(DCPErrorCode(CInt(rx.Substring(input - 3, 1) & rx.Substring(input - 2, 1))))
+            If DCProutine.SendCommand(DCPHandle, "mFp 30 " & LblRibbonPwm3.Text, rx, SentLen, ReplyLen, TIMEOUT_MOTOR_SPEED) Then
+                If Asc(rx.Substring(ReplyLen - 1, 1)) <> Ack Then
+                    MsgBox(DCPErrorCode(CInt(rx.Substring(ReplyLen - 3, 1) & rx.Substring(ReplyLen - 2, 1))))
 
                     Me.BtnRibbonSpeed.BackColor = Drawing.Color.Red
                     Me.BtnRibbonSpeed.Enabled = True
@@ -143,10 +143,10 @@ Partial Public Class Form1
 
             Me.Refresh()
             Cursor.Current = Cursors.WaitCursor
-            If DCProutine.SendCommand(DCPHandle, "mFp 30 " & LblRibbonPwm4.Text, rx, read, input, TIMEOUT_MOTOR_SPEED) Then
-                If Asc(rx.Substring(input - 1, 1)) <> Ack Then
+            If DCProutine.SendCommand(DCPHandle, "mFp 30 " & LblRibbonPwm4.Text, rx, SentLen, ReplyLen, TIMEOUT_MOTOR_SPEED) Then
+                If Asc(rx.Substring(ReplyLen - 1, 1)) <> Ack Then
 
-                    MsgBox(DCPErrorCode(CInt(rx.Substring(input - 3, 1) & rx.Substring(input - 2, 1))))
+                    MsgBox(DCPErrorCode(CInt(rx.Substring(ReplyLen - 3, 1) & rx.Substring(ReplyLen - 2, 1))))
 
                     Me.BtnRibbonSpeed.BackColor = Drawing.Color.Red
                     Me.BtnRibbonSpeed.Enabled = True
@@ -315,8 +315,8 @@ Partial Public Class Form1
                      Then
                     pSSF = "pSSF 130 " & "1099 1099 80 66 92"
                 End If
-                If DCProutine.SendCommand(DCPHandle, pSSF, rx, read, input, 30000) = True Then
-                    If Asc(rx.Substring(input - 1, 1)) <> Ack Then
+                If DCProutine.SendCommand(DCPHandle, pSSF, rx, SentLen, ReplyLen, 30000) = True Then
+                    If Asc(rx.Substring(ReplyLen - 1, 1)) <> Ack Then
                         MsgBox(
                             "Problem during parameter write. Press Open USB Communication after power OFF/ON and retry")
 

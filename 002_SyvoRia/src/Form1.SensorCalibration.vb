@@ -18,7 +18,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Function CalibrateSensor(ByVal Sensor As Byte) As Boolean
         Dim CommandReply As String = New String(" "c, 128)
-        Dim ReplyLenght, Lunghezza_Reply As Integer
+        Dim ReplyLen, SentLen As Integer
         ' Pwm is a Short so that it can pass 255 after a step of up to 15 without overflowing.
         ' The While test then ends the loop before an out-of-range value is sent.
         Dim Pwm As Short = MinPWMValue
@@ -28,8 +28,8 @@ Partial Public Class Form1
         ' CInt rounds half to even, so with MinThSensValue = 50 the limit is CInt(32.5) = 32, and
         ' the loop runs while the reading is above 32.
         While (NewThSensValue > CInt(MinThSensValue * 0.65) And Pwm <= MaxPWMValue)
-            If SendCommand(DCPHandle, "pSST " & Sensor.ToString & " " & Pwm.ToString, CommandReply, Lunghezza_Reply, ReplyLenght, 30000) Then
-                If (Asc(CommandReply.Substring(ReplyLenght - 1, 1)) = ASCIIparameter.ACK) Then
+            If SendCommand(DCPHandle, "pSST " & Sensor.ToString & " " & Pwm.ToString, CommandReply, SentLen, ReplyLen, 30000) Then
+                If (Asc(CommandReply.Substring(ReplyLen - 1, 1)) = ASCIIparameter.ACK) Then
 
                     Get_pGS2_value()
                     'we need to read the sensor 
@@ -61,7 +61,7 @@ Partial Public Class Form1
                         Pwm += 1
                     End If
                 Else
-                    MsgBox(DCPErrorCode(CommandReply.Substring(ReplyLenght - 3, 1) + CommandReply.Substring(ReplyLenght - 2, 1)))
+                    MsgBox(DCPErrorCode(CommandReply.Substring(ReplyLen - 3, 1) + CommandReply.Substring(ReplyLen - 2, 1)))
                     Return False
                 End If
             Else
@@ -83,15 +83,15 @@ Partial Public Class Form1
     ''' </summary>
     Private Function CalibrateSensor(ByVal Sensor As Byte, ByVal StartPWMValue As Byte, Optional ByVal MinValue As Byte = 30, Optional ByVal MaxValue As Byte = 178) As Boolean
         Dim CommandReply As String = New String(" "c, 128)
-        Dim ReplyLenght, Lunghezza_Reply As Integer
+        Dim ReplyLen, SentLen As Integer
         Dim Pwm As Short = StartPWMValue
         Dim NewThSensValue As Byte = 255
 
 
         ' Only MaxPWMValue caps the PWM here. The reading target is MinValue, not MinThSensValue.
         While (NewThSensValue > MinValue And Pwm <= MaxPWMValue)
-            If SendCommand(DCPHandle, "pSST " & Sensor.ToString & " " & Pwm.ToString, CommandReply, Lunghezza_Reply, ReplyLenght, 30000) Then
-                If (Asc(CommandReply.Substring(ReplyLenght - 1, 1)) = ASCIIparameter.ACK) Then
+            If SendCommand(DCPHandle, "pSST " & Sensor.ToString & " " & Pwm.ToString, CommandReply, SentLen, ReplyLen, 30000) Then
+                If (Asc(CommandReply.Substring(ReplyLen - 1, 1)) = ASCIIparameter.ACK) Then
                     'we need to read the sensor 
                     Select Case Sensor
                         ' Each sensor number must map to the status command that carries its
@@ -139,7 +139,7 @@ Partial Public Class Form1
                         Pwm += 1
                     End If
                 Else
-                    MsgBox(DCPErrorCode(CommandReply.Substring(ReplyLenght - 3, 1) + CommandReply.Substring(ReplyLenght - 2, 1)))
+                    MsgBox(DCPErrorCode(CommandReply.Substring(ReplyLen - 3, 1) + CommandReply.Substring(ReplyLen - 2, 1)))
                     Return False
                 End If
             Else
@@ -170,17 +170,17 @@ Partial Public Class Form1
     Private Function Get_EncoderTagFlag(ByVal Pwm As Integer) As Integer
 
         Dim ReplyBuffer() As Byte
-        Dim lenght As Byte
-        Dim command_lenght As Byte
+        Dim SentLen As Byte
+        Dim ReplyLen As Byte
         Dim TagFlag As Integer = 0
         ReDim ReplyBuffer(63)
 
-        If SendCommand(DCPHandle, "mFp 30 " & Pwm.ToString, ReplyBuffer, lenght, command_lenght, 5000) Then
-            If ReplyBuffer(command_lenght - 1) = ASCIIparameter.ACK Then
+        If SendCommand(DCPHandle, "mFp 30 " & Pwm.ToString, ReplyBuffer, SentLen, ReplyLen, 5000) Then
+            If ReplyBuffer(ReplyLen - 1) = ASCIIparameter.ACK Then
 
-                Dim TempString As String = System.Text.Encoding.ASCII.GetString(ReplyBuffer, 0, command_lenght - 1)
+                Dim TempString As String = System.Text.Encoding.ASCII.GetString(ReplyBuffer, 0, ReplyLen - 1)
                 Dim index As Byte = (TempString.IndexOf(":")) + 1
-                TagFlag = TempString.Substring(index, command_lenght - 1 - index)
+                TagFlag = TempString.Substring(index, ReplyLen - 1 - index)
 
             End If
         End If
@@ -214,12 +214,12 @@ Partial Public Class Form1
         If (DCPHandle < 1) Then
             DCPHandle = usb_open()
         End If
-        Dim lenght, command_lenght As Integer
+        Dim ReplyLen, SentLen As Integer
 
-        If SendCommand(DCPHandle, "pAS 2", ReplyBuffer, command_lenght, lenght, 30000) Then
+        If SendCommand(DCPHandle, "pAS 2", ReplyBuffer, SentLen, ReplyLen, 30000) Then
             Try
-                If ReplyBuffer(lenght - 1) = ASCIIparameter.ACK Then
-                    Dim tempstring As String = System.Text.Encoding.ASCII.GetString(ReplyBuffer, 0, lenght - 1)
+                If ReplyBuffer(ReplyLen - 1) = ASCIIparameter.ACK Then
+                    Dim tempstring As String = System.Text.Encoding.ASCII.GetString(ReplyBuffer, 0, ReplyLen - 1)
                     'devo riempire i valori della struct pas2 withe values read 
                     'YY
                     Dim TempIndex As Byte = 0
@@ -301,7 +301,7 @@ Partial Public Class Form1
                     ' A rejected reply ends in two ASCII digits followed by one terminator byte.
                     ' For example "0" and "7" give "07", which is 7 and indexes DCPErrorCode(7). A
                     ' non-numeric pair throws, and the Catch below shows the exception message.
-                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReplyBuffer(lenght - 3)) & Chr(ReplyBuffer(lenght - 2)))))
+                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReplyBuffer(ReplyLen - 3)) & Chr(ReplyBuffer(ReplyLen - 2)))))
                 End If
             Catch ex As Exception
                 MsgBox(ex.Message)
@@ -311,15 +311,15 @@ Partial Public Class Form1
 
     Private Function Get_Vers_value() As Boolean
         Dim CommandReply As String = New String(" "c, 128)
-        Dim ReplyLenght, Lunghezza_Reply As Integer
+        Dim ReplyLen, SentLen As Integer
 
         If (DCPHandle < 1) Then
             DCPHandle = usb_open()
         End If
 
-        If SendCommand(DCPHandle, "Vers", CommandReply, Lunghezza_Reply, ReplyLenght, 30000) Then
+        If SendCommand(DCPHandle, "Vers", CommandReply, SentLen, ReplyLen, 30000) Then
             Try
-                If Asc(CommandReply.Substring(ReplyLenght - 1, 1)) = ASCIIparameter.ACK Then
+                If Asc(CommandReply.Substring(ReplyLen - 1, 1)) = ASCIIparameter.ACK Then
 
                     Dim TempIndex As Byte = 0
                     ' FwVer is the last space-separated word with the ACK trimmed off. PrnName is
@@ -346,14 +346,14 @@ Partial Public Class Form1
     End Function
     Private Sub Get_pGSN_value()
         Dim CommandReply As String = New String(" "c, 128)
-        Dim ReplyLenght, Lunghezza_Reply As Integer
+        Dim ReplyLen, SentLen As Integer
 
         If (DCPHandle < 1) Then
             DCPHandle = usb_open()
         End If
-        If SendCommand(DCPHandle, "pGSN", CommandReply, Lunghezza_Reply, ReplyLenght, 30000) Then
+        If SendCommand(DCPHandle, "pGSN", CommandReply, SentLen, ReplyLen, 30000) Then
             Try
-                If Asc(CommandReply.Substring(ReplyLenght - 1, 1)) = ASCIIparameter.ACK Then
+                If Asc(CommandReply.Substring(ReplyLen - 1, 1)) = ASCIIparameter.ACK Then
                     ' On failure SerialNumber keeps its previous value, and Get_PrinterInfo will
                     ' store that value.
                     pGSN.SerialNumber = CommandReply.Substring(0, CommandReply.Length - 1)
@@ -379,7 +379,7 @@ Partial Public Class Form1
     End Sub
     Private Sub Get_PRTAG_value()
         Dim CommandReply As String = New String(" "c, 128)
-        Dim ReplyLenght, Lunghezza_Reply As Integer
+        Dim ReplyLen, SentLen As Integer
 
         If (DCPHandle < 1) Then
             DCPHandle = usb_open()
@@ -387,9 +387,9 @@ Partial Public Class Form1
 
         ' This is cleared first, so any failure leaves an empty string.
         DCPTAG.pGFPn = ""
-        If SendCommand(DCPHandle, "pGFPn", CommandReply, Lunghezza_Reply, ReplyLenght, 30000) Then
+        If SendCommand(DCPHandle, "pGFPn", CommandReply, SentLen, ReplyLen, 30000) Then
             Try
-                If Asc(CommandReply.Substring(ReplyLenght - 1, 1)) = ASCIIparameter.ACK Then
+                If Asc(CommandReply.Substring(ReplyLen - 1, 1)) = ASCIIparameter.ACK Then
                     ' Takes the text after the first ":" and drops the final ACK character. With
                     ' no ":" the substring starts at 0.
                     DCPTAG.pGFPn = CommandReply.Substring(CommandReply.IndexOf(":") + 1, CommandReply.Length - CommandReply.IndexOf(":") - 2)
@@ -608,7 +608,7 @@ Partial Public Class Form1
         End If
         If pGS2.Magnetic <= MinThSensValue Then
             Dim ReplyBuffer() As Byte
-            Dim Lunghezza_Reply, lenght As Integer
+            Dim SentLen, ReplyLen As Integer
             ReDim ReplyBuffer(63)
             If (DCPHandle > 0) Then
                 ' The handle is reopened only if closing reports success. Otherwise the old handle
@@ -624,9 +624,9 @@ Partial Public Class Form1
 
             ' The card must already be inserted before mCM is sent. CleanP is sent afterwards on
             ' every path of this branch, and its reply is ignored.
-            If SendCommand(DCPHandle, "mCM 6 5", ReplyBuffer, Lunghezza_Reply, lenght, 10000) Then
+            If SendCommand(DCPHandle, "mCM 6 5", ReplyBuffer, SentLen, ReplyLen, 10000) Then
 
-                If ReplyBuffer(lenght - 1) = ASCIIparameter.ACK Then
+                If ReplyBuffer(ReplyLen - 1) = ASCIIparameter.ACK Then
                     Get_pGS2_value()
                     ' With a card present the reading must rise to at least MaxThSensValue, the
                     ' opposite limit of the empty-path check.
@@ -640,7 +640,7 @@ Partial Public Class Form1
 
                 Else
                     ' The error code is decoded here the same way as in Get_pAS_2_value.
-                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReplyBuffer(lenght - 3)) & Chr(ReplyBuffer(lenght - 2)))))
+                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReplyBuffer(ReplyLen - 3)) & Chr(ReplyBuffer(ReplyLen - 2)))))
                     BtnSensMag.BackColor = Color.Red
                 End If
             Else
@@ -648,7 +648,7 @@ Partial Public Class Form1
                 BtnSensMag.BackColor = Color.Red
             End If
             'eject card
-            SendCommand(DCPHandle, "CleanP", ReplyBuffer, Lunghezza_Reply, lenght, 10000)
+            SendCommand(DCPHandle, "CleanP", ReplyBuffer, SentLen, ReplyLen, 10000)
         Else
             MsgBox("The value from sensor doesn't reach the minimum threshold of " & MinThSensValue.ToString & vbNewLine &
                    "Check the mag sensor inside the mag module(position and cable) and eventually change it")
@@ -685,7 +685,7 @@ Partial Public Class Form1
     End Sub
     Private Sub BtncheckSenRotazioneFO_Click(sender As Object, e As EventArgs) Handles BtncheckSenRotazioneFO.Click
         Dim ReplyBuffer() As Byte
-        Dim Lunghezza_Reply, lenght As Integer
+        Dim SentLen, ReplyLen As Integer
 
         BtncheckSenRotazioneFO.Enabled = False
         Cursor.Current = Cursors.WaitCursor
@@ -696,8 +696,8 @@ Partial Public Class Form1
             ' the colour grey.
             If pGS4.FlipAngle = 1 Then
                 ReDim ReplyBuffer(63)
-                If SendCommand(DCPHandle, "mRp 2", ReplyBuffer, Lunghezza_Reply, lenght, 2000) Then
-                    If ReplyBuffer(lenght - 1) = ASCIIparameter.ACK Then
+                If SendCommand(DCPHandle, "mRp 2", ReplyBuffer, SentLen, ReplyLen, 2000) Then
+                    If ReplyBuffer(ReplyLen - 1) = ASCIIparameter.ACK Then
                         Get_pGS4_value()
                         If pGS4.FlipAngle = 0 Then
                             LblSenRotazioneFO.Text = "OK"
@@ -711,7 +711,7 @@ Partial Public Class Form1
                 End If
                 ' mRp 0 follows mRp 2 on every path once the start reading was 1, and its reply is
                 ' ignored.
-                SendCommand(DCPHandle, "mRp 0", ReplyBuffer, Lunghezza_Reply, lenght, 2000)
+                SendCommand(DCPHandle, "mRp 0", ReplyBuffer, SentLen, ReplyLen, 2000)
             Else
                 BtnSenRotazioneFO.BackColor = Color.Red
             End If

@@ -7,7 +7,7 @@ Partial Public Class Form1
     Private Sub TabPage1_Enter(sender As Object, e As EventArgs) Handles TabControlDCP.SelectedIndexChanged, Me.Shown
         Dim MonthCalendar1 As New MonthCalendar
         Dim rxdByteArray() As Byte
-        Dim rxdLen, rxdFrom As Integer
+        Dim SentLen, ReplyLen As Integer
         ' Runs when the tab is selected, and at the start, where no selection change is raised.
         If TabControlDCP.SelectedTab IsNot TabPage1 Then Exit Sub
 
@@ -66,8 +66,8 @@ Partial Public Class Form1
                         Next
                         If SerTmp Then
                             ' The serial is sent with pSSNISO only after pSSNUL is accepted.
-                            If SendCommand(DCPHandle, "pSSNUL", rxdByteArray, rxdLen, rxdFrom, 2000) Then
-                                If SendCommand(DCPHandle, "pSSNISO " & NewSer, rxdByteArray, rxdLen, rxdFrom, 2000) Then
+                            If SendCommand(DCPHandle, "pSSNUL", rxdByteArray, SentLen, ReplyLen, 2000) Then
+                                If SendCommand(DCPHandle, "pSSNISO " & NewSer, rxdByteArray, SentLen, ReplyLen, 2000) Then
                                     Get_pGSN_value()
                                     TxtSn.Text = pGSN.SerialNumber
                                     ' The options text was built with the placeholder serial, so
@@ -87,10 +87,10 @@ Partial Public Class Form1
                                 Tmp = DimaPwm
                                 GrpSpeed.Enabled = True
                             End If
-                            If SendCommand(DCPHandle, Tmp, rxdByteArray, rxdLen, rxdFrom, 2000) Then
-                                ' The last byte received, at rxdFrom - 1, must be ACK for the
+                            If SendCommand(DCPHandle, Tmp, rxdByteArray, SentLen, ReplyLen, 2000) Then
+                                ' The last byte received, at ReplyLen - 1, must be ACK for the
                                 ' write to count as accepted.
-                                If rxdByteArray(rxdFrom - 1) <> ASCII_ACK Then
+                                If rxdByteArray(ReplyLen - 1) <> ASCII_ACK Then
                                     MsgBox("Problem during parameter write. Press Open USB Communication after power OFF/ON and retry")
                                     Exit Sub
                                 End If
@@ -111,17 +111,17 @@ Partial Public Class Form1
 
             End If
 
-            If SendCommand(DCPHandle, "Vers", rxdByteArray, rxdLen, rxdFrom, 2000) Then
-                If rxdByteArray(rxdFrom - 1) = ASCII_ACK Then
+            If SendCommand(DCPHandle, "Vers", rxdByteArray, SentLen, ReplyLen, 2000) Then
+                If rxdByteArray(ReplyLen - 1) = ASCII_ACK Then
                     Dim Tmp As String
-                    Tmp = System.Text.Encoding.ASCII.GetString(rxdByteArray, 0, rxdFrom - 1)
+                    Tmp = System.Text.Encoding.ASCII.GetString(rxdByteArray, 0, ReplyLen - 1)
                     Dim VerOff As Integer = InStr(Tmp, " ")
 
                     ' The version is the last space-separated word of the reply, with the trailing
                     ' ACK byte left out. VerOff comes from the 1-based InStr, so as a 0-based
                     ' offset it starts just after the first space. For example "Vers X 1.02.03"
                     ' gives "1.02.03".
-                    LblFwInstalled.Text = "Fw loaded " & Split(System.Text.Encoding.ASCII.GetString(rxdByteArray, VerOff, rxdFrom - 1 - VerOff), " ").Last
+                    LblFwInstalled.Text = "Fw loaded " & Split(System.Text.Encoding.ASCII.GetString(rxdByteArray, VerOff, ReplyLen - 1 - VerOff), " ").Last
                     If Not ChkFwAutoUpdate.Checked Then
                         BtnWriteSettings.Enabled = True
                     Else
@@ -173,10 +173,10 @@ Partial Public Class Form1
                                         DCPHandle = usb_open()
 
                                         If ChkFwResetCold.Checked Then
-                                            SendCommand(DCPHandle, "RCold", rxdByteArray, rxdLen, rxdFrom, 2000)
+                                            SendCommand(DCPHandle, "RCold", rxdByteArray, SentLen, ReplyLen, 2000)
                                             ' An RCold that could not be sent counts as a failed
                                             ' download. The update stops here without reading the version.
-                                            If rxdLen = 0 Then
+                                            If SentLen = 0 Then
                                                 MsgBox("Download FW failed. Try to manually update fw after Power OFF/ON the printer")
                                                 If DCPHandle > 0 Then usb_close(DCPHandle)
                                                 DCPHandle = 0
@@ -193,12 +193,12 @@ Partial Public Class Form1
                                         'read new FW version
                                         Dim FwTmp As Boolean = False
 
-                                        If SendCommand(DCPHandle, "Vers", rxdByteArray, rxdLen, rxdFrom, 5000) Then
-                                            If rxdByteArray(rxdFrom - 1) = ASCII_ACK Then
-                                                Tmp = System.Text.Encoding.ASCII.GetString(rxdByteArray, 0, rxdFrom - 1)
+                                        If SendCommand(DCPHandle, "Vers", rxdByteArray, SentLen, ReplyLen, 5000) Then
+                                            If rxdByteArray(ReplyLen - 1) = ASCII_ACK Then
+                                                Tmp = System.Text.Encoding.ASCII.GetString(rxdByteArray, 0, ReplyLen - 1)
                                                 VerOff = InStr(Tmp, " ")
 
-                                                LblFwInstalled.Text = "FW loaded " & Split(System.Text.Encoding.ASCII.GetString(rxdByteArray, VerOff, rxdFrom - 1 - VerOff), " ").Last
+                                                LblFwInstalled.Text = "FW loaded " & Split(System.Text.Encoding.ASCII.GetString(rxdByteArray, VerOff, ReplyLen - 1 - VerOff), " ").Last
                                                 FwTmp = True
                                             End If
                                         End If
@@ -210,12 +210,12 @@ Partial Public Class Form1
                                             usb_close(DCPHandle)
                                             Wait_ms(2000)
                                             DCPHandle = usb_open()
-                                            If SendCommand(DCPHandle, "Vers", rxdByteArray, rxdLen, rxdFrom, 5000) Then
-                                                If rxdByteArray(rxdFrom - 1) = ASCII_ACK Then
-                                                    Tmp = System.Text.Encoding.ASCII.GetString(rxdByteArray, 0, rxdFrom - 1)
+                                            If SendCommand(DCPHandle, "Vers", rxdByteArray, SentLen, ReplyLen, 5000) Then
+                                                If rxdByteArray(ReplyLen - 1) = ASCII_ACK Then
+                                                    Tmp = System.Text.Encoding.ASCII.GetString(rxdByteArray, 0, ReplyLen - 1)
                                                     VerOff = InStr(Tmp, " ")
 
-                                                    LblFwInstalled.Text = "FW loaded " & Split(System.Text.Encoding.ASCII.GetString(rxdByteArray, VerOff, rxdFrom - 1 - VerOff), " ").Last
+                                                    LblFwInstalled.Text = "FW loaded " & Split(System.Text.Encoding.ASCII.GetString(rxdByteArray, VerOff, ReplyLen - 1 - VerOff), " ").Last
                                                     FwTmp = True
                                                 End If
                                             End If
@@ -257,7 +257,7 @@ Partial Public Class Form1
         ' pSSNUL is not accepted, the serial write is skipped but the PWM write below still runs.
         If TxtSn.Text <> "0000000" And pGSN.SerialNumber = "0000000" Then
             Dim rxdByteArray() As Byte
-            Dim rxdLen, rxdFrom As Integer
+            Dim SentLen, ReplyLen As Integer
 
             ReDim rxdByteArray(63)
             ' The serial is padded to seven digits, e.g. "2651" becomes "0002651", before it is
@@ -268,8 +268,8 @@ Partial Public Class Form1
                 MsgBox("Please insert a valid serial number XXXXXXX, where X could be 0 to 9")
                 Exit Sub
             End If
-            If SendCommand(DCPHandle, "pSSNUL", rxdByteArray, rxdLen, rxdFrom, 2000) Then
-                If Not SendCommand(DCPHandle, "pSSNISO " & TxtSn.Text, rxdByteArray, rxdLen, rxdFrom, 2000) Then
+            If SendCommand(DCPHandle, "pSSNUL", rxdByteArray, SentLen, ReplyLen, 2000) Then
+                If Not SendCommand(DCPHandle, "pSSNISO " & TxtSn.Text, rxdByteArray, SentLen, ReplyLen, 2000) Then
                     MsgBox("Problem during parameter write. Press Open USB Communication after power OFF/ON and retry")
                     Exit Sub
                 End If
@@ -283,8 +283,8 @@ Partial Public Class Form1
                 Tmp = DimaPwm
                 GrpSpeed.Enabled = True
             End If
-            If SendCommand(DCPHandle, Tmp, rxdByteArray, rxdLen, rxdFrom, 2000) Then
-                If rxdByteArray(rxdFrom - 1) <> ASCII_ACK Then
+            If SendCommand(DCPHandle, Tmp, rxdByteArray, SentLen, ReplyLen, 2000) Then
+                If rxdByteArray(ReplyLen - 1) <> ASCII_ACK Then
                     MsgBox("Problem during parameter write. Press Open USB Communication after power OFF/ON and retry")
                     Exit Sub
                 End If
@@ -299,7 +299,7 @@ Partial Public Class Form1
 
     Private Sub TabPage2_Enter(sender As Object, e As EventArgs) Handles TabControlDCP.SelectedIndexChanged
         Dim rxd As String
-        Dim rxdOutLen, rxdFrom As Integer
+        Dim SentLen, ReplyLen As Integer
         If TabControlDCP.SelectedTab IsNot TabPage2 Then Exit Sub
 
         ' Reopens the printer if the handle is not open.
@@ -349,8 +349,8 @@ Partial Public Class Form1
             ' s.
             rxd = New String(" "c, 128)
             If DCPHandle < 1 Then DCPHandle = usb_open()
-            If SendCommand(DCPHandle, "pGMSP", rxd, rxdOutLen, rxdFrom, 30000) Then
-                If Asc(rxd.Substring(rxdFrom - 1, 1)) = ASCII_ACK Then
+            If SendCommand(DCPHandle, "pGMSP", rxd, SentLen, ReplyLen, 30000) Then
+                If Asc(rxd.Substring(ReplyLen - 1, 1)) = ASCII_ACK Then
                     Dim i As Byte = 0
                     ' Reads three numbers after the first ":", each ending in a space, e.g. ":37
                     ' 59 59 ". Without a space after the third value, IndexOf returns -1 and
@@ -381,7 +381,7 @@ Partial Public Class Form1
 
     Private Sub TabPage3_1_Enter(sender As Object, e As EventArgs) Handles TabPage3_1.Enter
         Dim rxdByteArray() As Byte
-        Dim rxdLen, rxdFrom As Integer
+        Dim SentLen, ReplyLen As Integer
         Dim MySlot As Integer
         Dim Tmp As String
         ReDim rxdByteArray(63)

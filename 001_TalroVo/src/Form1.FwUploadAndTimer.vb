@@ -10,24 +10,23 @@ Partial Public Class Form1
   ''' (res not 0).
   ''' </summary>
   Friend Function SendFw(fd As OpenFileDialog) As Boolean
-    Dim FileContent As Integer
+    Dim SentLen As Integer
     Dim FwLen() As Byte
     ReDim FwLen(4)
     Dim idx As Integer
     Dim res As Integer
     Dim cks As Byte
-    Dim sender As New FileStream(fd.FileName, FileMode.Open, FileAccess.Read)
-    Dim reader As New BinaryReader(sender)
-    Dim siz As Integer = sender.Length
+    Dim FwStream As New FileStream(fd.FileName, FileMode.Open, FileAccess.Read)
+    Dim reader As New BinaryReader(FwStream)
     ' The whole file is read into memory at once.
-    Dim fw() As Byte = reader.ReadBytes(siz)
+    Dim fw() As Byte = reader.ReadBytes(FwStream.Length)
     cks = 0
     reader.Close()
     If System.Text.Encoding.ASCII.GetString(fw, 0, 6) = "DCODE " Then
       ' Frame length is file length minus 3: ESC, 6-byte tag, 4-byte length, payload, checksum and
       ' CR. A 116-byte file gives a 100-byte payload and a 113-byte frame.
       Dim data(fw.Count - 4) As Byte
-      data(0) = 27
+      data(0) = ESC
       Array.Copy(Encoding.Default.GetBytes("DCODE "), 0, data, 1, 6)
       ' The length field counts only the payload, not the 16-byte header.
       FwLen = BitConverter.GetBytes(fw.Count - 16)
@@ -42,10 +41,10 @@ Partial Public Class Form1
         cks = cks Xor fw(idx)
       Next
       data(data.Count - 2) = cks
-      data(data.Count - 1) = &HD
-      res = DCProutine.SendFileToUsb(DCPHandle, data, data.Count, FileContent, 1000)
+      data(data.Count - 1) = CR
+      res = DCProutine.SendFileToUsb(DCPHandle, data, data.Count, SentLen, 1000)
       reader.Close()
-      sender.Close()
+      FwStream.Close()
       Return res <> 0
     Else
       MsgBox("The file " & fd.SafeFileName & " is not a valid fw file")

@@ -135,7 +135,7 @@ Partial Public Class Form1
                             ReDim ContactLessName(0)
                             ContactLessName(0) = tmp
                         Else
-                            ReDim ContactLessName(CInt(UBound(Split(tmp, ";"))))
+                            ReDim ContactLessName(UBound(Split(tmp, ";")))
                             ContactLessName = Split(tmp, ";")
                         End If
                     End If
@@ -155,7 +155,7 @@ Partial Public Class Form1
         ' When tabs are locked, a click puts the stored tab back, so clicking never changes
         ' TabSelected.
         If TabLocked Then
-            TabControlDCP.SelectTab(CType(TabSelected, Int32))
+            TabControlDCP.SelectTab(TabSelected)
         Else
             TabSelected = CType(TabControlDCP.SelectedIndex, Byte)
         End If
@@ -179,7 +179,7 @@ Partial Public Class Form1
             If boolcmd = True Then
                 ' A reply counts only when its last byte is 6. The text before that byte holds the
                 ' version.
-                If (ResultData(ResultCodeLen - 1) = &H6) Then
+                If (ResultData(ResultCodeLen - 1) = ACK) Then
                     StringVers = System.Text.Encoding.ASCII.GetString(ResultData, 0, ResultCodeLen - 1)
                     pos = InStr(StringVers, " ")
                     ' InStr is 1-based, so pos used as a 0-based start skips the space. A reply "X
@@ -258,7 +258,7 @@ Partial Public Class Form1
                                     'check installed fw
                                     boolcmd = SendCommand(DCPHandle, "Vers", ResultData, ino, ResultCodeLen, 5000)
                                     If (boolcmd = True) Then
-                                        If ResultData(ResultCodeLen - 1) = &H6 Then
+                                        If ResultData(ResultCodeLen - 1) = ACK Then
                                             StringVers = System.Text.Encoding.ASCII.GetString(ResultData, 0, ResultCodeLen - 1)
                                             pos = InStr(StringVers, " ")
                                             LblFwInstalled.Text = "FW loaded " + System.Text.Encoding.ASCII.GetString(ResultData, pos, ResultCodeLen - 1 - pos)
@@ -275,7 +275,7 @@ Partial Public Class Form1
                                         'check installed fw
                                         boolcmd = SendCommand(DCPHandle, "Vers", ResultData, ino, ResultCodeLen, 5000)
                                         If (boolcmd = True) Then
-                                            If ResultData(ResultCodeLen - 1) = &H6 Then
+                                            If ResultData(ResultCodeLen - 1) = ACK Then
                                                 StringVers = System.Text.Encoding.ASCII.GetString(ResultData, 0, ResultCodeLen - 1)
                                                 pos = InStr(StringVers, " ")
                                                 LblFwInstalled.Text = "FW loaded " + System.Text.Encoding.ASCII.GetString(ResultData, pos, ResultCodeLen - 1 - pos)
@@ -300,7 +300,7 @@ Partial Public Class Form1
                     Else 'if ok installed fw version
                         BtnWriteSettings.Enabled = True
                     End If
-                End If 'ResultData(ResultCodeLen - 1) = &H6
+                End If 'ResultData(ResultCodeLen - 1) = ACK
             End If 'if boolcmd = True
         Else 'if DCPHandle > 0
             ' This branch runs with DCPHandle zero or negative. The message shows only for a
@@ -362,7 +362,7 @@ Partial Public Class Form1
             If DCPHandle < 1 Then DCPHandle = usb_open()
             If SendCommand(DCPHandle, "pGMSP", StatStr1, ino, ResultCodeLen) Then
                 ' The reply counts only when its last character has code 6.
-                If Asc(StatStr1.Substring(ResultCodeLen - 1, 1)) = 6 Then
+                If Asc(StatStr1.Substring(ResultCodeLen - 1, 1)) = ACK Then
                     bit = 0
                     ' bit is a Byte, so any position above 255 throws OverflowException. Three
                     ' space-separated values follow the first ":". ": 10 20 30 " gives 10, 20 and
@@ -428,7 +428,7 @@ Partial Public Class Form1
             Exit Sub
         End If
         Error2 = SmartCardApi.SCListReaders(iCardContext, ReaderStr1)
-        If Error2 = &H0 Then
+        If Error2 = SmartCardApi.SCARD_SUCCESS Then
             If ReaderStr1.IndexOf(ContactName) = -1 Then
                 MsgBox("Contact module " + ContactName + " not detected. Power OFF/ON the printer and retry")
                 Exit Sub

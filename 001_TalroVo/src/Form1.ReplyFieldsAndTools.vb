@@ -26,7 +26,7 @@ Partial Public Class Form1
         Friend Shared PWMOutbin As Byte
         Friend Shared PWMInsert As Byte
         Friend Shared PWMMagnetic As Byte
-    End Structure 'pWGST
+    End Structure 'pGST
     ''' <summary>
     ''' Values run 0 to 6 in declaration order, the same order as the fields of pGST.
     ''' </summary>
@@ -337,7 +337,7 @@ Partial Public Class Form1
             Dim StrToSend As String = TxtProjectCode.Text
             ' Left-pads with zeros up to MaxLength, so with MaxLength 8 the input "1234" is sent
             ' as "00001234".
-            For i As Integer = 1 To CInt(TxtProjectCode.MaxLength - TxtProjectCode.TextLength)
+            For i As Integer = 1 To TxtProjectCode.MaxLength - TxtProjectCode.TextLength
                 StrToSend = "0" & StrToSend
             Next
             If Convert.ToInt32(TxtProjectCode.Text) > 0 Then

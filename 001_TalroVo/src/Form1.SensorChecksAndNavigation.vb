@@ -123,7 +123,7 @@ Partial Public Class Form1
                 ' - 1) assumes SendCommand returned True with Tmp of at least 1.
                 ReturnVal = SendCommand(DCPHandle, "mRp 2", ReadBuff, Errore, Tmp, 2000)
                 If (ReturnVal = True) Then
-                    If ReadBuff(Tmp - 1) = 6 Then
+                    If ReadBuff(Tmp - 1) = ACK Then
                         Get_pGS4_value()
                         If pGS4.FlipAngle = 0 Then
                             LblSenRotazioneFO.Text = "OK"
@@ -168,7 +168,7 @@ Partial Public Class Form1
             Else
                 ReturnVal = SendCommand(DCPHandle, "pGTF", ReadBuff, Errore, Tmp, 2000)
                 If (ReturnVal = True) Then
-                    If (ReadBuff(Tmp - 1) = 6) Then
+                    If (ReadBuff(Tmp - 1) = ACK) Then
                         ' The last byte is the 6 acknowledge, so it is left out of the text shown.
                         RibbonFlag = System.Text.Encoding.ASCII.GetString(ReadBuff, 0, Tmp - 1)
                         ' "Untagged" is tested first, so a reply holding it is red even if it also
@@ -208,7 +208,7 @@ Partial Public Class Form1
                 ' colour from the earlier steps stands.
                 ReturnVal = SendCommand(DCPHandle, "DEBC 5", ReadBuff, Errore, Tmp, 2000)
                 If (ReturnVal = True) Then
-                    If (ReadBuff(Tmp - 1) = 6) Then
+                    If (ReadBuff(Tmp - 1) = ACK) Then
                         If MsgBox("Printhead cooling fan is on?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                             BtnSenRibbonFlag.BackColor = Color.LightGreen
                         Else
@@ -242,7 +242,7 @@ Partial Public Class Form1
             Else
                 ReturnVal = SendCommand(DCPHandle, "pGTF", ReadBuff, Errore, Tmp, 2000)
                 If (ReturnVal = True) Then
-                    If (ReadBuff(Tmp - 1) = 6) Then
+                    If (ReadBuff(Tmp - 1) = ACK) Then
                         RibbonFlag = System.Text.Encoding.ASCII.GetString(ReadBuff, 0, Tmp - 1)
                         If (InStr(RibbonFlag, "Untagged")) Then 'found UNTAG
                             BtnSenTag.BackColor = Color.Red

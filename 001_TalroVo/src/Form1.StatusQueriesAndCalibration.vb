@@ -16,7 +16,7 @@ Partial Public Class Form1
             ' The reply must end with ACK (0x06); otherwise every pGS2 field keeps its previous
             ' value. Each field is the three characters after the next colon, read in order, so
             ' the reply needs one colon per field.
-            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = &H6 Then
+            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 Dim offset As Byte
                 offset = 0
                 offset = DCPReply.IndexOf(":", offset) + 1
@@ -48,7 +48,7 @@ Partial Public Class Form1
             Try
                 ' True means the command was sent, not that the fields were updated. A non-ACK
                 ' reply or a caught parse error still returns True.
-                If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = &H6 Then
+                If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                     Dim offset As Byte
                     offset = 0
                     offset = DCPReply.IndexOf(":", offset) + 1
@@ -81,7 +81,7 @@ Partial Public Class Form1
 
         If SendCommand(DCPHandle, "pGS 4", DCPReply, RecLen, DCPReplyLen) Then
             ' A non-ACK reply still returns True, with the pGS4 fields unchanged.
-            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = &H6 Then
+            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 Dim offset As Byte
                 offset = 0
                 offset = DCPReply.IndexOf(":", offset) + 1
@@ -109,7 +109,7 @@ Partial Public Class Form1
 
         ' On a send error or non-ACK reply nothing is shown and the pGST values stay as they were.
         If SendCommand(DCPHandle, "pGST", DCPReply, RecLen, DCPReplyLen) Then
-            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = &H6 Then
+            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 Dim offset As Byte
                 offset = 0
                 offset = DCPReply.IndexOf(":", offset) + 1
@@ -141,7 +141,7 @@ Partial Public Class Form1
 
         ' On a send error or non-ACK reply nothing is shown and the pGOC values stay as they were.
         If SendCommand(DCPHandle, "pGOC", DCPReply, RecLen, DCPReplyLen) Then
-            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = &H6 Then
+            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 Dim offset As Byte
                 offset = 0
                 offset = DCPReply.IndexOf(":", offset) + 1
@@ -168,7 +168,7 @@ Partial Public Class Form1
 
         If SendCommand(DCPHandle, "Vers 1", DCPReply, RecLen, DCPReplyLen) Then
             Try
-                If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = &H6 Then
+                If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                     Dim offset As Byte
                     offset = 0
                     offset = DCPReply.IndexOf(":", offset) + 1
@@ -198,7 +198,7 @@ Partial Public Class Form1
             DCPHandle = usb_open()
         End If
         If SendCommand(DCPHandle, "pGSOMD", DCPReply, RecLen, DCPReplyLen) Then
-            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = &H6 Then
+            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 ' Presence is decided by the absence of "not" anywhere in the reply. A non-ACK
                 ' reply leaves SomPresent unchanged.
                 If DCPReply.IndexOf("not", 0) = -1 Then
@@ -210,7 +210,7 @@ Partial Public Class Form1
         End If
         ' DCPReply is reused, so the pGSOMD reply is overwritten here.
         If SendCommand(DCPHandle, "pGWFD", DCPReply, RecLen, DCPReplyLen) Then
-            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = &H6 Then
+            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 If DCPReply.IndexOf("not", 0) = -1 Then
                     pWiFi.WiFiPresent = True
                 Else
@@ -229,7 +229,7 @@ Partial Public Class Form1
             DCPHandle = usb_open()
         End If
         If SendCommand(DCPHandle, "pGDhcp", DCPReply, RecLen, DCPReplyLen) Then
-            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = &H6 Then
+            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 ' DHCP counts as on when "ON" appears anywhere in the reply.
                 If DCPReply.IndexOf("ON", 0) = -1 Then
                     pEth.DhcpOn = False
@@ -239,7 +239,7 @@ Partial Public Class Form1
             End If
         End If
         If SendCommand(DCPHandle, "pGMcadr", DCPReply, RecLen, DCPReplyLen) Then
-            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = &H6 Then
+            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 Dim offset As Byte
                 ' The +2 skips the colon and the character after it; the address runs to one
                 ' character before the end of the string.
@@ -248,7 +248,7 @@ Partial Public Class Form1
             End If
         End If
         If SendCommand(DCPHandle, "pGIpadr", DCPReply, RecLen, DCPReplyLen) Then
-            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = &H6 Then
+            If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 Dim offset As Byte
                 Dim myIpByte(3) As Byte
 
@@ -288,11 +288,11 @@ Partial Public Class Form1
         ' Stops once the reading falls to 65% of MinThSensValue or the drive passes MaxPWMValue.
         ' Because temp starts at 255, the reading never ends the loop before the first pass: 65%
         ' of any Byte is at most 166.
-        While CByte(temp) > CInt(MinThSensValue * 0.65) And StartValue <= MaxPWMValue
+        While temp > CInt(MinThSensValue * 0.65) And StartValue <= MaxPWMValue
             ' pSST goes out on DCPHandle as it is; the link is only opened on demand by the Get_
             ' calls after it.
             If SendCommand(DCPHandle, "pSST " + Sensor.ToString + " " + StartValue.ToString, DCPReply, LenRec, LenDCPReply) Then
-                If Asc(DCPReply.Substring(LenDCPReply - 1, 1)) = &H6 Then
+                If Asc(DCPReply.Substring(LenDCPReply - 1, 1)) = ACK Then
                     Get_pGS2_value()
                     Select Case Sensor
                         Case 0
@@ -355,9 +355,9 @@ Partial Public Class Form1
         temp = 255
         ' The loop target here is MinValue itself, not a fraction of MinThSensValue. The drive
         ' starts at StartPWMValue, but the ceiling is still MaxPWMValue.
-        While CByte(temp) > MinValue And StartValue <= MaxPWMValue
+        While temp > MinValue And StartValue <= MaxPWMValue
             If SendCommand(DCPHandle, "pSST " + Sensor.ToString + " " + StartValue.ToString, DCPReply, LenRec, LenDCPReply) Then
-                If Asc(DCPReply.Substring(LenDCPReply - 1, 1)) = &H6 Then
+                If Asc(DCPReply.Substring(LenDCPReply - 1, 1)) = ACK Then
                     ' Sensors 1 and 2 are read from the pGS1 block, all others from pGS2.
                     If Sensor = 1 Or Sensor = 2 Then
                         Get_pGS1_value()
@@ -416,7 +416,7 @@ Partial Public Class Form1
 
         ' Does not open the USB link; DCPHandle must already be valid.
         If SendCommand(DCPHandle, "mFp 30 " + Pwm.ToString, myReplyBuffer, RecLen, LenRec, 5000) Then
-            If myReplyBuffer(LenRec - 1) = &H6 Then
+            If myReplyBuffer(LenRec - 1) = ACK Then
                 DcpReply = Encoding.ASCII.GetString(myReplyBuffer, 0, LenRec - 1)
                 pos = DcpReply.IndexOf(":") + 1
                 ' Takes the number after the colon up to the byte before the ACK, converted
@@ -447,7 +447,7 @@ Partial Public Class Form1
         ' Passes 30000 as the wait, against 5000 for the encoder query.
         If SendCommand(DCPHandle, "pAS 2", myReplyBuffer, RecLen, LenRec, 30000) Then
             Try
-                If myReplyBuffer(LenRec - 1) = &H6 Then
+                If myReplyBuffer(LenRec - 1) = ACK Then
                     Dim pos As Byte
 
                     DcpReply = Encoding.ASCII.GetString(myReplyBuffer, 0, LenRec - 1)

@@ -174,7 +174,7 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
 
         ' The previous result colour is cleared before a new print.
-        SenderBtn.BackColor = CType(CType(SenderBtn, Button).Parent, Control).DefaultBackColor()
+        SenderBtn.BackColor = Control.DefaultBackColor
         SenderBtn.UseVisualStyleBackColor = True
         Me.Refresh()
 
@@ -342,7 +342,7 @@ Partial Public Class Form1
                     Dim strindex As Integer
 
                     If DCProutine.SendCommand(DCPHandle, "Vers", bufresp, DCPErr, ReadBfl, 2000) Then
-                        If bufresp(ReadBfl - 1) = 6 Then ' End of transmission ACK
+                        If bufresp(ReadBfl - 1) = ACK Then
                             ' The reply ends with an ACK byte. The version is the text after the
                             ' first space. InStr is 1-based, so as a 0-based offset it points just
                             ' past the space. For "ABC 12"+ACK, ReadBfl is 7, strindex is 4 and
@@ -419,22 +419,22 @@ Partial Public Class Form1
         MyDcpDbStruct.SerialNumber = CommandTextString
         CommandTextString = "pSSNISO " & CommandTextString
         ' A command counts only if the call succeeds and the reply's last byte is 6 (ACK).
-        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = 6)
+        WriteOk = WriteOk And (DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = ACK)
 
         MyDcpDbStruct.PrintHeadSn = TxtHeadSn.Text
         CommandTextString = "pSHKN " & TxtHeadSn.Text
-        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = 6)
+        WriteOk = WriteOk And (DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = ACK)
 
         CommandTextString = "pSOC 17 10 39 " & PeelOffset.ToString()
-        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = 6)
+        WriteOk = WriteOk And (DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = ACK)
 
         CommandTextString = "pSFOO 0"
         ' This command's result uses only the call's return value; the reply's last byte is not
         ' checked.
-        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000))
+        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000)
 
         CommandTextString = "pSPUSB 1"
-        WriteOk = WriteOk And Convert.ToBoolean(DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = 6)
+        WriteOk = WriteOk And (DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = ACK)
 
         If Not WriteOk Then
             MsgBox("An error occurs during parameter writing." & vbLf & vbCr & "Please retry pressing another time Write Settings button")
@@ -454,7 +454,7 @@ Partial Public Class Form1
         Dim PendingConnAsyn As IAsyncResult
         ' Both queries go in one write, each framed by ESC and CR, and the first read collects the
         ' reply.
-        Dim TcpClientWriteBuffer() As Byte = System.Text.Encoding.ASCII.GetBytes(Chr(27) & "Vers" & Chr(13) & Chr(27) & "GTcp" & Chr(13))
+        Dim TcpClientWriteBuffer() As Byte = System.Text.Encoding.ASCII.GetBytes(Chr(ESC) & "Vers" & Chr(CR) & Chr(ESC) & "GTcp" & Chr(CR))
         Dim TcpClientReadBuffer(0 To 63) As Byte
         Dim RxString As String
         Dim ReadBufferLenth As Integer
@@ -654,12 +654,12 @@ Partial Public Class Form1
             If PendrivePresent Then
                 ' Asc(0) is the code of the character "0". An ACK whose reply has "0" two bytes
                 ' before the end counts as no module.
-                If bufresp(ReadBfl - 1) = 6 And bufresp(ReadBfl - 3) = Asc(0) Then
+                If bufresp(ReadBfl - 1) = ACK And bufresp(ReadBfl - 3) = Asc(0) Then
                     ChkEspressoMF.BackColor = Color.Red
                     MsgBox("Single Feeder module not responding. Check if module is installed and correctply plugged in.")
 
                 Else
-                    ChkEspressoMF.BackColor = CType(CType(ChkEspressoMF, CheckBox).Parent, Control).DefaultBackColor()
+                    ChkEspressoMF.BackColor = Control.DefaultBackColor
                     ChkEspressoMF.UseVisualStyleBackColor = True
 
                 End If
@@ -736,7 +736,7 @@ Partial Public Class Form1
 
         If DCProutine.SendCommand(DCPHandle, "pGS 1", bufresp, DCPErr, ReadBfl) Then
             ' The reply must end with ACK (6) before its fields are parsed.
-            If Asc(bufresp.Substring(ReadBfl - 1, 1)) = 6 Then 'if error code is OK (ACK)
+            If Asc(bufresp.Substring(ReadBfl - 1, 1)) = ACK Then 'if error code is OK (ACK)
 
                 ScanIdx = 0
                 ' Each value is the 3 characters after a colon and must fit a byte, so "...:045"

@@ -56,8 +56,8 @@ Partial Public Class Form1
     Private Sub BtnCheckLed_Click(sender As Object, e As EventArgs) Handles BtnCheckLed.Click
         BtnCheckLed.Enabled = False
         Cursor.Current = Cursors.WaitCursor
-        Dim BytesReceived As Int32
-        Dim n As Int32
+        Dim SentLen As Int32
+        Dim ReplyLen As Int32
         Dim ReceiveBuffer(0 To 63) As Byte
         Dim c As Byte = 5
 
@@ -82,12 +82,12 @@ Partial Public Class Form1
         ' The operator must load the YMCKO ribbon before the five panels are stepped through.
         MsgBox("INSERT the ribbon support with an YMCKO ribbon")
         'verifica leggendo i sensori del pannello e comparando i valori col max, se i led sono accesi o no. Se ok p-led-cycle ok
-        If (SendCommand(DCPHandle, "mFp 0", ReceiveBuffer, BytesReceived, n, 15000)) Then
+        If (SendCommand(DCPHandle, "mFp 0", ReceiveBuffer, SentLen, ReplyLen, 15000)) Then
 
             ' A command counts as done only when the last received byte is ACK. A False return
             ' from SendCommand only marks this panel red and the check moves on. A reply without
             ' ACK stops the whole check.
-            If (ReceiveBuffer(n - 1) = ACK) Then
+            If (ReceiveBuffer(ReplyLen - 1) = ACK) Then
                 Get_pGS1_value()
                 LblYY.Text = pGS1.YellowSens.ToString
                 ' Each panel expects one of two results per sensor: at or below MinThSensValue, or
@@ -100,7 +100,7 @@ Partial Public Class Form1
                 ' When the reply does not end in ACK, the two bytes before the last one are read
                 ' as ASCII digits and parsed as a decimal byte. For example, "1" and "2" give 12,
                 ' which is passed to DCPErrorCode. This needs a reply of at least three bytes.
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(n - 3)) + Chr(ReceiveBuffer(n - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(ReplyLen - 3)) + Chr(ReceiveBuffer(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -112,9 +112,9 @@ Partial Public Class Form1
         ' The queued label updates are repainted before the next command, which can block for up
         ' to its timeout.
         Application.DoEvents()
-        If (SendCommand(DCPHandle, "mFp 1", ReceiveBuffer, BytesReceived, n, 15000)) Then
+        If (SendCommand(DCPHandle, "mFp 1", ReceiveBuffer, SentLen, ReplyLen, 15000)) Then
 
-            If (ReceiveBuffer(n - 1) = ACK) Then
+            If (ReceiveBuffer(ReplyLen - 1) = ACK) Then
                 Get_pGS1_value()
                 LblYM.Text = pGS1.YellowSens.ToString
                 ' Panel 1 (mFp 1) expects both sensors at or above MaxThSensValue.
@@ -122,7 +122,7 @@ Partial Public Class Form1
                 LblBM.Text = pGS1.BlueSens.ToString
                 If (pGS1.BlueSens < MaxThSensValue) Then LblBM.BackColor = Color.Red Else LblBM.BackColor = Color.LightGreen
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(n - 3)) + Chr(ReceiveBuffer(n - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(ReplyLen - 3)) + Chr(ReceiveBuffer(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -132,9 +132,9 @@ Partial Public Class Form1
             LblBM.BackColor = Color.Red
         End If
         Application.DoEvents()
-        If (SendCommand(DCPHandle, "mFp 2", ReceiveBuffer, BytesReceived, n, 15000)) Then
+        If (SendCommand(DCPHandle, "mFp 2", ReceiveBuffer, SentLen, ReplyLen, 15000)) Then
 
-            If (ReceiveBuffer(n - 1) = ACK) Then
+            If (ReceiveBuffer(ReplyLen - 1) = ACK) Then
                 Get_pGS1_value()
                 LblYC.Text = pGS1.YellowSens.ToString
                 ' Panel 2 (mFp 2) expects yellow at or above the maximum and blue at or below
@@ -143,7 +143,7 @@ Partial Public Class Form1
                 LblBC.Text = pGS1.BlueSens.ToString
                 If (pGS1.BlueSens > MinThSensValue) Then LblBC.BackColor = Color.Red Else LblBC.BackColor = Color.LightGreen
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(n - 3)) + Chr(ReceiveBuffer(n - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(ReplyLen - 3)) + Chr(ReceiveBuffer(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -153,9 +153,9 @@ Partial Public Class Form1
             LblBC.BackColor = Color.Red
         End If
         Application.DoEvents()
-        If (SendCommand(DCPHandle, "mFp 3", ReceiveBuffer, BytesReceived, n, 15000)) Then
+        If (SendCommand(DCPHandle, "mFp 3", ReceiveBuffer, SentLen, ReplyLen, 15000)) Then
 
-            If (ReceiveBuffer(n - 1) = ACK) Then
+            If (ReceiveBuffer(ReplyLen - 1) = ACK) Then
                 Get_pGS1_value()
                 LblYK.Text = pGS1.YellowSens.ToString
                 ' Panel 3 (mFp 3) expects both sensors at or above MaxThSensValue.
@@ -163,7 +163,7 @@ Partial Public Class Form1
                 LblBK.Text = pGS1.BlueSens.ToString
                 If (pGS1.BlueSens < MaxThSensValue) Then LblBK.BackColor = Color.Red Else LblBK.BackColor = Color.LightGreen
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(n - 3)) + Chr(ReceiveBuffer(n - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(ReplyLen - 3)) + Chr(ReceiveBuffer(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -173,9 +173,9 @@ Partial Public Class Form1
             LblBK.BackColor = Color.Red
         End If
         Application.DoEvents()
-        If (SendCommand(DCPHandle, "mFp 4", ReceiveBuffer, BytesReceived, n, 15000)) Then
+        If (SendCommand(DCPHandle, "mFp 4", ReceiveBuffer, SentLen, ReplyLen, 15000)) Then
 
-            If (ReceiveBuffer(n - 1) = ACK) Then
+            If (ReceiveBuffer(ReplyLen - 1) = ACK) Then
                 Get_pGS1_value()
                 LblYO.Text = pGS1.YellowSens.ToString
                 ' Panel 4 (mFp 4) expects both sensors at or below MinThSensValue.
@@ -183,7 +183,7 @@ Partial Public Class Form1
                 LblBO.Text = pGS1.BlueSens.ToString
                 If (pGS1.BlueSens > MinThSensValue) Then LblBO.BackColor = Color.Red Else LblBO.BackColor = Color.LightGreen
             Else
-                MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(n - 3)) + Chr(ReceiveBuffer(n - 2)))))
+                MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(ReplyLen - 3)) + Chr(ReceiveBuffer(ReplyLen - 2)))))
                 Cursor.Current = Cursors.Default
                 BtnCheckLed.Enabled = True
                 Exit Sub
@@ -243,15 +243,15 @@ Partial Public Class Form1
         BtnPrint1.Enabled = False
         Cursor.Current = Cursors.WaitCursor
 
-        Dim bytesReceived As Int32
-        Dim n As Int32
+        Dim SentLen As Int32
+        Dim ReplyLen As Int32
         Dim receiveBuffer(0 To 63) As Byte
 
         ' The result of pSCc only produces a message. The print sequence below runs even if this
         ' step fails. The raw error number is shown here without DCPErrorCode.
-        If (SendCommand(DCPHandle, "pSCc 0 15 15", receiveBuffer, bytesReceived, n, 2000) = True) Then
-            If (receiveBuffer(n - 1) <> ACK) Then
-                MsgBox(Convert.ToByte(Chr(receiveBuffer(n - 3)) + Chr(receiveBuffer(n - 2))))
+        If (SendCommand(DCPHandle, "pSCc 0 15 15", receiveBuffer, SentLen, ReplyLen, 2000) = True) Then
+            If (receiveBuffer(ReplyLen - 1) <> ACK) Then
+                MsgBox(Convert.ToByte(Chr(receiveBuffer(ReplyLen - 3)) + Chr(receiveBuffer(ReplyLen - 2))))
             End If
         Else
             MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -259,25 +259,25 @@ Partial Public Class Form1
         ' Each step runs only after the previous one answered ACK, in this order: card feed, move
         ' to the card path, panels 0 to 4, then eject. A reply without ACK names the failing stage
         ' and enables CLEAN Path. A failed SendCommand only turns the button red.
-        If (SendCommand(DCPHandle, "mCM 1 2", receiveBuffer, bytesReceived, n, 5000)) Then
-            If (receiveBuffer(n - 1) = ACK) Then
-                If (SendCommand(DCPHandle, "mCM 2 5", receiveBuffer, bytesReceived, n, 2000)) Then
-                    If (receiveBuffer(n - 1) = ACK) Then
+        If (SendCommand(DCPHandle, "mCM 1 2", receiveBuffer, SentLen, ReplyLen, 5000)) Then
+            If (receiveBuffer(ReplyLen - 1) = ACK) Then
+                If (SendCommand(DCPHandle, "mCM 2 5", receiveBuffer, SentLen, ReplyLen, 2000)) Then
+                    If (receiveBuffer(ReplyLen - 1) = ACK) Then
                         ' The panel index passed to Prp follows the ribbon order used in the
                         ' messages: 0 yellow, 1 magenta, 2 cyan, 3 black, 4 overlay.
-                        If (SendCommand(DCPHandle, "Prp 0 0", receiveBuffer, bytesReceived, n, 10000)) Then
-                            If (receiveBuffer(n - 1) = ACK) Then
-                                If (SendCommand(DCPHandle, "Prp 0 1", receiveBuffer, bytesReceived, n, 10000)) Then
-                                    If (receiveBuffer(n - 1) = ACK) Then
-                                        If (SendCommand(DCPHandle, "Prp 0 2", receiveBuffer, bytesReceived, n, 10000)) Then
-                                            If (receiveBuffer(n - 1) = ACK) Then
-                                                If (SendCommand(DCPHandle, "Prp 0 3", receiveBuffer, bytesReceived, n, 10000)) Then
-                                                    If (receiveBuffer(n - 1) = ACK) Then
+                        If (SendCommand(DCPHandle, "Prp 0 0", receiveBuffer, SentLen, ReplyLen, 10000)) Then
+                            If (receiveBuffer(ReplyLen - 1) = ACK) Then
+                                If (SendCommand(DCPHandle, "Prp 0 1", receiveBuffer, SentLen, ReplyLen, 10000)) Then
+                                    If (receiveBuffer(ReplyLen - 1) = ACK) Then
+                                        If (SendCommand(DCPHandle, "Prp 0 2", receiveBuffer, SentLen, ReplyLen, 10000)) Then
+                                            If (receiveBuffer(ReplyLen - 1) = ACK) Then
+                                                If (SendCommand(DCPHandle, "Prp 0 3", receiveBuffer, SentLen, ReplyLen, 10000)) Then
+                                                    If (receiveBuffer(ReplyLen - 1) = ACK) Then
 
-                                                        If (SendCommand(DCPHandle, "Prp 0 4", receiveBuffer, bytesReceived, n, 10000)) Then
-                                                            If (receiveBuffer(n - 1) = ACK) Then
-                                                                If (SendCommand(DCPHandle, "mCM 5 6", receiveBuffer, bytesReceived, n, 10000)) Then
-                                                                    If (receiveBuffer(n - 1) = ACK) Then
+                                                        If (SendCommand(DCPHandle, "Prp 0 4", receiveBuffer, SentLen, ReplyLen, 10000)) Then
+                                                            If (receiveBuffer(ReplyLen - 1) = ACK) Then
+                                                                If (SendCommand(DCPHandle, "mCM 5 6", receiveBuffer, SentLen, ReplyLen, 10000)) Then
+                                                                    If (receiveBuffer(ReplyLen - 1) = ACK) Then
                                                                         ' BtnPrint1 is not re-enabled here. After a print it
                                                                         ' becomes available again only through CLEAN Path or
                                                                         ' a new file download.
@@ -354,17 +354,17 @@ Partial Public Class Form1
         BtnCleanPath2_1.Enabled = False
         Cursor.Current = Cursors.WaitCursor
 
-        Dim BytesReceived As Int32
-        Dim n As Int32
+        Dim SentLen As Int32
+        Dim ReplyLen As Int32
         Dim ReceiveBuffer(0 To 63) As Byte
         If (DCPHandle > 0) Then
             ' CleanP is retried once when the first reply is not ACK. An error is shown only if
             ' the retry also answers without ACK.
-            If SendCommand(DCPHandle, "CleanP", ReceiveBuffer, BytesReceived, n, 5000) = True Then
-                If (ReceiveBuffer(n - 1) <> ACK) Then
-                    If (SendCommand(DCPHandle, "CleanP", ReceiveBuffer, BytesReceived, n, 5000) = True) Then
-                        If (ReceiveBuffer(n - 1) <> ACK) Then
-                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(n - 3)) + Chr(ReceiveBuffer(n - 2)))))
+            If SendCommand(DCPHandle, "CleanP", ReceiveBuffer, SentLen, ReplyLen, 5000) = True Then
+                If (ReceiveBuffer(ReplyLen - 1) <> ACK) Then
+                    If (SendCommand(DCPHandle, "CleanP", ReceiveBuffer, SentLen, ReplyLen, 5000) = True) Then
+                        If (ReceiveBuffer(ReplyLen - 1) <> ACK) Then
+                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(ReplyLen - 3)) + Chr(ReceiveBuffer(ReplyLen - 2)))))
                         Else
                             ' Smart start is unlocked only after a CleanP that answered ACK.
                             BtnStartSmart.BackColor = DefaultBackColor
@@ -388,15 +388,15 @@ Partial Public Class Form1
         BtnCleanPath1.Enabled = False
         Cursor.Current = Cursors.WaitCursor
 
-        Dim BytesReceived As Int32
-        Dim n As Int32
+        Dim SentLen As Int32
+        Dim ReplyLen As Int32
         Dim ReceiveBuffer(0 To 63) As Byte
         If (DCPHandle > 0) Then
-            If SendCommand(DCPHandle, "CleanP", ReceiveBuffer, BytesReceived, n, 5000) = True Then
-                If (ReceiveBuffer(n - 1) <> ACK) Then
-                    If (SendCommand(DCPHandle, "CleanP", ReceiveBuffer, BytesReceived, n, 5000) = True) Then
-                        If (ReceiveBuffer(n - 1) <> ACK) Then
-                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(n - 3)) + Chr(ReceiveBuffer(n - 2)))))
+            If SendCommand(DCPHandle, "CleanP", ReceiveBuffer, SentLen, ReplyLen, 5000) = True Then
+                If (ReceiveBuffer(ReplyLen - 1) <> ACK) Then
+                    If (SendCommand(DCPHandle, "CleanP", ReceiveBuffer, SentLen, ReplyLen, 5000) = True) Then
+                        If (ReceiveBuffer(ReplyLen - 1) <> ACK) Then
+                            MsgBox(DCPErrorCode(Convert.ToByte(Chr(ReceiveBuffer(ReplyLen - 3)) + Chr(ReceiveBuffer(ReplyLen - 2)))))
                         Else
                             ' The print button is reset to its default look and unlocked only
                             ' after a CleanP that answered ACK.

@@ -165,7 +165,7 @@ Partial Public Class Form1
 
     Private Sub TabPage1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControlDCP.SelectedIndexChanged, Me.Shown
         Dim tmp As New MonthCalendar
-        Dim ResultCodeLen, ino As Integer
+        Dim ResultCodeLen, SentLen As Integer
         Dim ResultData(63) As Byte
         Dim boolcmd As Boolean
         Dim StringVers As String
@@ -175,7 +175,7 @@ Partial Public Class Form1
         'detect DCP handle
         If (DCPHandle > 0) Then
             'check installed fw version
-            boolcmd = SendCommand(DCPHandle, "Vers", ResultData, ino, ResultCodeLen, 2000)
+            boolcmd = SendCommand(DCPHandle, "Vers", ResultData, SentLen, ResultCodeLen, 2000)
             If boolcmd = True Then
                 ' A reply counts only when its last byte is 6. The text before that byte holds the
                 ' version.
@@ -235,12 +235,12 @@ Partial Public Class Form1
 
                                     DCPHandle = usb_open()
                                     If ChkFwResetCold.Checked Then 'Reset cold the printer
-                                        SendCommand(DCPHandle, "RCold", ResultData, ino, ResultCodeLen, 2000)
-                                        ' After RCold, an ino of 0 is taken as a failed download.
+                                        SendCommand(DCPHandle, "RCold", ResultData, SentLen, ResultCodeLen, 2000)
+                                        ' After RCold, a SentLen of 0 is taken as a failed download.
                                         ' The handle is closed and cleared, so later tabs open it
                                         ' again, and the tab is left without enabling the settings
                                         ' button.
-                                        If ino = 0 Then
+                                        If SentLen = 0 Then
                                             MsgBox("Download FW failed. Try to manually update fw after Power OFF/ON the printer")
                                             If DCPHandle > 0 Then usb_close(DCPHandle)
                                             DCPHandle = 0
@@ -256,7 +256,7 @@ Partial Public Class Form1
                                     End If
                                     Dim BelralioUsb1 As Boolean = False
                                     'check installed fw
-                                    boolcmd = SendCommand(DCPHandle, "Vers", ResultData, ino, ResultCodeLen, 5000)
+                                    boolcmd = SendCommand(DCPHandle, "Vers", ResultData, SentLen, ResultCodeLen, 5000)
                                     If (boolcmd = True) Then
                                         If ResultData(ResultCodeLen - 1) = ACK Then
                                             StringVers = System.Text.Encoding.ASCII.GetString(ResultData, 0, ResultCodeLen - 1)
@@ -273,7 +273,7 @@ Partial Public Class Form1
                                         Wait_ms(2000)
                                         DCPHandle = usb_open()
                                         'check installed fw
-                                        boolcmd = SendCommand(DCPHandle, "Vers", ResultData, ino, ResultCodeLen, 5000)
+                                        boolcmd = SendCommand(DCPHandle, "Vers", ResultData, SentLen, ResultCodeLen, 5000)
                                         If (boolcmd = True) Then
                                             If ResultData(ResultCodeLen - 1) = ACK Then
                                                 StringVers = System.Text.Encoding.ASCII.GetString(ResultData, 0, ResultCodeLen - 1)
@@ -312,7 +312,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub TabPage2_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControlDCP.SelectedIndexChanged
-        Dim ResultCodeLen, ino As Integer
+        Dim ResultCodeLen, SentLen As Integer
         Dim StatStr1 As String
         Dim bit As Byte
         If TabControlDCP.SelectedTab IsNot TabPage2 Then Exit Sub
@@ -360,7 +360,7 @@ Partial Public Class Form1
             End If
             StatStr1 = New String(" "c, 128)
             If DCPHandle < 1 Then DCPHandle = usb_open()
-            If SendCommand(DCPHandle, "pGMSP", StatStr1, ino, ResultCodeLen) Then
+            If SendCommand(DCPHandle, "pGMSP", StatStr1, SentLen, ResultCodeLen) Then
                 ' The reply counts only when its last character has code 6.
                 If Asc(StatStr1.Substring(ResultCodeLen - 1, 1)) = ACK Then
                     bit = 0
@@ -388,7 +388,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub TabPage3_1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControlDCP.SelectedIndexChanged
-        Dim data, error1 As Integer
+        Dim data, SentLen As Integer
         Dim StatStr1(63) As Byte
         Dim msec As Integer
         Dim Error2 As Integer
@@ -416,9 +416,9 @@ Partial Public Class Form1
 
         'Wait button press for smart insertion test to start
         'Enable contact less test
-        SendCommand(DCPHandle, "pSPSC 0 0", StatStr1, error1, data, 2000)
+        SendCommand(DCPHandle, "pSPSC 0 0", StatStr1, SentLen, data, 2000)
         Wait_ms(500)
-        SendCommand(DCPHandle, "pSPSC 1 1", StatStr1, error1, data, 2000)
+        SendCommand(DCPHandle, "pSPSC 1 1", StatStr1, SentLen, data, 2000)
         Wait_ms(3500)
         'load Smart card name
         Error2 = SmartCardApi.SCEstablishContext(iCardContext)

@@ -93,9 +93,9 @@ Partial Public Class Form1
     Private Sub BtnSaveOffset_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnSaveOffset.Click
         BtnSaveOffset.Enabled = False
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
-        Dim RxBytes(63) As Byte, RxLen As Integer, AckPos As Integer
+        Dim RxBytes(63) As Byte, SentLen As Integer, AckPos As Integer
         If DCPHandle > 0 Then
-            If DCProutine.SendCommand(DCPHandle, "pSOC " & TxtXoffset.Text & " " & TxtYoffset.Text & " " & TxtEndOffset.Text & " " & PeelOffset.ToString, RxBytes, RxLen, AckPos, 2000) Then
+            If DCProutine.SendCommand(DCPHandle, "pSOC " & TxtXoffset.Text & " " & TxtYoffset.Text & " " & TxtEndOffset.Text & " " & PeelOffset.ToString, RxBytes, SentLen, AckPos, 2000) Then
                 ' AckPos points one past the printer's reply terminator, so the byte just before
                 ' it must be ASCII ACK. Any other byte means the offsets were refused, and the
                 ' "actual" offset boxes are updated only on ACK.
@@ -120,7 +120,7 @@ Partial Public Class Form1
                     Dim FileContentBytes() As Byte = br.ReadBytes(fs.Length)
                     ' A return of 0 from SendFileToUsb means the upload failed. The offsets
                     ' already saved with pSOC stay as they are.
-                    If DCProutine.SendFileToUsb(DCPHandle, FileContentBytes, FileContentBytes.Count, RxLen, 5000) = 0 Then
+                    If DCProutine.SendFileToUsb(DCPHandle, FileContentBytes, FileContentBytes.Count, SentLen, 5000) = 0 Then
                         MsgBox("File download failed, power OFF/ON the printer and retry", MsgBoxStyle.OkOnly)
                     End If
                     br.Close()
@@ -259,7 +259,7 @@ Partial Public Class Form1
         'just to be sure that is numeric
         If TxtHeadSn.TextLength = TxtHeadSn.MaxLength And IsNumeric(TxtHeadSn.Text) Then
 
-            Dim RxBytes(63) As Byte, RxLen As Integer, AckPos As Integer
+            Dim RxBytes(63) As Byte, ReplyLen As Integer, SentLen As Integer
             If DCPHandle > 0 Then
                 If DCProutine.usb_close(DCPHandle) Then DCPHandle = DCProutine.usb_open()
             Else
@@ -267,7 +267,7 @@ Partial Public Class Form1
             End If
             ' Failure is reported only when SendCommand returns False. The reply byte is not
             ' compared with ACK here.
-            If Not DCProutine.SendCommand(DCPHandle, "pSHKN " & TxtHeadSn.Text, RxBytes, AckPos, RxLen, 2000) Then
+            If Not DCProutine.SendCommand(DCPHandle, "pSHKN " & TxtHeadSn.Text, RxBytes, SentLen, ReplyLen, 2000) Then
                 MsgBox("Printhead Sn is not correctly writed. Please restart the printer and retry", MsgBoxStyle.OkOnly)
             End If
         Else
@@ -282,14 +282,14 @@ Partial Public Class Form1
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         ' 64 spaces handed to SendCommand as the receive text; the parse below depends on the ":"
         ' and on EndPos.
-        Dim RxBytes As String = New String(Chr(32), 64), RxLen As Integer, EndPos As Integer
+        Dim RxBytes As String = New String(Chr(32), 64), SentLen As Integer, EndPos As Integer
         If DCPHandle > 0 Then
             If DCProutine.usb_close(DCPHandle) Then DCPHandle = DCProutine.usb_open()
         Else
             DCPHandle = DCProutine.usb_open()
         End If
 
-        If Not DCProutine.SendCommand(DCPHandle, "pGMCode", RxBytes, RxLen, EndPos) Then
+        If Not DCProutine.SendCommand(DCPHandle, "pGMCode", RxBytes, SentLen, EndPos) Then
             MsgBox("Project code reading problem. Please restart the printer and retry", MsgBoxStyle.OkOnly)
         Else
             ' The project code is taken from just after the first ":" up to index EndPos-2,
@@ -305,7 +305,7 @@ Partial Public Class Form1
     Private Sub BtnSetProjectCode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSetProjectCode.Click
         BtnSetProjectCode.Enabled = False
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
-        Dim RxBytes As String = New String(Chr(32), 64), RxLen As Integer, EndPos As Integer
+        Dim RxBytes As String = New String(Chr(32), 64), ReplyLen As Integer, SentLen As Integer
         ' A code at full length is sent as typed, a shorter whole-number code goes to the padding
         ' branch below, and anything else (a decimal point too) is refused.
         If TxtProjectCode.TextLength = TxtProjectCode.MaxLength And Integer.TryParse(TxtProjectCode.Text, Nothing) Then
@@ -330,7 +330,7 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
-            If Not DCProutine.SendCommand(DCPHandle, "pSMCode " & TxtProjectCode.Text, RxBytes, EndPos, RxLen) Then
+            If Not DCProutine.SendCommand(DCPHandle, "pSMCode " & TxtProjectCode.Text, RxBytes, SentLen, ReplyLen) Then
                 MsgBox("Project code is not correctly writed. Please restart the printer and retry", MsgBoxStyle.OkOnly)
             End If
         ElseIf TxtProjectCode.TextLength < TxtProjectCode.MaxLength And Integer.TryParse(TxtProjectCode.Text, Nothing) Then
@@ -353,7 +353,7 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
-            If Not DCProutine.SendCommand(DCPHandle, "pSMCode " & StrToSend, RxBytes, EndPos, RxLen) Then
+            If Not DCProutine.SendCommand(DCPHandle, "pSMCode " & StrToSend, RxBytes, SentLen, ReplyLen) Then
                 MsgBox("Project code is not correctly writed. Please restart the printer and retry", MsgBoxStyle.OkOnly)
             End If
 
@@ -379,11 +379,11 @@ Partial Public Class Form1
         BtnSendCommand.Enabled = False
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         If CmbCommand.Text <> "" Then
-            Dim RxBytes(127) As Byte, RxLen As Integer, AckPos As Integer
+            Dim RxBytes(127) As Byte, SentLen As Integer, AckPos As Integer
             ' Keeps only the text before the first "-", so an entry of the form
             ' command-description sends just the command. The combo text is overwritten with it.
             CmbCommand.Text = CmbCommand.Text.Split("-")(0)
-            If DCProutine.SendCommand(DCPHandle, CmbCommand.Text, RxBytes, RxLen, AckPos, 5000) Then
+            If DCProutine.SendCommand(DCPHandle, CmbCommand.Text, RxBytes, SentLen, AckPos, 5000) Then
                 If RxBytes(AckPos - 1) <> ACK Then
                     ' On NACK the two bytes before the terminator are read as a decimal error
                     ' code. For example, bytes '0','7' give "07", which Convert.ToByte turns into
@@ -467,12 +467,12 @@ Partial Public Class Form1
     Private Sub BtnGetSS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnGetSS.Click
         ' StartPos is a Byte, so every index used in the parse must stay at or below 255. The
         ' 128-character buffer keeps indices inside that range.
-        Dim RxBytes As String = New String(Chr(32), 128), RxLen As Integer, EndPos As Integer, StartPos As Byte
+        Dim RxBytes As String = New String(Chr(32), 128), SentLen As Integer, EndPos As Integer, StartPos As Byte
         ' Opens a handle only when none is held. Unlike the other handlers, an existing handle is
         ' not closed and reopened.
         If DCPHandle < 1 Then DCPHandle = DCProutine.usb_open()
 
-        If DCProutine.SendCommand(DCPHandle, "pGMSP", RxBytes, RxLen, EndPos) Then
+        If DCProutine.SendCommand(DCPHandle, "pGMSP", RxBytes, SentLen, EndPos) Then
             ' The reply is used only when the character before EndPos is ACK; otherwise the boxes
             ' keep their values.
             If Asc(RxBytes.Substring(EndPos - 1, 1)) = ACK Then
@@ -493,10 +493,10 @@ Partial Public Class Form1
     End Sub
 
     Private Sub BtnSetSS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSetSS.Click
-        Dim RxBytes As String = New String(Chr(32), 128), RxLen As Integer, EndPos As Integer
+        Dim RxBytes As String = New String(Chr(32), 128), SentLen As Integer, EndPos As Integer
         If DCPHandle < 1 Then DCPHandle = DCProutine.usb_open()
 
-        If DCProutine.SendCommand(DCPHandle, "pSMSP " & TxtSSTrack1.Text & " " & TxtSSTrack2.Text & " " & TxtSSTrack3.Text, RxBytes, RxLen, EndPos) Then
+        If DCProutine.SendCommand(DCPHandle, "pSMSP " & TxtSSTrack1.Text & " " & TxtSSTrack2.Text & " " & TxtSSTrack3.Text, RxBytes, SentLen, EndPos) Then
             ' A NACK here usually means a value outside 0 to 255, or an empty box that sent an
             ' empty field.
             If Asc(RxBytes.Substring(EndPos - 1, 1)) <> ACK Then

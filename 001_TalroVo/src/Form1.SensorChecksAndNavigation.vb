@@ -106,8 +106,8 @@ Partial Public Class Form1
 
     Private Sub BtncheckSenRotazioneFO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtncheckSenRotazioneFO.Click
         Dim ReturnVal As Boolean
-        Dim Tmp As Integer
-        Dim Errore As Integer
+        Dim ReplyLen As Integer
+        Dim SentLen As Integer
         Dim ReadBuff() As Byte
         BtncheckSenRotazioneFO.Enabled = False
         Cursor.Current = Cursors.WaitCursor
@@ -119,11 +119,11 @@ Partial Public Class Form1
             If pGS4.FlipAngle = 1 Then
                 ' The buffer holds 64 bytes, indexes 0 to 63.
                 ReDim ReadBuff(63)
-                ' The reply counts as accepted only when its last byte is 6. Reading ReadBuff(Tmp
-                ' - 1) assumes SendCommand returned True with Tmp of at least 1.
-                ReturnVal = SendCommand(DCPHandle, "mRp 2", ReadBuff, Errore, Tmp, 2000)
+                ' The reply counts as accepted only when its last byte is 6. Reading ReadBuff(ReplyLen
+                ' - 1) assumes SendCommand returned True with ReplyLen of at least 1.
+                ReturnVal = SendCommand(DCPHandle, "mRp 2", ReadBuff, SentLen, ReplyLen, 2000)
                 If (ReturnVal = True) Then
-                    If ReadBuff(Tmp - 1) = ACK Then
+                    If ReadBuff(ReplyLen - 1) = ACK Then
                         Get_pGS4_value()
                         If pGS4.FlipAngle = 0 Then
                             LblSenRotazioneFO.Text = "OK"
@@ -138,7 +138,7 @@ Partial Public Class Form1
                 End If
                 ' "mRp 0" follows every "mRp 2" attempt, whatever that step returned, so the
                 ' printer is not left after "mRp 2". Its own result is not checked.
-                ReturnVal = SendCommand(DCPHandle, "mRp 0", ReadBuff, Errore, Tmp, 2000)
+                ReturnVal = SendCommand(DCPHandle, "mRp 0", ReadBuff, SentLen, ReplyLen, 2000)
 
             Else
                 BtnSenRotazioneFO.BackColor = Color.Red
@@ -151,8 +151,8 @@ Partial Public Class Form1
 
     Private Sub BtnCheckSenRibbonFlag_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnCheckSenRibbonFlag.Click
         Dim ReturnVal As Boolean
-        Dim Tmp As Integer
-        Dim Errore As Integer
+        Dim ReplyLen As Integer
+        Dim SentLen As Integer
         Dim ReadBuff(63) As Byte
         Dim RibbonFlag As String
         BtnCheckSenRibbonFlag.Enabled = False
@@ -166,11 +166,11 @@ Partial Public Class Form1
                 MsgBox("Cover NOT closed, CLOSE Ribbon-Printhead Cover and RETRY")
                 BtnSenRibbonFlag.BackColor = Color.Red
             Else
-                ReturnVal = SendCommand(DCPHandle, "pGTF", ReadBuff, Errore, Tmp, 2000)
+                ReturnVal = SendCommand(DCPHandle, "pGTF", ReadBuff, SentLen, ReplyLen, 2000)
                 If (ReturnVal = True) Then
-                    If (ReadBuff(Tmp - 1) = ACK) Then
+                    If (ReadBuff(ReplyLen - 1) = ACK) Then
                         ' The last byte is the 6 acknowledge, so it is left out of the text shown.
-                        RibbonFlag = System.Text.Encoding.ASCII.GetString(ReadBuff, 0, Tmp - 1)
+                        RibbonFlag = System.Text.Encoding.ASCII.GetString(ReadBuff, 0, ReplyLen - 1)
                         ' "Untagged" is tested first, so a reply holding it is red even if it also
                         ' contains "Tagged". InStr gives 0 when the text is absent, and any other
                         ' value counts as True.
@@ -206,9 +206,9 @@ Partial Public Class Form1
             If (BtnSenRibbonFlag.BackColor <> Color.Red) Then
                 ' The fan question is asked only when "DEBC 5" is acknowledged. Otherwise the
                 ' colour from the earlier steps stands.
-                ReturnVal = SendCommand(DCPHandle, "DEBC 5", ReadBuff, Errore, Tmp, 2000)
+                ReturnVal = SendCommand(DCPHandle, "DEBC 5", ReadBuff, SentLen, ReplyLen, 2000)
                 If (ReturnVal = True) Then
-                    If (ReadBuff(Tmp - 1) = ACK) Then
+                    If (ReadBuff(ReplyLen - 1) = ACK) Then
                         If MsgBox("Printhead cooling fan is on?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                             BtnSenRibbonFlag.BackColor = Color.LightGreen
                         Else
@@ -225,8 +225,8 @@ Partial Public Class Form1
 
     Private Sub BtnCheckSenTag_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnCheckSenTag.Click
         Dim ReturnVal As Boolean
-        Dim Tmp As Integer
-        Dim Errore As Integer
+        Dim ReplyLen As Integer
+        Dim SentLen As Integer
         Dim ReadBuff(63) As Byte
         Dim RibbonFlag As String
 
@@ -240,10 +240,10 @@ Partial Public Class Form1
             If (pGS3.Cover = 0) Then
                 MsgBox("Cover NOT closed, CLOSE Ribbon-Printhead Cover and RETRY")
             Else
-                ReturnVal = SendCommand(DCPHandle, "pGTF", ReadBuff, Errore, Tmp, 2000)
+                ReturnVal = SendCommand(DCPHandle, "pGTF", ReadBuff, SentLen, ReplyLen, 2000)
                 If (ReturnVal = True) Then
-                    If (ReadBuff(Tmp - 1) = ACK) Then
-                        RibbonFlag = System.Text.Encoding.ASCII.GetString(ReadBuff, 0, Tmp - 1)
+                    If (ReadBuff(ReplyLen - 1) = ACK) Then
+                        RibbonFlag = System.Text.Encoding.ASCII.GetString(ReadBuff, 0, ReplyLen - 1)
                         If (InStr(RibbonFlag, "Untagged")) Then 'found UNTAG
                             BtnSenTag.BackColor = Color.Red
                         Else

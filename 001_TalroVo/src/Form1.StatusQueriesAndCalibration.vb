@@ -4,7 +4,7 @@ Partial Public Class Form1
 
     Private Sub Get_pGS2_value()
         Dim DCPReply As String = New String(" ", 128)
-        Dim RecLen As Integer
+        Dim SentLen As Integer
         Dim DCPReplyLen As Integer
 
         ' Opens the link only when no handle is held yet.
@@ -12,7 +12,7 @@ Partial Public Class Form1
             DCPHandle = usb_open()
         End If
 
-        If SendCommand(DCPHandle, "pGS 2", DCPReply, RecLen, DCPReplyLen) Then
+        If SendCommand(DCPHandle, "pGS 2", DCPReply, SentLen, DCPReplyLen) Then
             ' The reply must end with ACK (0x06); otherwise every pGS2 field keeps its previous
             ' value. Each field is the three characters after the next colon, read in order, so
             ' the reply needs one colon per field.
@@ -37,14 +37,14 @@ Partial Public Class Form1
 
     Private Function Get_pGS3_value() As Boolean
         Dim DCPReply As String = New String(" ", 128)
-        Dim RecLen As Integer
+        Dim SentLen As Integer
         Dim DCPReplyLen As Integer
 
         If DCPHandle < 1 Then
             DCPHandle = usb_open()
         End If
 
-        If SendCommand(DCPHandle, "pGS 3", DCPReply, RecLen, DCPReplyLen) Then
+        If SendCommand(DCPHandle, "pGS 3", DCPReply, SentLen, DCPReplyLen) Then
             Try
                 ' True means the command was sent, not that the fields were updated. A non-ACK
                 ' reply or a caught parse error still returns True.
@@ -72,14 +72,14 @@ Partial Public Class Form1
 
     Private Function Get_pGS4_value() As Boolean
         Dim DCPReply As String = New String(" ", 128)
-        Dim RecLen As Integer
+        Dim SentLen As Integer
         Dim DCPReplyLen As Integer
 
         If DCPHandle < 1 Then
             DCPHandle = usb_open()
         End If
 
-        If SendCommand(DCPHandle, "pGS 4", DCPReply, RecLen, DCPReplyLen) Then
+        If SendCommand(DCPHandle, "pGS 4", DCPReply, SentLen, DCPReplyLen) Then
             ' A non-ACK reply still returns True, with the pGS4 fields unchanged.
             If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 Dim offset As Byte
@@ -100,7 +100,7 @@ Partial Public Class Form1
 
     Private Sub Get_pGST_value()
         Dim DCPReply As String = New String(" ", 128)
-        Dim RecLen As Integer
+        Dim SentLen As Integer
         Dim DCPReplyLen As Integer
 
         If DCPHandle < 1 Then
@@ -108,7 +108,7 @@ Partial Public Class Form1
         End If
 
         ' On a send error or non-ACK reply nothing is shown and the pGST values stay as they were.
-        If SendCommand(DCPHandle, "pGST", DCPReply, RecLen, DCPReplyLen) Then
+        If SendCommand(DCPHandle, "pGST", DCPReply, SentLen, DCPReplyLen) Then
             If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 Dim offset As Byte
                 offset = 0
@@ -132,7 +132,7 @@ Partial Public Class Form1
 
     Private Sub Get_pGOC_value()
         Dim DCPReply As String = New String(" ", 128)
-        Dim RecLen As Integer
+        Dim SentLen As Integer
         Dim DCPReplyLen As Integer
 
         If DCPHandle < 1 Then
@@ -140,7 +140,7 @@ Partial Public Class Form1
         End If
 
         ' On a send error or non-ACK reply nothing is shown and the pGOC values stay as they were.
-        If SendCommand(DCPHandle, "pGOC", DCPReply, RecLen, DCPReplyLen) Then
+        If SendCommand(DCPHandle, "pGOC", DCPReply, SentLen, DCPReplyLen) Then
             If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 Dim offset As Byte
                 offset = 0
@@ -159,14 +159,14 @@ Partial Public Class Form1
 
     Private Sub Get_Vers1_value()
         Dim DCPReply As String = New String(" ", 128)
-        Dim RecLen As Integer
+        Dim SentLen As Integer
         Dim DCPReplyLen As Integer
 
         If DCPHandle < 1 Then
             DCPHandle = usb_open()
         End If
 
-        If SendCommand(DCPHandle, "Vers 1", DCPReply, RecLen, DCPReplyLen) Then
+        If SendCommand(DCPHandle, "Vers 1", DCPReply, SentLen, DCPReplyLen) Then
             Try
                 If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                     Dim offset As Byte
@@ -191,13 +191,13 @@ Partial Public Class Form1
 
     Private Sub Get_Wifi_presence()
         Dim DCPReply As String = New String(" ", 128)
-        Dim RecLen As Integer
+        Dim SentLen As Integer
         Dim DCPReplyLen As Integer
 
         If DCPHandle < 1 Then
             DCPHandle = usb_open()
         End If
-        If SendCommand(DCPHandle, "pGSOMD", DCPReply, RecLen, DCPReplyLen) Then
+        If SendCommand(DCPHandle, "pGSOMD", DCPReply, SentLen, DCPReplyLen) Then
             If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 ' Presence is decided by the absence of "not" anywhere in the reply. A non-ACK
                 ' reply leaves SomPresent unchanged.
@@ -209,7 +209,7 @@ Partial Public Class Form1
             End If
         End If
         ' DCPReply is reused, so the pGSOMD reply is overwritten here.
-        If SendCommand(DCPHandle, "pGWFD", DCPReply, RecLen, DCPReplyLen) Then
+        If SendCommand(DCPHandle, "pGWFD", DCPReply, SentLen, DCPReplyLen) Then
             If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 If DCPReply.IndexOf("not", 0) = -1 Then
                     pWiFi.WiFiPresent = True
@@ -222,13 +222,13 @@ Partial Public Class Form1
 
     Private Sub Get_Eth_config()
         Dim DCPReply As String = New String(" ", 128)
-        Dim RecLen As Integer
+        Dim SentLen As Integer
         Dim DCPReplyLen As Integer
 
         If DCPHandle < 1 Then
             DCPHandle = usb_open()
         End If
-        If SendCommand(DCPHandle, "pGDhcp", DCPReply, RecLen, DCPReplyLen) Then
+        If SendCommand(DCPHandle, "pGDhcp", DCPReply, SentLen, DCPReplyLen) Then
             If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 ' DHCP counts as on when "ON" appears anywhere in the reply.
                 If DCPReply.IndexOf("ON", 0) = -1 Then
@@ -238,7 +238,7 @@ Partial Public Class Form1
                 End If
             End If
         End If
-        If SendCommand(DCPHandle, "pGMcadr", DCPReply, RecLen, DCPReplyLen) Then
+        If SendCommand(DCPHandle, "pGMcadr", DCPReply, SentLen, DCPReplyLen) Then
             If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 Dim offset As Byte
                 ' The +2 skips the colon and the character after it; the address runs to one
@@ -247,7 +247,7 @@ Partial Public Class Form1
                 pEth.MacAdr = DCPReply.Substring(offset, DCPReply.Length - 1 - offset)
             End If
         End If
-        If SendCommand(DCPHandle, "pGIpadr", DCPReply, RecLen, DCPReplyLen) Then
+        If SendCommand(DCPHandle, "pGIpadr", DCPReply, SentLen, DCPReplyLen) Then
             If Asc(DCPReply.Substring(DCPReplyLen - 1, 1)) = ACK Then
                 Dim offset As Byte
                 Dim myIpByte(3) As Byte
@@ -277,7 +277,7 @@ Partial Public Class Form1
     Private Function CalibrateSensor(Sensor As Byte) As Boolean
         Dim DCPReply As String = New String(" ", 128)
         Dim LenDCPReply As Integer
-        Dim LenRec As Integer
+        Dim SentLen As Integer
         ' This is a Short because the last step can carry the drive past 255 (for example 250 + 15
         ' = 265) before the loop test ends it.
         Dim StartValue As Short
@@ -291,7 +291,7 @@ Partial Public Class Form1
         While temp > CInt(MinThSensValue * 0.65) And StartValue <= MaxPWMValue
             ' pSST goes out on DCPHandle as it is; the link is only opened on demand by the Get_
             ' calls after it.
-            If SendCommand(DCPHandle, "pSST " + Sensor.ToString + " " + StartValue.ToString, DCPReply, LenRec, LenDCPReply) Then
+            If SendCommand(DCPHandle, "pSST " + Sensor.ToString + " " + StartValue.ToString, DCPReply, SentLen, LenDCPReply) Then
                 If Asc(DCPReply.Substring(LenDCPReply - 1, 1)) = ACK Then
                     Get_pGS2_value()
                     Select Case Sensor
@@ -346,7 +346,7 @@ Partial Public Class Form1
     Private Function CalibrateSensor(Sensor As Byte, StartPWMValue As Byte, Optional MinValue As Byte = 30, Optional ByVal MaxValue As Byte = 178) As Boolean
         Dim DCPReply As String = New String(" ", 128)
         Dim LenDCPReply As Integer
-        Dim LenRec As Integer
+        Dim SentLen As Integer
         ' This is a Short so a final +20 step past 255 still fits.
         Dim StartValue As Short
 
@@ -356,7 +356,7 @@ Partial Public Class Form1
         ' The loop target here is MinValue itself, not a fraction of MinThSensValue. The drive
         ' starts at StartPWMValue, but the ceiling is still MaxPWMValue.
         While temp > MinValue And StartValue <= MaxPWMValue
-            If SendCommand(DCPHandle, "pSST " + Sensor.ToString + " " + StartValue.ToString, DCPReply, LenRec, LenDCPReply) Then
+            If SendCommand(DCPHandle, "pSST " + Sensor.ToString + " " + StartValue.ToString, DCPReply, SentLen, LenDCPReply) Then
                 If Asc(DCPReply.Substring(LenDCPReply - 1, 1)) = ACK Then
                     ' Sensors 1 and 2 are read from the pGS1 block, all others from pGS2.
                     If Sensor = 1 Or Sensor = 2 Then
@@ -407,30 +407,30 @@ Partial Public Class Form1
     End Function
 
     Private Function Get_EncoderTagFlag(ByVal Pwm As Byte) As Integer
-        Dim LenRec As Byte
-        Dim RecLen As Byte
+        Dim ReplyLen As Byte
+        Dim SentLen As Byte
         Dim myReplyBuffer(63) As Byte
         Dim DcpReply As String
         Dim pos As Byte
         Dim EncoderTagFlag As Integer = 0
 
         ' Does not open the USB link; DCPHandle must already be valid.
-        If SendCommand(DCPHandle, "mFp 30 " + Pwm.ToString, myReplyBuffer, RecLen, LenRec, 5000) Then
-            If myReplyBuffer(LenRec - 1) = ACK Then
-                DcpReply = Encoding.ASCII.GetString(myReplyBuffer, 0, LenRec - 1)
+        If SendCommand(DCPHandle, "mFp 30 " + Pwm.ToString, myReplyBuffer, SentLen, ReplyLen, 5000) Then
+            If myReplyBuffer(ReplyLen - 1) = ACK Then
+                DcpReply = Encoding.ASCII.GetString(myReplyBuffer, 0, ReplyLen - 1)
                 pos = DcpReply.IndexOf(":") + 1
                 ' Takes the number after the colon up to the byte before the ACK, converted
                 ' implicitly to Integer. The function returns 0 when the send fails or the reply
                 ' does not end in ACK.
-                EncoderTagFlag = DcpReply.Substring(pos, LenRec - 1 - pos)
+                EncoderTagFlag = DcpReply.Substring(pos, ReplyLen - 1 - pos)
             End If
         End If
         Return EncoderTagFlag
     End Function
 
     Private Sub Get_pAS_2_value()
-        Dim LenRec As Integer
-        Dim RecLen As Integer
+        Dim ReplyLen As Integer
+        Dim SentLen As Integer
         Dim myReplyBuffer(255) As Byte
         Dim DcpReply As String
 
@@ -445,12 +445,12 @@ Partial Public Class Form1
         End If
 
         ' Passes 30000 as the wait, against 5000 for the encoder query.
-        If SendCommand(DCPHandle, "pAS 2", myReplyBuffer, RecLen, LenRec, 30000) Then
+        If SendCommand(DCPHandle, "pAS 2", myReplyBuffer, SentLen, ReplyLen, 30000) Then
             Try
-                If myReplyBuffer(LenRec - 1) = ACK Then
+                If myReplyBuffer(ReplyLen - 1) = ACK Then
                     Dim pos As Byte
 
-                    DcpReply = Encoding.ASCII.GetString(myReplyBuffer, 0, LenRec - 1)
+                    DcpReply = Encoding.ASCII.GetString(myReplyBuffer, 0, ReplyLen - 1)
 
                     pos = 0
                     pos = DcpReply.IndexOf(":", 0) + 1
@@ -522,7 +522,7 @@ Partial Public Class Form1
                 Else
                     ' On a non-ACK reply, the two characters before the last byte form a two-digit
                     ' decimal index into DCPErrorCode.
-                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(myReplyBuffer(LenRec - 3)) + Chr(myReplyBuffer(LenRec - 2)))))
+                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(myReplyBuffer(SentLen - 3)) + Chr(myReplyBuffer(SentLen - 2)))))
                 End If
             Catch ex As Exception
                 MsgBox(ex.Message)

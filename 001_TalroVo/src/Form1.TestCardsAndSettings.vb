@@ -256,7 +256,7 @@ Partial Public Class Form1
             Dim OpFd As New OpenFileDialog()
             Dim ReadBfl As Integer
             Dim bufresp() As Byte
-            Dim DCPErr As Integer
+            Dim SentLen As Integer
 
             OpFd.InitialDirectory = Application.StartupPath
             OpFd.Filter = "Firmware file|*.bin"
@@ -317,9 +317,9 @@ Partial Public Class Form1
 
                     If ChkFwResetCold.Checked Then
 
-                        DCProutine.SendCommand(DCPHandle, "RCold", bufresp, DCPErr, ReadBfl, 2000)
+                        DCProutine.SendCommand(DCPHandle, "RCold", bufresp, SentLen, ReadBfl, 2000)
 
-                        If DCPErr = 0 Then
+                        If SentLen = 0 Then
                             MsgBox("Download FW failed. Try to manually update fw after Power OFF/ON the printer")
                             If DCPHandle > 0 Then
                                 DCProutine.usb_close(DCPHandle)
@@ -341,7 +341,7 @@ Partial Public Class Form1
                     Dim commandtextstring As String
                     Dim strindex As Integer
 
-                    If DCProutine.SendCommand(DCPHandle, "Vers", bufresp, DCPErr, ReadBfl, 2000) Then
+                    If DCProutine.SendCommand(DCPHandle, "Vers", bufresp, SentLen, ReadBfl, 2000) Then
                         If bufresp(ReadBfl - 1) = ACK Then
                             ' The reply ends with an ACK byte. The version is the text after the
                             ' first space. InStr is 1-based, so as a 0-based offset it points just
@@ -384,7 +384,7 @@ Partial Public Class Form1
 
     Private Sub DCP_DefaultSettings(ByRef WriteOk As Boolean)
 
-        Dim DCPErr As Integer
+        Dim SentLen As Integer
         Dim ReadBfl As Integer
         Dim bufresp() As Byte
         Dim CommandTextString As String
@@ -419,22 +419,22 @@ Partial Public Class Form1
         MyDcpDbStruct.SerialNumber = CommandTextString
         CommandTextString = "pSSNISO " & CommandTextString
         ' A command counts only if the call succeeds and the reply's last byte is 6 (ACK).
-        WriteOk = WriteOk And (DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = ACK)
+        WriteOk = WriteOk And (DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, SentLen, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = ACK)
 
         MyDcpDbStruct.PrintHeadSn = TxtHeadSn.Text
         CommandTextString = "pSHKN " & TxtHeadSn.Text
-        WriteOk = WriteOk And (DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = ACK)
+        WriteOk = WriteOk And (DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, SentLen, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = ACK)
 
         CommandTextString = "pSOC 17 10 39 " & PeelOffset.ToString()
-        WriteOk = WriteOk And (DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = ACK)
+        WriteOk = WriteOk And (DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, SentLen, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = ACK)
 
         CommandTextString = "pSFOO 0"
         ' This command's result uses only the call's return value; the reply's last byte is not
         ' checked.
-        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000)
+        WriteOk = WriteOk And DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, SentLen, ReadBfl, 2000)
 
         CommandTextString = "pSPUSB 1"
-        WriteOk = WriteOk And (DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, DCPErr, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = ACK)
+        WriteOk = WriteOk And (DCProutine.SendCommand(DCPHandle, CommandTextString, bufresp, SentLen, ReadBfl, 2000) AndAlso bufresp(ReadBfl - 1) = ACK)
 
         If Not WriteOk Then
             MsgBox("An error occurs during parameter writing." & vbLf & vbCr & "Please retry pressing another time Write Settings button")
@@ -448,7 +448,7 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
 
         Dim bufresp() As Byte
-        Dim DCPErr As Integer
+        Dim SentLen As Integer
         Dim ReadBfl As Integer
         Dim TcpClientLocal As New System.Net.Sockets.TcpClient()
         Dim PendingConnAsyn As IAsyncResult
@@ -515,7 +515,7 @@ Partial Public Class Form1
 
         If RBtnMoca.Checked Then
             'Selezione tipo di prodotto -> MOCA
-            If Not DCProutine.SendCommand(DCPHandle, "pSPType 0", bufresp, DCPErr, ReadBfl, 2000) Then
+            If Not DCProutine.SendCommand(DCPHandle, "pSPType 0", bufresp, SentLen, ReadBfl, 2000) Then
                 MsgBox("An error occurs during parameter writing." & vbLf & vbCr & "Please retry pressing another time Write Settings button")
                 BtnWriteSettings.Enabled = True
                 Cursor.Current = Cursors.Default
@@ -523,7 +523,7 @@ Partial Public Class Form1
             End If
         ElseIf RBtnEspresso.Checked Then
             'Selezione tipo di prodotto -> espresso
-            If Not DCProutine.SendCommand(DCPHandle, "pSPType 1", bufresp, DCPErr, ReadBfl, 2000) Then
+            If Not DCProutine.SendCommand(DCPHandle, "pSPType 1", bufresp, SentLen, ReadBfl, 2000) Then
                 MsgBox("An error occurs during parameter writing." & vbLf & vbCr & "Please retry pressing another time Write Settings button")
                 BtnWriteSettings.Enabled = True
                 Cursor.Current = Cursors.Default
@@ -626,7 +626,7 @@ Partial Public Class Form1
                 ' DirectPrint was turned on by pSPUSB 1 in DCP_DefaultSettings and stays on
                 ' through the pendrive scan. It is turned off here whether or not the drive was
                 ' found.
-                DCProutine.SendCommand(DCPHandle, "pSPUSB 0", bufresp, DCPErr, ReadBfl, 2000) 'DirectPrint OFF
+                DCProutine.SendCommand(DCPHandle, "pSPUSB 0", bufresp, SentLen, ReadBfl, 2000) 'DirectPrint OFF
 
                 If Not PendrivePresent Then
                     MsgBox("The USB host port doesn't work or pendrive is unplugged." & vbLf & vbCr & "Please insert the pendrive and press Write Settings button.")
@@ -639,7 +639,7 @@ Partial Public Class Form1
 
         Else
             'SELEZIONE GENERICO
-            DCProutine.SendCommand(DCPHandle, "pSPType 2", bufresp, DCPErr, ReadBfl, 2000)
+            DCProutine.SendCommand(DCPHandle, "pSPType 2", bufresp, SentLen, ReadBfl, 2000)
 
         End If
 
@@ -649,7 +649,7 @@ Partial Public Class Form1
 
         If ChkEspressoMF.Checked Then 'Enable/Disable Single Feeder Module detection
             ' PendrivePresent is reused here to hold the USB command result.
-            PendrivePresent = DCProutine.SendCommand(DCPHandle, "pGFMO", bufresp, DCPErr, ReadBfl, 2000)
+            PendrivePresent = DCProutine.SendCommand(DCPHandle, "pGFMO", bufresp, SentLen, ReadBfl, 2000)
 
             If PendrivePresent Then
                 ' Asc(0) is the code of the character "0". An ACK whose reply has "0" two bytes
@@ -723,7 +723,7 @@ Partial Public Class Form1
 
         Dim bufresp As String
         Dim ReadBfl As Integer
-        Dim DCPErr As Integer
+        Dim SentLen As Integer
         Dim ScanIdx As Byte
 
 
@@ -734,7 +734,7 @@ Partial Public Class Form1
 
         bufresp = New String(" ", 128)
 
-        If DCProutine.SendCommand(DCPHandle, "pGS 1", bufresp, DCPErr, ReadBfl) Then
+        If DCProutine.SendCommand(DCPHandle, "pGS 1", bufresp, SentLen, ReadBfl) Then
             ' The reply must end with ACK (6) before its fields are parsed.
             If Asc(bufresp.Substring(ReadBfl - 1, 1)) = ACK Then 'if error code is OK (ACK)
 

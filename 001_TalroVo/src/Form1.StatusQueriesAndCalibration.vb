@@ -280,49 +280,49 @@ Partial Public Class Form1
         Dim SentLen As Integer
         ' This is a Short because the last step can carry the drive past 255 (for example 250 + 15
         ' = 265) before the loop test ends it.
-        Dim StartValue As Short
+        Dim Pwm As Short
 
-        Dim temp As Byte
-        StartValue = MinPWMValue
-        temp = 255
+        Dim NewThSensValue As Byte
+        Pwm = MinPWMValue
+        NewThSensValue = 255
         ' Stops once the reading falls to 65% of MinThSensValue or the drive passes MaxPWMValue.
-        ' Because temp starts at 255, the reading never ends the loop before the first pass: 65%
+        ' Because NewThSensValue starts at 255, the reading never ends the loop before the first pass: 65%
         ' of any Byte is at most 166.
-        While temp > CInt(MinThSensValue * 0.65) And StartValue <= MaxPWMValue
+        While NewThSensValue > CInt(MinThSensValue * 0.65) And Pwm <= MaxPWMValue
             ' pSST goes out on DCPHandle as it is; the link is only opened on demand by the Get_
             ' calls after it.
-            If SendCommand(DCPHandle, "pSST " + Sensor.ToString + " " + StartValue.ToString, DCPReply, SentLen, LenDCPReply) Then
+            If SendCommand(DCPHandle, "pSST " + Sensor.ToString + " " + Pwm.ToString, DCPReply, SentLen, LenDCPReply) Then
                 If Asc(DCPReply.Substring(LenDCPReply - 1, 1)) = ACK Then
                     Get_pGS2_value()
                     Select Case Sensor
                         Case 0
-                            temp = pGS2.Synchro
+                            NewThSensValue = pGS2.Synchro
                         Case 1
-                            temp = pGS1.YellowSens
+                            NewThSensValue = pGS1.YellowSens
                         Case 2
-                            temp = pGS1.BlueSens
+                            NewThSensValue = pGS1.BlueSens
                         Case 3
-                            temp = pGS2.CardOut
+                            NewThSensValue = pGS2.CardOut
                         Case 4
-                            temp = pGS2.Outbin
+                            NewThSensValue = pGS2.Outbin
                         Case 5
-                            temp = pGS2.Insert
+                            NewThSensValue = pGS2.Insert
                         Case 6
-                            temp = pGS2.Magnetic
+                            NewThSensValue = pGS2.Magnetic
                     End Select
                     ' The step shrinks as the reading nears the target. With MinThSensValue = 100,
                     ' a reading above 120 adds 15, 101 to 120 adds 5, 81 to 100 adds 2, and 66 to
                     ' 80 adds 1.
-                    If temp > CInt(MinThSensValue * 1.2) Then
-                        StartValue = StartValue + 15
+                    If NewThSensValue > CInt(MinThSensValue * 1.2) Then
+                        Pwm = Pwm + 15
                     Else
-                        If temp > MinThSensValue Then
-                            StartValue = StartValue + 5
+                        If NewThSensValue > MinThSensValue Then
+                            Pwm = Pwm + 5
                         Else
-                            If temp > CInt(MinThSensValue * 0.8) Then
-                                StartValue = StartValue + 2
+                            If NewThSensValue > CInt(MinThSensValue * 0.8) Then
+                                Pwm = Pwm + 2
                             Else
-                                StartValue = StartValue + 1
+                                Pwm = Pwm + 1
                             End If
                         End If
                     End If
@@ -348,15 +348,15 @@ Partial Public Class Form1
         Dim LenDCPReply As Integer
         Dim SentLen As Integer
         ' This is a Short so a final +20 step past 255 still fits.
-        Dim StartValue As Short
+        Dim Pwm As Short
 
-        Dim temp As Byte
-        StartValue = StartPWMValue
-        temp = 255
+        Dim NewThSensValue As Byte
+        Pwm = StartPWMValue
+        NewThSensValue = 255
         ' The loop target here is MinValue itself, not a fraction of MinThSensValue. The drive
         ' starts at StartPWMValue, but the ceiling is still MaxPWMValue.
-        While temp > MinValue And StartValue <= MaxPWMValue
-            If SendCommand(DCPHandle, "pSST " + Sensor.ToString + " " + StartValue.ToString, DCPReply, SentLen, LenDCPReply) Then
+        While NewThSensValue > MinValue And Pwm <= MaxPWMValue
+            If SendCommand(DCPHandle, "pSST " + Sensor.ToString + " " + Pwm.ToString, DCPReply, SentLen, LenDCPReply) Then
                 If Asc(DCPReply.Substring(LenDCPReply - 1, 1)) = ACK Then
                     ' Sensors 1 and 2 are read from the pGS1 block, all others from pGS2.
                     If Sensor = 1 Or Sensor = 2 Then
@@ -366,30 +366,30 @@ Partial Public Class Form1
                     End If
                     Select Case Sensor
                         Case 0
-                            temp = pGS2.Synchro
+                            NewThSensValue = pGS2.Synchro
                         Case 1
-                            temp = pGS1.YellowSens
+                            NewThSensValue = pGS1.YellowSens
                         Case 2
-                            temp = pGS1.BlueSens
+                            NewThSensValue = pGS1.BlueSens
                         Case 3
-                            temp = pGS2.CardOut
+                            NewThSensValue = pGS2.CardOut
                         Case 4
-                            temp = pGS2.Outbin
+                            NewThSensValue = pGS2.Outbin
                         Case 5
-                            temp = pGS2.Insert
+                            NewThSensValue = pGS2.Insert
                         Case 6
-                            temp = pGS2.Magnetic
+                            NewThSensValue = pGS2.Magnetic
                     End Select
                     ' With MinValue = 78, as the outbin call passes, a reading above 117 adds 20,
                     ' 95 to 117 adds 5, and 79 to 94 adds 1. 78 * 1.2 = 93.6 rounds to 94.
-                    If temp > CInt(MinValue * 1.5) Then
-                        StartValue = StartValue + 20
+                    If NewThSensValue > CInt(MinValue * 1.5) Then
+                        Pwm = Pwm + 20
                     Else
-                        If temp > CInt(MinValue * 1.2) Then
-                            StartValue = StartValue + 5
+                        If NewThSensValue > CInt(MinValue * 1.2) Then
+                            Pwm = Pwm + 5
                         Else
-                            If temp > MinValue Then
-                                StartValue = StartValue + 1
+                            If NewThSensValue > MinValue Then
+                                Pwm = Pwm + 1
                             End If
                         End If
                     End If

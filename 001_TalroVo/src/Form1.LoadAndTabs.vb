@@ -72,7 +72,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Form1_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Dim thisVersion As String
+        Dim ProgramFilesPath As String
         Dim MyProcess As Process
         ' Closing also force-stops dbgctrl.exe and its child processes.
         Dim ProcessInfo As New ProcessStartInfo("TASKKILL", "/F /IM dbgctrl.exe /T")
@@ -81,13 +81,13 @@ Partial Public Class Form1
         If (DCPHandle > 0) Then retVal = usb_close(DCPHandle)
         ' On 64-bit Windows the program is started from the Program Files (x86) folder.
         If Environment.Is64BitOperatingSystem Then
-            thisVersion = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86)
+            ProgramFilesPath = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86)
         Else
-            thisVersion = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
+            ProgramFilesPath = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
         End If
         ProcessInfo.WindowStyle = ProcessWindowStyle.Hidden
         MyProcess = System.Diagnostics.Process.Start(ProcessInfo)
-        System.Diagnostics.Process.Start(thisVersion + "\Belralio\Espresso\Apps\maticaman.exe")
+        System.Diagnostics.Process.Start(ProgramFilesPath + "\Belralio\Espresso\Apps\maticaman.exe")
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -314,7 +314,7 @@ Partial Public Class Form1
     Private Sub TabPage2_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControlDCP.SelectedIndexChanged
         Dim ResultCodeLen, SentLen As Integer
         Dim StatStr1 As String
-        Dim bit As Byte
+        Dim StartChar As Byte
         If TabControlDCP.SelectedTab IsNot TabPage2 Then Exit Sub
         'detect DCP handle and open if needed
         If DCPHandle < 1 Then DCPHandle = usb_open()
@@ -363,16 +363,16 @@ Partial Public Class Form1
             If SendCommand(DCPHandle, "pGMSP", StatStr1, SentLen, ResultCodeLen) Then
                 ' The reply counts only when its last character has code 6.
                 If Asc(StatStr1.Substring(ResultCodeLen - 1, 1)) = ACK Then
-                    bit = 0
-                    ' bit is a Byte, so any position above 255 throws OverflowException. Three
+                    StartChar = 0
+                    ' StartChar is a Byte, so any position above 255 throws OverflowException. Three
                     ' space-separated values follow the first ":". ": 10 20 30 " gives 10, 20 and
                     ' 30; each must fit a Byte, and the third needs a space after it.
-                    bit = CType(StatStr1.IndexOf(":", 0) + 1, Byte)
-                    TxtSSTrack1.Text = CType(Convert.ToByte(StatStr1.Substring(bit, StatStr1.IndexOf(" ", bit) - bit)), String) 'delay track 1
-                    bit = CType(StatStr1.IndexOf(" ", bit) + 1, Byte)
-                    TxtSSTrack2.Text = CType(Convert.ToByte(StatStr1.Substring(bit, StatStr1.IndexOf(" ", bit) - bit)), String) 'delay track 2
-                    bit = CType(StatStr1.IndexOf(" ", bit) + 1, Byte)
-                    TxtSSTrack3.Text = CType(Convert.ToByte(StatStr1.Substring(bit, StatStr1.IndexOf(" ", bit) - bit)), String) 'delay track 3
+                    StartChar = CType(StatStr1.IndexOf(":", 0) + 1, Byte)
+                    TxtSSTrack1.Text = CType(Convert.ToByte(StatStr1.Substring(StartChar, StatStr1.IndexOf(" ", StartChar) - StartChar)), String) 'delay track 1
+                    StartChar = CType(StatStr1.IndexOf(" ", StartChar) + 1, Byte)
+                    TxtSSTrack2.Text = CType(Convert.ToByte(StatStr1.Substring(StartChar, StatStr1.IndexOf(" ", StartChar) - StartChar)), String) 'delay track 2
+                    StartChar = CType(StatStr1.IndexOf(" ", StartChar) + 1, Byte)
+                    TxtSSTrack3.Text = CType(Convert.ToByte(StatStr1.Substring(StartChar, StatStr1.IndexOf(" ", StartChar) - StartChar)), String) 'delay track 3
                 End If
             Else
                 MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
@@ -390,7 +390,7 @@ Partial Public Class Form1
     Private Sub TabPage3_1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControlDCP.SelectedIndexChanged
         Dim data, SentLen As Integer
         Dim StatStr1(63) As Byte
-        Dim msec As Integer
+        Dim idx As Integer
         Dim Error2 As Integer
         Dim ReaderStr1 As New String(ControlChars.NullChar, 1024)
         Dim SmartFound As Integer
@@ -436,29 +436,29 @@ Partial Public Class Form1
             SmartFound = 0
             ' The last configured contactless name found in the reader list is copied into slot 0.
             ' Code below uses only slot 0.
-            For msec = 0 To ContactLessName.Count() - 1 'work around to RLL
-                If ReaderStr1.IndexOf(ContactLessName(msec)) = -1 Then
+            For idx = 0 To ContactLessName.Count() - 1 'work around to RLL
+                If ReaderStr1.IndexOf(ContactLessName(idx)) = -1 Then
                     Continue For
                 Else
                     SmartFound = 1
-                    ContactLessName(0) = ContactLessName(msec)
+                    ContactLessName(0) = ContactLessName(idx)
                 End If
-            Next msec 'next msec
+            Next idx 'next idx
             If SmartFound = 0 Then
                 MsgBox("Contactless module not detected. Power OFF/ON the printer and retry")
                 Exit Sub
             End If
             'build field combobox reader name
-            msec = ReaderStr1.IndexOf(ControlChars.NullChar)
+            idx = ReaderStr1.IndexOf(ControlChars.NullChar)
             data = 0
             TxtReaders.Clear()
             ' SCListReaders returns names separated by null chars and ended by an empty name. The
-            ' loop stops at the last null or at two adjacent nulls (msec = data), so "A\0B\0\0"
+            ' loop stops at the last null or at two adjacent nulls (idx = data), so "A\0B\0\0"
             ' gives the lines A and B.
-            Do While msec <> -1 And msec <> data
-                TxtReaders.AppendText(ReaderStr1.Substring(data, msec - data) + ControlChars.NewLine)
-                data = msec + 1
-                msec = ReaderStr1.IndexOf(ControlChars.NullChar, data)
+            Do While idx <> -1 And idx <> data
+                TxtReaders.AppendText(ReaderStr1.Substring(data, idx - data) + ControlChars.NewLine)
+                data = idx + 1
+                idx = ReaderStr1.IndexOf(ControlChars.NullChar, data)
             Loop
         Else
             MsgBox("Smart card module not detected. Power OFF/ON the printer and retry")

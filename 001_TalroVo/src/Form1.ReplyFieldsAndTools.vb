@@ -181,7 +181,7 @@ Partial Public Class Form1
         BtnNewTest.Enabled = True
     End Sub
 
-    Private Sub WriteXmlNode(ByVal Path As String, ByVal myXmlNodeElement As Byte, ByVal val As String)
+    Private Sub WriteXmlNode(ByVal Path As String, ByVal ChildIndex As Byte, ByVal val As String)
 
         Dim doc As XmlDocument = New XmlDocument()
         ' With no resolver, external resources referenced from the settings file are not fetched
@@ -190,9 +190,9 @@ Partial Public Class Form1
         doc.Load("TalroVoSettings.xml")
         Dim node As XmlNode = doc.SelectSingleNode(path)
         If (Not (node) Is Nothing) Then
-            ' myXmlNodeElement is the child index under the node found at Path. If the path
+            ' ChildIndex counts the children of the node found at Path. If the path
             ' matches nothing, the file is still saved unchanged.
-            node.ChildNodes(myXmlNodeElement).InnerText = val
+            node.ChildNodes(ChildIndex).InnerText = val
         End If
         doc.Save("TalroVoSettings.xml")
 
@@ -213,17 +213,17 @@ Partial Public Class Form1
         End If
 
         ' Buffer of 32 Chr(0) characters that receives the ATR returned by TestSmartModule.
-        Dim DesiredAtr As String = New String(Nothing, 32)
+        Dim Atr As String = New String(Nothing, 32)
         Dim TestOk As Boolean
         TestOk = True
         ' The contact module (mode 0) is tested first. The contactless module (mode 1, first entry
         ' of ContactLessName) runs only if the contact test passed.
-        TestOk = TestOk And DCProutine.TestSmartModule(DCPHandle, ContactName, ContactWait_ms, TxtSmartInsertion.Text, DesiredAtr, 0, ByPassATR)
+        TestOk = TestOk And DCProutine.TestSmartModule(DCPHandle, ContactName, ContactWait_ms, TxtSmartInsertion.Text, Atr, 0, ByPassATR)
         If TestOk = True Then
-            TxtATR.Text = DesiredAtr
-            TestOk = TestOk And DCProutine.TestSmartModule(DCPHandle, ContactLessName(0), ContactLessWait_ms, TxtSmartInsertion.Text, DesiredAtr, 1, ByPassATR)
+            TxtATR.Text = Atr
+            TestOk = TestOk And DCProutine.TestSmartModule(DCPHandle, ContactLessName(0), ContactLessWait_ms, TxtSmartInsertion.Text, Atr, 1, ByPassATR)
             If TestOk = True Then
-                TxtATR.Text = DesiredAtr
+                TxtATR.Text = Atr
             Else
                 'just to keep bright red the button
                 BtnStartSmart.BackColor = Color.Red

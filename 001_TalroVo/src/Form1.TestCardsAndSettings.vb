@@ -153,7 +153,7 @@ Partial Public Class Form1
 
         Dim SenderBtn As Button
         SenderBtn = CType(sender, Button)
-        Dim IntTmp As Integer = CInt(SenderBtn.Tag)
+        Dim RowIndex As Integer = CInt(SenderBtn.Tag)
         ' PRINT ALL passes itself with the row index in its Tag. Its Tag is set to -1 first so it
         ' cannot match itself, and the row's own PRINT button is found by that index and coloured
         ' instead.
@@ -161,7 +161,7 @@ Partial Public Class Form1
             SenderBtn.Tag = -1
             For Each ctrl As Control In TabPage7.Controls
 
-                If TypeOf ctrl Is Button And ctrl.Tag = IntTmp Then
+                If TypeOf ctrl Is Button And ctrl.Tag = RowIndex Then
 
                     SenderBtn = CType(ctrl, Button)
 

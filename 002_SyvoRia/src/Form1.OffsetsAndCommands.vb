@@ -249,7 +249,7 @@ Partial Public Class Form1
         BtnNewTest.Enabled = True
     End Sub
 
-    Private Sub WriteXmlNode(Path As String, myXmlNodeElement As Byte, val As String)
+    Private Sub WriteXmlNode(Path As String, ChildIndex As Byte, val As String)
         Dim doc As New System.Xml.XmlDocument
         ' XmlFileName has no folder, so it resolves against the current directory.
         doc.Load(XmlFileName)
@@ -257,7 +257,7 @@ Partial Public Class Form1
         ' When Path matches nothing, the file is saved back unchanged. When it matches, the child
         ' at the given index must exist.
         If Not childNode Is Nothing Then
-            childNode.ChildNodes(myXmlNodeElement).InnerText = val
+            childNode.ChildNodes(ChildIndex).InnerText = val
         End If
         doc.Save(XmlFileName)
     End Sub

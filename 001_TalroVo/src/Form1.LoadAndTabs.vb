@@ -473,8 +473,7 @@ Partial Public Class Form1
 
     Private Sub TabPage6_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControlDCP.SelectedIndexChanged
         ' Entering this tab reloads offsets through the button handler, and printing is switched
-        ' off after every entry. The tab is entered when it is selected (Mono also raises the page's
-        ' Enter when the focus moves between two of its controls).
+        ' off after every entry. The tab is entered when it is selected.
         If TabControlDCP.SelectedTab IsNot TabPage6 Then Exit Sub
         BtnLoadOffset_Click(sender, e)
         BtnPrint1.Enabled = False

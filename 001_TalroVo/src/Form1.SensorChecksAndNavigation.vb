@@ -17,7 +17,7 @@ Partial Public Class Form1
         BtnSenInsert.BackColor = Color.DarkSlateGray
         ' On calibration failure the handler returns with no message and the button left
         ' DarkSlateGray.
-        ReturnVal = CalibrateSensor(5)
+        ReturnVal = CalibrateSensor(pGST_index.InsertSens)
         If (ReturnVal = True) Then
             LblSenInsert.Text = pGS2.Insert.ToString
             LblPwmInsert.Text = pGST.PWMInsert.ToString
@@ -54,7 +54,7 @@ Partial Public Class Form1
         BtnCalibSensMag.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         BtnSensMag.BackColor = Color.DarkSlateGray
-        ReturnVal = CalibrateSensor(6)
+        ReturnVal = CalibrateSensor(pGST_index.MagneticSens)
         If (ReturnVal = True) Then
 
             LblSensMag.Text = pGS2.Magnetic.ToString
@@ -568,7 +568,7 @@ Partial Public Class Form1
         MsgBox("INSERT the Ribbon Support with YELLOW panel under sensor and CLOSE the cover")
         ' A failed calibration is reported as a USB failure and marks the button red, unlike the
         ' insert and magnetic sensors.
-        ReturnVal = CalibrateSensor(1, 70, 60, 178)
+        ReturnVal = CalibrateSensor(pGST_index.YellowSens, 70, 60, 178)
         If ReturnVal = False Then
             MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
             Cursor.Current = Cursors.Default
@@ -596,7 +596,7 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
         BtnSenBlueLed.BackColor = Color.DarkSlateGray
         MsgBox("INSERT the Ribbon Support with BLUE panel under sensor and CLOSE the cover")
-        ReturnVal = CalibrateSensor(2, 70, 60, 178)
+        ReturnVal = CalibrateSensor(pGST_index.BlueSens, 70, 60, 178)
         If ReturnVal = False Then
             MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON")
             Cursor.Current = Cursors.Default

@@ -594,7 +594,7 @@ Partial Public Class Form1
         BtnCalibSenSynchro.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         BtnSenSynchro.BackColor = Color.DarkSlateGray
-        If CalibrateSensor(0) Then
+        If CalibrateSensor(pGST_index.SynchroSens) Then
             LblSenSynchro.Text = pGS2.Synchro.ToString
             LblPwmSynchro.Text = pGST.PWMSynchro.ToString
         Else
@@ -620,7 +620,7 @@ Partial Public Class Form1
         BtnCalibSenOutput.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         BtnSenOutput.BackColor = Color.DarkSlateGray
-        If CalibrateSensor(3) Then
+        If CalibrateSensor(pGST_index.CardOutSens) Then
             LblSenOutput.Text = pGS2.CardOut.ToString
             LblPwmOutput.Text = pGST.PWMCardOut.ToString
         Else
@@ -652,7 +652,7 @@ Partial Public Class Form1
         Else
             MsgBox("Insert 33 cards into outbin box and CLOSE the cover", MsgBoxStyle.OkOnly, "Azione operatore necessaria")
         End If
-        If CalibrateSensor(4, 70, 78) Then
+        If CalibrateSensor(pGST_index.OutbinSens, 70, 78) Then
             LblSenOutbin.Text = pGS2.Outbin.ToString
             LblPwmOutbin.Text = pGST.PWMOutbin.ToString
         Else

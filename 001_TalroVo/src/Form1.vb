@@ -164,7 +164,7 @@ Partial Public Class Form1
     ''' Declared without a size, the array is Nothing until it is assigned or ReDim'd. Reading
     ''' Length or an element before that throws a NullReferenceException.
     ''' </summary>
-    Dim Ftp() As FileToPrint 'Array of file_to_print strucure to hold file path + offset value
+    Dim Ftp() As FileToPrint 'Array of file_to_print strucure to hold file name, panel flags, contrast and brightness
 
     ''' <summary>
     ''' Both flags start False, so printing starts disabled and the peel bar is taken as not down

@@ -73,7 +73,7 @@ Partial Public Class Form1
 
         ' Argument 1 selects the yellow LED. PWM 70 and limits 60 to 178 match the table above. A
         ' False result is always reported as a USB failure, whatever the cause.
-        If CalibrateSensor(1, 70, 60, 178) = False Then
+        If CalibrateSensor(pGST_index.YellowSens, 70, 60, 178) = False Then
             MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON", 0)
             Cursor.Current = Cursors.Default
             ' Red here means the printer did not answer, not that the reading was out of range.
@@ -144,7 +144,7 @@ Partial Public Class Form1
         End Select
 
         ' Argument 2 selects the blue LED, with the same PWM and limits as yellow.
-        If CalibrateSensor(2, 70, 60, 178) = False Then
+        If CalibrateSensor(pGST_index.BlueSens, 70, 60, 178) = False Then
             MsgBox("USB communication KO. Press Open USB Communication after power OFF/ON", 0)
             Cursor.Current = Cursors.Default
             BtnSenBlueLed.BackColor = Color.Red

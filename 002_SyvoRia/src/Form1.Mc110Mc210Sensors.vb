@@ -26,7 +26,7 @@ Partial Public Class Form1
 
 
         ' New calibration version
-        If CalibrateSensor(0) Then
+        If CalibrateSensor(pGST_index.SynchroSens) Then
             LblSenSynchro_MC110.Text = pGS2.Synchro.ToString
             LblPwmSynchro_MC110.Text = pGST.PWMSynchro.ToString
             stringa = "Sensor Value:" & LblSenSynchro_MC110.Text
@@ -68,7 +68,7 @@ Partial Public Class Form1
                   "Tested on:  " & Date.Today & " " & TimeString
 
         ' New calibration version
-        If CalibrateSensor(5, 70, 40, 178) Then
+        If CalibrateSensor(pGST_index.InsertSens, 70, 40, 178) Then
             LblSenInsert_MC110.Text = pGS2.Insert.ToString
             LblPwmInsert_MC110.Text = pGST.PWMInsert.ToString
             stringa = "Sensor Value:" & LblSenInsert_MC110.Text
@@ -292,7 +292,7 @@ Partial Public Class Form1
                   "Tested on:  " & Date.Today & " " & TimeString
 
         ' New calibration version
-        If CalibrateSensor(3) Then
+        If CalibrateSensor(pGST_index.CardOutSens) Then
             LblSenOutput_MC210.Text = pGS2.CardOut.ToString
             LblPwmOutput_MC210.Text = pGST.PWMCardOut.ToString
             stringa = "Sensor Value:" & LblSenOutput_MC210.Text
@@ -330,7 +330,7 @@ Partial Public Class Form1
         MsgBox("Please insert 40 cards into FRONT OUTBIN box and CLOSE it. If calibration fails try with one/two card more", MsgBoxStyle.OkOnly, "User operation needed")
 
         ' New calibration version
-        If CalibrateSensor(4, 70, 78, 178) Then
+        If CalibrateSensor(pGST_index.OutbinSens, 70, 78, 178) Then
             LblSenOutbin_MC210.Text = pGS2.Outbin.ToString
             LblPwmOutbin_MC210.Text = pGST.PWMOutbin.ToString
             stringa = "Sensor Value:" & LblSenOutbin_MC210.Text
@@ -369,7 +369,7 @@ Partial Public Class Form1
 
 
         ' New calibration version
-        If CalibrateSensor(6, 70, 65, 178) Then
+        If CalibrateSensor(pGST_index.MagneticSens, 70, 65, 178) Then
             LblSenMag_MC210.Text = pGS2.Magnetic.ToString
             LblPwmMag_MC210.Text = pGST.PWMMagnetic.ToString
             stringa = "Sensor Value:" & LblSenMag_MC210.Text

@@ -477,7 +477,7 @@ Partial Public Class Form1
         BtnCalibSenSynchro.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         BtnSenSynchro.BackColor = Color.DarkSlateGray
-        If CalibrateSensor(0) Then
+        If CalibrateSensor(pGST_index.SynchroSens) Then
 
             LblSenSynchro.Text = pGS2.Synchro.ToString
             LblPwmSynchro.Text = pGST.PWMSynchro.ToString()
@@ -503,7 +503,7 @@ Partial Public Class Form1
         BtnCalibSenOutput.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         BtnSenOutput.BackColor = Color.DarkSlateGray
-        If CalibrateSensor(3) Then
+        If CalibrateSensor(pGST_index.CardOutSens) Then
             LblSenOutput.Text = pGS2.CardOut.ToString
             LblPwmOutput.Text = pGST.PWMCardOut.ToString
         Else
@@ -537,7 +537,7 @@ Partial Public Class Form1
         End If
         ' The PWM starts at 70 with a reading target of 78, but pass or fail below is still judged
         ' against MinThSensValue.
-        If CalibrateSensor(4, 70, 78) Then
+        If CalibrateSensor(pGST_index.OutbinSens, 70, 78) Then
             LblSenOutbin.Text = pGS2.Outbin.ToString
             LblPwmOutbin.Text = pGST.PWMOutbin.ToString
 
@@ -563,7 +563,7 @@ Partial Public Class Form1
         BtnCalibSenInsert.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         BtnSenInsert.BackColor = Color.DarkSlateGray
-        If CalibrateSensor(5, 70, 40, 178) Then
+        If CalibrateSensor(pGST_index.InsertSens, 70, 40, 178) Then
             LblSenInsert.Text = pGS2.Insert.ToString
             LblPwmInsert.Text = pGST.PWMInsert.ToString
         Else
@@ -597,7 +597,7 @@ Partial Public Class Form1
         BtnCalibSensMag.Enabled = False
         Cursor.Current = Cursors.WaitCursor
         BtnSensMag.BackColor = Color.DarkSlateGray
-        If CalibrateSensor(6, 70, 65, 178) Then
+        If CalibrateSensor(pGST_index.MagneticSens, 70, 65, 178) Then
             LblSensMag.Text = pGS2.Magnetic.ToString
             LblPwmMag.Text = pGST.PWMMagnetic.ToString
 

@@ -510,7 +510,7 @@ Partial Public Class Form1
         Dim ResultLog As String = vbCrLf & "Sensors tab: Manual Feeder Jam Sensor Test:" & vbCrLf & "Tested on:  " & Date.Today & " " & TimeString
 
         ' Sends PWM and get result in LblSenManFedJam
-        If CalibrateSensor(11, 70, 50, 178) = True Then
+        If CalibrateSensor(pGST_index.ManFedJam, 70, 50, 178) = True Then
             LblSenManFedJam.Text = pGS5.JamManFeeder
             LblPwmManFedJam.Text = pGST1.PWMManFedJam.ToString
             ResultLog = "Sensor Value:" + LblSenManFedJam.Text
@@ -550,7 +550,7 @@ Partial Public Class Form1
         Dim ResultLog As String = vbCrLf & "Sensors tab: Outbin Jam Sensor Test:" & vbCrLf & "Tested on:  " & Date.Today & " " & TimeString
 
         ' Sends PWM and get result in LblSenOutBinJam
-        If CalibrateSensor(12, 70, 50, 178) = True Then
+        If CalibrateSensor(pGST_index.OutBinJam, 70, 50, 178) = True Then
             LblSenOutBinJam.Text = pGS5.JamOutBin
             LblPwmOutBinJam.Text = pGST1.PWMOutBinJam.ToString
             ResultLog = "Sensor Value:" + LblSenOutBinJam.Text
@@ -587,7 +587,7 @@ Partial Public Class Form1
         Dim ResultLog As String = vbCrLf & "Sensors tab: Feeder Jam Sensor Test:" & vbCrLf & "Tested on:  " & Date.Today & " " & TimeString
 
         ' Sends PWM and get result in LblSenFeederJam
-        If CalibrateSensor(10, 60, 50, 178) = True Then
+        If CalibrateSensor(pGST_index.FeederJam, 60, 50, 178) = True Then
             LblSenFeederJam.Text = pGS5.JamFeeder
             LblPwmFeederJam.Text = pGST1.PWMFeederJam.ToString
             ResultLog = "Sensor Value:" + LblSenFeederJam.Text

@@ -474,7 +474,7 @@ Partial Public Class Form1
 
     Private Sub TabPage6_Enter(sender As Object, e As EventArgs) Handles TabControlDCP.SelectedIndexChanged
         ' Reloads the offsets and keeps printing disabled until it is enabled again. The tab is
-        ' entered when it is selected (Mono also raises the page's Enter at each click inside it).
+        ' entered when it is selected.
         If TabControlDCP.SelectedTab IsNot TabPage6 Then Exit Sub
         BtnLoadOffset_Click(sender, e)
         BtnPrint1.Enabled = False

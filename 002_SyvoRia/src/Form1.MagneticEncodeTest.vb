@@ -20,7 +20,7 @@ Partial Public Class Form1
         Cursor.Current = Cursors.WaitCursor
         Dim resp As String = New String(" "c, 128)
         Dim paramstring As String = ""
-        Dim indexCmd As Integer
+        Dim Cycle As Integer
         Dim MagCycles As Byte
         Dim CmdPart As Byte = 1
 
@@ -196,7 +196,7 @@ Partial Public Class Form1
             Cursor.Current = Cursors.Default
             Exit Sub
         End If
-        For indexCmd = 1 To MagCycles
+        For Cycle = 1 To MagCycles
             ' Track colors are reset for each card, so they show only the current card's result.
             TxtTrack1.BackColor = Color.White
             TxtTrack2.BackColor = Color.White

@@ -25,8 +25,6 @@ Partial Public Class Form1
         Dim RxData(63) As Byte
         Dim SentLen As Integer
         Dim ReplyLen As Integer
-        Dim eot As Byte
-        eot = &H5
 
         If SendCommand(DCPHandle, "mFp 0", RxData, SentLen, ReplyLen, 15000) = True Then
             ' A reply counts as accepted only when the byte just before ReplyLen is ASCII ACK
@@ -208,10 +206,8 @@ Partial Public Class Form1
         Dim RxData(63) As Byte
         Dim SentLen As Integer
         Dim ReplyLen As Integer
-        Dim eot As Byte
         Dim Res As MsgBoxResult
         Dim Ctrl As Control
-        eot = &H5
 
         ' Button colours serve as calibration state. If BtnAutoCalibPanelSensor is green, the
         ' prompt is skipped. Otherwise the user is asked only when either LED button is not green.

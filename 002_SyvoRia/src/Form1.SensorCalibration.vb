@@ -430,15 +430,15 @@ Partial Public Class Form1
         Next
         For Each BTNSEN As Control In PanelLblSen.Controls
             If TypeOf BTNSEN Is Label Then
-                Dim BTN As Label = CType(BTNSEN, Label)
-                BTN.Text = "000"
+                Dim Lbl As Label = CType(BTNSEN, Label)
+                Lbl.Text = "000"
 
             End If
         Next
         For Each BTNSEN As Control In PanelPwmSen.Controls
             If TypeOf BTNSEN Is Label Then
-                Dim BTN As Label = CType(BTNSEN, Label)
-                BTN.Text = "000"
+                Dim Lbl As Label = CType(BTNSEN, Label)
+                Lbl.Text = "000"
 
             End If
         Next

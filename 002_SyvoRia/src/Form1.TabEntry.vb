@@ -132,11 +132,11 @@ Partial Public Class Form1
                         If InStr(LblFwInstalled.Text, Microsoft.VisualBasic.Right(LblRequestedFW.Text, LblRequestedFW.Text.Length - InStr(LblRequestedFW.Text, "1") + 1)) = 0 Then
                             If ChkFwAutoUpdate.Checked Then
                                 If File.Exists(Application.StartupPath & "\" & FwFile) Then
-                                    Dim FwAutoFileName As OpenFileDialog
-                                    FwAutoFileName = New OpenFileDialog
-                                    FwAutoFileName.FileName = Application.StartupPath & "\" & FwFile
+                                    Dim FwAutoDialog As OpenFileDialog
+                                    FwAutoDialog = New OpenFileDialog
+                                    FwAutoDialog.FileName = Application.StartupPath & "\" & FwFile
                                     'set fw auto download
-                                    If SendFw(FwAutoFileName) Then
+                                    If SendFw(FwAutoDialog) Then
                                         'close the communication with the printer
                                         If usb_close(DCPHandle) Then DCPHandle = 0
                                         'show the FW download progress bar
@@ -225,7 +225,7 @@ Partial Public Class Form1
 
                                         BtnWriteSettings.Enabled = True
                                     Else
-                                        FwAutoFileName.Dispose()
+                                        FwAutoDialog.Dispose()
                                     End If
 
                                 Else

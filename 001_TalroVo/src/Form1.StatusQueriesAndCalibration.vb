@@ -542,23 +542,23 @@ Partial Public Class Form1
     End Sub
 
     Private Sub BtnSenAll_Click(sender As Object, e As EventArgs) Handles BtnSenAll.Click
-        Dim Control As Control
+        Dim Ctrl As Control
 
         ' Resets colors and both label panels to "000" first, so a step that is skipped or fails
         ' does not show an earlier result.
-        For Each Control In PanelSen.Controls
-            If TypeOf (Control) Is Button Then
-                DirectCast(Control, Button).BackColor = Color.DarkGray
+        For Each Ctrl In PanelSen.Controls
+            If TypeOf (Ctrl) Is Button Then
+                DirectCast(Ctrl, Button).BackColor = Color.DarkGray
             End If
         Next
-        For Each Control In PanelLblSen.Controls
-            If TypeOf (Control) Is Label Then
-                DirectCast(Control, Label).Text = "000"
+        For Each Ctrl In PanelLblSen.Controls
+            If TypeOf (Ctrl) Is Label Then
+                DirectCast(Ctrl, Label).Text = "000"
             End If
         Next
-        For Each Control In PanelPwmSen.Controls
-            If TypeOf (Control) Is Label Then
-                DirectCast(Control, Label).Text = "000"
+        For Each Ctrl In PanelPwmSen.Controls
+            If TypeOf (Ctrl) Is Label Then
+                DirectCast(Ctrl, Label).Text = "000"
             End If
         Next
         ' Handlers are called directly on the UI thread. Refresh after each repaints its result

@@ -28,9 +28,7 @@ Partial Public Class Form1
             ' and press the button again.
             If pGS3.FeederEmpty = False Then
                 If printer_type.SelectedItem = "MC310" Or printer_type.SelectedItem = "MC320" Then
-                    Dim back As System.Windows.Forms.DialogResult
-                    back = MessageBox.Show("FEEDER is NOT empty." & vbLf & vbCr & "Remove all cards from feeder and repeat the test", "", MessageBoxButtons.OKCancel)
-                    If back = System.Windows.Forms.DialogResult.Cancel Then
+                    If MessageBox.Show("FEEDER is NOT empty." & vbLf & vbCr & "Remove all cards from feeder and repeat the test", "", MessageBoxButtons.OKCancel) = System.Windows.Forms.DialogResult.Cancel Then
                         Button13.Enabled = True
                         Exit Sub
                     End If
@@ -41,9 +39,7 @@ Partial Public Class Form1
                     Exit Sub
                 End If
             End If
-            Dim con As System.Windows.Forms.DialogResult
-            con = MessageBox.Show("INSERT " & CardsLeft & " cards into FEEDER and Then Press OK", "", MessageBoxButtons.OKCancel)
-            If con = System.Windows.Forms.DialogResult.Cancel Then
+            If MessageBox.Show("INSERT " & CardsLeft & " cards into FEEDER and Then Press OK", "", MessageBoxButtons.OKCancel) = System.Windows.Forms.DialogResult.Cancel Then
                 Button13.Enabled = True
                 Exit Sub
             End If

@@ -522,7 +522,7 @@ Partial Public Class Form1
                 Else
                     ' On a non-ACK reply, the two characters before the last byte form a two-digit
                     ' decimal index into DCPErrorCode.
-                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(myReplyBuffer(SentLen - 3)) + Chr(myReplyBuffer(SentLen - 2)))))
+                    MsgBox(DCPErrorCode(Convert.ToByte(Chr(myReplyBuffer(ReplyLen - 3)) + Chr(myReplyBuffer(ReplyLen - 2)))))
                 End If
             Catch ex As Exception
                 MsgBox(ex.Message)

@@ -181,6 +181,7 @@ Public Class TalroVoCalibrationTests
         InWindow(Of TalroVo.Form1)(Sub(f)
             f.TabControlDCP.SelectedTab = f.TabPage4
             f.BtnAutoCalibPanelSensor.PerformClick()
+            Assert.True(Said("Print head cover open error")) ' the refused pAS 2, read from the reply's end
             Assert.Equal(Color.Red, f.BtnAutoCalibPanelSensor.BackColor)
             Assert.True(Said("Auto calibration failed"))
         End Sub)

@@ -286,8 +286,8 @@ Partial Public Class Form1
         Pwm = MinPWMValue
         NewThSensValue = 255
         ' Stops once the reading falls to 65% of MinThSensValue or the drive passes MaxPWMValue.
-        ' Because NewThSensValue starts at 255, the reading never ends the loop before the first pass: 65%
-        ' of any Byte is at most 166.
+        ' Because NewThSensValue starts at 255, the reading never ends the loop before the first
+        ' pass: 65% of any Byte is at most 166.
         While NewThSensValue > CInt(MinThSensValue * 0.65) And Pwm <= MaxPWMValue
             ' pSST goes out on DCPHandle as it is; the link is only opened on demand by the Get_
             ' calls after it.

@@ -175,7 +175,8 @@ Partial Public Class Form1
                                         If ChkFwResetCold.Checked Then
                                             SendCommand(DCPHandle, "RCold", rxdByteArray, SentLen, ReplyLen, 2000)
                                             ' An RCold that could not be sent counts as a failed
-                                            ' download. The update stops here without reading the version.
+                                            ' download. The update stops here without reading the
+                                            ' version.
                                             If SentLen = 0 Then
                                                 MsgBox("Download FW failed. Try to manually update fw after Power OFF/ON the printer")
                                                 If DCPHandle > 0 Then usb_close(DCPHandle)
